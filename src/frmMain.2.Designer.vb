@@ -1,0 +1,59 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SplitContainerPanels As System.Windows.Forms.SplitContainer
+    Friend WithEvents tlpLeft As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lvL As System.Windows.Forms.ListView
+    Friend WithEvents leftName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents leftType As System.Windows.Forms.ColumnHeader
+    Friend WithEvents leftSize As System.Windows.Forms.ColumnHeader
+    Friend WithEvents leftDate As System.Windows.Forms.ColumnHeader
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblL As System.Windows.Forms.Label
+    Friend WithEvents lblCountL As System.Windows.Forms.Label
+    Friend WithEvents tlpRight As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblR As System.Windows.Forms.Label
+    Friend WithEvents lvR As System.Windows.Forms.ListView
+    Friend WithEvents rightName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightType As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightSize As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightDate As System.Windows.Forms.ColumnHeader
+    Friend WithEvents contPath As System.Windows.Forms.ColumnHeader
+    Friend WithEvents contType As System.Windows.Forms.ColumnHeader
+    Friend WithEvents contSize As System.Windows.Forms.ColumnHeader
+    Friend WithEvents contDate As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblCountR As System.Windows.Forms.Label
+    Friend WithEvents mnuSettsSepa0 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents bgw As System.ComponentModel.BackgroundWorker
+    Friend WithEvents mnuFileObNaToFn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolTipText As System.Windows.Forms.ToolTip
+    Friend WithEvents leftPnum As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightPnum As System.Windows.Forms.ColumnHeader
+    Friend WithEvents contPnum As System.Windows.Forms.ColumnHeader
+    Friend WithEvents mnuFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSepa0 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents popupFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileSepa0 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuCmdFindRefs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileNaToFn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileNaToFn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileChangeNa As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileChangeNa As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents leftUsing As System.Windows.Forms.ColumnHeader
+    Friend WithEvents leftRefs As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightUsing As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightRefs As System.Windows.Forms.ColumnHeader
+    Friend WithEvents mnuSettsSplitFiftyFifty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbReplaceCheck As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuSettsStartInCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSettsStartWithLastDirs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlpRefs As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblRelPathRefs As System.Windows.Forms.Label
+    Friend WithEvents chkExistingRefs As System.Windows.Forms.CheckBox
+    Friend WithEvents chkMissingRefs As System.Windows.Forms.CheckBox
+    Friend WithEvents contRefs As System.Windows.Forms.ColumnHeader
+    Friend WithEvents tlpUsing As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblRelPathCont As System.Windows.Forms.Label
+
+End Class

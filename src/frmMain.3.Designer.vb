@@ -1,0 +1,50 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkFilesModelsFromTop As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFilesOther As System.Windows.Forms.CheckBox
+    Friend WithEvents cbLastDirsL As System.Windows.Forms.ComboBox
+    Friend WithEvents cbLastDirsR As System.Windows.Forms.ComboBox
+    Friend WithEvents mnuSettsCheckBeforeReplace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbHiddenDel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuCmdHiddenDel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSettsSendToRecycleBin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnAsR As System.Windows.Forms.Button
+    Friend WithEvents btnAsL As System.Windows.Forms.Button
+    Friend WithEvents mnuCmdSepa2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbSepa3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSettsShowConsBySelFold As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkShowA3d As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowA3dNoKO As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowM3dNoKO As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowM3dM3d As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowM3dA3d As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowCdw As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuSettsShowRefsBySelFold As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuShowSearchReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileCopyPath As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSepa4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents popupFileCopyPath As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileSepa3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileOpenFold As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileOpenFold As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbAppVer As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents mnuHelpManual As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSettsSepaClosed As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSettsHide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents leftDesi As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rightDesi As System.Windows.Forms.ColumnHeader
+    Friend WithEvents mnuSettsGoToNewFold As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSettsRequestToDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents chkConsWithFileName As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuFileCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmrEnd As System.Windows.Forms.Timer
+    Friend WithEvents mnuSettsFindAfterLoad As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSettsRequestToWorkingMode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCmdFindFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbFindFiles As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuCmdSepa0 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,809 @@
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports SyneTro.clsMsgError
+Imports SyneTro.modCommon
+Imports SyneTro.clsPanel
+Imports SyneTro.clsBookmark
+Imports SyneTro.clsListVWdth
+Imports SyneTro.modWorkWithIni
+Imports SyneTro.modMkUpGr
+Imports SyneTro.clsMkUpGrCol
+Imports SyneTro.modWorkWithKO
+Imports SyneTro.clsFavorit
+Imports SyneTro.clsBookmCode
+Imports SyneTro.clsFileListViewItemSorter
+Imports SyneTro.modWorkWithFiles
+#Region "                                           frmMain"
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+#Region "Проводник проектов"
+
+
+    ''' <summary>
+    ''' Chooses the destination folder for project copies. The folder must lie inside the projects
+    ''' root; the dialog repeats until such a folder is chosen or the user cancels.
+    ''' </summary>
+    Private Sub tsmProjCopyPath_Click(sender As Object, e As EventArgs)
+        ' A saved path whose folder no longer exists is dropped, so the dialog does not open on a
+        ' missing folder.
+        If DirectoryExists(msProjCopyDestPath, False) = False Then
+            msProjCopyDestPath = ""
+        End If
+        ' Each pass either exits the Sub on Cancel, leaves the loop with a folder inside the
+        ' projects root, or asks to retry.
+        While 1
+            With fbdDir
+                .RootFolder = Environment.SpecialFolder.MyComputer
+                .ShowNewFolderButton = True
+                .Description = "Выберите папку для размещения копии проекта"
+                If msProjCopyDestPath.Length > 0 _
+                Then .SelectedPath = msProjCopyDestPath
+                If .ShowDialog() <> DialogResult.OK _
+                Then Exit Sub
+
+
+                msProjCopyDestPath = .SelectedPath
+            End With
+            ' q is True when the projects root text does not occur in the chosen path. The check
+            ' ignores case and matches the root anywhere in the path, not only at its start.
+            Dim q As Boolean = msProjCopyDestPath.IndexOf(gsProjectsPath _
+            , StringComparison.CurrentCultureIgnoreCase) = -1
+            ' Depth below the projects root counted in backslashes. For example, root C:\P (bound
+            ' 1) and C:\P\Proj\Sub (bound 3) give 2.
+            Dim i As Integer = _
+                Split(msProjCopyDestPath, "\").GetUpperBound(0) - _
+                Split(gsProjectsPath, "\").GetUpperBound(0)
+            If i > 1 Then
+                Directory.Delete(msProjCopyDestPath)
+                q = True
+                msProjCopyDestPath _
+                = GetSetting(gsAppName, "Settings", PROJ_COPY_DEST_PATH, "Не задано")
+            End If
+            ' Only a folder inside the projects root gets past this point and is saved.
+            If q = False Then Exit While
+
+            If MsgExcl("Выберите папку в Папке проектов для размещения копии проекта" _
+            , MessageBoxButtons.RetryCancel) <> DialogResult.Retry Then Exit Sub
+        End While
+
+        SaveSetting(gsAppName, "Settings", PROJ_COPY_DEST_PATH, msProjCopyDestPath)
+
+        With tsmProjCopyPath
+            ' The menu text is the prefix kept in Tag followed by the folder's own name.
+            .Text = .Tag + Path.GetFileName(msProjCopyDestPath)
+        End With
+
+        ' A new destination is added to mArrProjectPaths and its name to both project combos
+        ' together. A folder already in the list adds nothing.
+        If Array.IndexOf(mArrProjectPaths, msProjCopyDestPath) = -1 Then
+            Dim i As Integer
+            i = mArrProjectPaths.GetUpperBound(0)
+            ReDim Preserve mArrProjectPaths(i + 1)
+            mArrProjectPaths(i + 1) = msProjCopyDestPath
+
+            Dim ns As String
+            ns = Path.GetFileName(msProjCopyDestPath)
+
+            cbPjR.BeginUpdate()
+            cbPjL.BeginUpdate()
+            cbPjL.Items.Add(ns)
+            cbPjR.Items.Add(ns)
+            cbPjR.EndUpdate()
+            cbPjL.EndUpdate()
+        End If
+
+        MenuShowDropDown(mnuProjCopier, tsmProjCopyPath)
+    End Sub
+
+
+    ''' <summary>
+    ''' The four copy modes act as one radio group. Unchecking the only checked mode checks it
+    ''' again.
+    ''' </summary>
+    Private Sub mnuProjCopyCurToOne_CheckedChanged(sender As Object, e As EventArgs)
+        ' Nothing is stored or reshown while MyBaseLoad() is true.
+        If MyBaseLoad() Then Exit Sub
+
+        ' The flag is set before the other items are unchecked. Their handlers then see this mode
+        ' already on and do not re-check themselves.
+        mbProjCopyCurToOne = CBool(mnuProjCopyCurToOne.Checked)
+
+        If mbProjCopyCurToOne Then
+            mnuProjCopyCurToSub.Checked = False
+            mnuProjCopyAllToOne.Checked = False
+            mnuProjCopyAllToSub.Checked = False
+
+        Else
+            If mbProjCopyCurToSub Or _
+                mbProjCopyAllToOne Or _
+                mbProjCopyAllToSub Then
+
+            Else
+                mnuProjCopyCurToOne.Checked = True
+            End If
+        End If
+
+        SaveSetting(gsAppName, "Settings", PROJ_COPY_CUR_TO_ONE _
+        , IIf(mbProjCopyCurToOne, "1", "0"))
+
+        MenuShowDropDown(mnuProjCopier, mnuProjCopyCurToOne)
+    End Sub
+
+    Private Sub mnuProjCopyCurToSub_CheckedChanged(sender As Object, e As EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbProjCopyCurToSub = CBool(mnuProjCopyCurToSub.Checked)
+
+        If mbProjCopyCurToSub Then
+            mnuProjCopyCurToOne.Checked = False
+            mnuProjCopyAllToOne.Checked = False
+            mnuProjCopyAllToSub.Checked = False
+
+        Else
+            If mbProjCopyCurToOne Or _
+                mbProjCopyAllToOne Or _
+                mbProjCopyAllToSub Then
+
+            Else
+                mnuProjCopyCurToSub.Checked = True
+            End If
+        End If
+
+        SaveSetting(gsAppName, "Settings", PROJ_COPY_CUR_TO_SUB _
+        , IIf(mbProjCopyCurToSub, "1", "0"))
+
+        MenuShowDropDown(mnuProjCopier, mnuProjCopyCurToSub)
+    End Sub
+
+    Private Sub mnuProjCopyAllToOne_CheckedChanged(sender As Object, e As EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbProjCopyAllToOne = CBool(mnuProjCopyAllToOne.Checked)
+
+        If mbProjCopyAllToOne Then
+            mnuProjCopyCurToOne.Checked = False
+            mnuProjCopyCurToSub.Checked = False
+            mnuProjCopyAllToSub.Checked = False
+
+        Else
+            If mbProjCopyCurToOne Or _
+                mbProjCopyCurToSub Or _
+                mbProjCopyAllToSub Then
+
+            Else
+                mnuProjCopyAllToOne.Checked = True
+            End If
+        End If
+
+        SaveSetting(gsAppName, "Settings", PROJ_COPY_ALL_TO_ONE _
+        , IIf(mbProjCopyAllToOne, "1", "0"))
+
+        MenuShowDropDown(mnuProjCopier, mnuProjCopyAllToOne)
+    End Sub
+
+    Private Sub mnuProjCopyAllToSub_CheckedChanged(sender As Object, e As EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbProjCopyAllToSub = CBool(mnuProjCopyAllToSub.Checked)
+
+        If mbProjCopyAllToSub Then
+            mnuProjCopyCurToOne.Checked = False
+            mnuProjCopyCurToSub.Checked = False
+            mnuProjCopyAllToOne.Checked = False
+
+        Else
+            If mbProjCopyCurToOne Or _
+                mbProjCopyCurToSub Or _
+                mbProjCopyAllToOne Then
+
+            Else
+                mnuProjCopyAllToSub.Checked = True
+            End If
+        End If
+
+        SaveSetting(gsAppName, "Settings", PROJ_COPY_ALL_TO_SUB _
+        , IIf(mbProjCopyAllToSub, "1", "0"))
+
+        MenuShowDropDown(mnuProjCopier, mnuProjCopyAllToSub)
+    End Sub
+
+
+    Private Sub mnuProjCopyRepPef_CheckedChanged(sender As Object, e As EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbProjCopyRepRef = CBool(mnuProjCopyRepRef.Checked)
+
+        SaveSetting(gsAppName, "Settings", PROJ_COPY_REP_REF _
+        , IIf(mbProjCopyRepRef, "1", "0"))
+
+        MenuShowDropDown(mnuProjCopier, mnuProjCopyRepRef)
+    End Sub
+
+
+    ''' <summary>
+    ''' Copies the selected .a3d assembly, its parts and sub-assemblies, and their drawings into
+    ''' msProjCopyDestPath.
+    ''' </summary>
+    Private Sub mnuProjCopy_Click_1(sender As Object, e As EventArgs)
+
+        Dim fdnDest As String = msProjCopyDestPath
+        If DirectoryExists(fdnDest, False) = False Then
+            MsgExcl("Выберите папку проекта для размещения файлов", MessageBoxButtons.OK)
+            Exit Sub
+        End If
+
+        Dim lsi As ListViewItem
+        Dim ffnSelItem As String = ""
+        Dim bFocusedNotSelected As Boolean = False
+        lsi = GetSelectedPanelItem(ffnSelItem, bFocusedNotSelected)
+        ' Row 0 is rejected as a selection, as is any name not ending in .a3d.
+        If lsi.Index = 0 Then
+            MsgExcl("Выберите сборку КОМПАС-3D", MessageBoxButtons.OK)
+            Exit Sub
+        End If
+        Dim ffnTopAsse = lsi.Name
+        If Not (ffnTopAsse Like "*.[aA]3[dD]") Then
+            MsgExcl("Выберите сборку КОМПАС-3D", MessageBoxButtons.OK)
+            Exit Sub
+        End If
+
+
+        Dim fdnProj As String
+        fdnProj = ProjectFdnFromFfn(ffnTopAsse)
+
+        Dim arrFfnTopAsse() As String
+
+        Dim arrFfnThisPart() As String
+
+        Dim i As Integer
+        Dim j As Integer
+        Dim sFfnSrc As String
+        Dim sFfnDest As String = ""
+
+        Dim arrFfnSrcDest(,) As String = Nothing
+
+        Dim n As Integer = 0
+
+        Dim cnt As Integer = 0
+        Dim cnt2 As Integer = 0
+
+
+        ' CurToOne sets both bOnlyCur and bCur, and CurToSub sets both bCurToSub and bSub. In the
+        ' "Cur" modes only files under the assembly's own project folder are taken; in the "Sub"
+        ' modes subfolders are rebuilt.
+        Dim bOnlyCur As Boolean = mbProjCopyCurToOne
+
+        Dim bCurToSub As Boolean = mbProjCopyCurToSub
+        Dim bCur As Boolean = mbProjCopyCurToOne
+        Dim bSub As Boolean = mbProjCopyCurToSub
+
+        Cursor = Cursors.WaitCursor
+        Refresh()
+
+        arrFfnTopAsse = ArrayThisTopAsseParts(ffnTopAsse)
+        n = 0
+
+        Dim k As Integer = arrFfnTopAsse.GetUpperBound(0)
+        ' One column per assembly file. Column n is the next free slot for a source/destination
+        ' pair.
+        ReDim arrFfnSrcDest(1, arrFfnTopAsse.GetUpperBound(0))
+
+        For i = 0 To k
+
+            ' Empty slots in the part list are skipped.
+            If arrFfnTopAsse(i) Is Nothing Then Continue For
+
+            ' In the "All" modes every file passes. In the "Cur" modes a path passes only if it
+            ' contains fdnProj, and this match is case-sensitive.
+            If Not (bOnlyCur Or bCurToSub) _
+            OrElse (arrFfnTopAsse(i).IndexOf(fdnProj) <> -1) Then
+
+                If bSub Or bCurToSub Then
+                    sFfnDest = MakeSubFolders(fdnDest, arrFfnTopAsse(i))
+                Else
+                    sFfnDest = fdnDest & "\" & Path.GetFileName(arrFfnTopAsse(i))
+                End If
+
+                ' The first copy that fails stops the whole run. Files copied before it stay in
+                ' place.
+                If FileHasBeenCopied(arrFfnTopAsse(i), sFfnDest) = False Then
+                    GoTo EndOfSub
+                End If
+
+                arrFfnSrcDest(0, n) = arrFfnTopAsse(i)
+                arrFfnSrcDest(1, n) = sFfnDest
+                n += 1
+                cnt += 1
+
+                arrFfnThisPart = ArrayThisPartDrawings(arrFfnTopAsse(i))
+
+                If arrFfnThisPart IsNot Nothing Then
+
+                    Dim y As Integer = arrFfnThisPart.GetUpperBound(0)
+                    ' The pair table grows by the part's drawing count. For example, 5 parts give
+                    ' bound (1,4), and a part with 3 drawings (y = 2) raises it to (1,7).
+                    ReDim Preserve arrFfnSrcDest(1, arrFfnSrcDest.GetUpperBound(1) + y + 1)
+
+                    For j = 0 To y
+                        If bOnlyCur Or bCurToSub Then
+                            If arrFfnThisPart(j).IndexOf(fdnProj) = -1 Then
+                                Continue For
+                            End If
+                        End If
+
+                        ' Null drawing entries are skipped.
+                        If arrFfnThisPart(j) IsNot Nothing Then
+                            If bOnlyCur Or bCurToSub Then
+                                If arrFfnThisPart(j).IndexOf(fdnProj) = -1 Then
+                                    Continue For
+                                End If
+                            End If
+
+
+                            If bSub Or bCurToSub Then
+                                sFfnDest _
+                                    = MakeSubFolders(fdnDest, arrFfnThisPart(j))
+                            Else
+                                sFfnDest _
+                                    = fdnDest & "\" & Path.GetFileName(arrFfnThisPart(j))
+                            End If
+
+                            If FileHasBeenCopied(arrFfnThisPart(j), sFfnDest) = False Then
+                                GoTo EndOfSub
+                            End If
+
+                            arrFfnSrcDest(0, n) = arrFfnThisPart(j)
+                            arrFfnSrcDest(1, n) = sFfnDest
+                            n += 1
+                            cnt2 += 1
+                        End If
+                    Next
+                End If
+            End If
+        Next
+
+        Dim CurPanel As ListView = Nothing
+        Dim CurComb As ComboBox = Nothing
+        ' The first panel whose HideSelection is True is the one whose combo gets switched to the
+        ' destination project.
+        Select Case True
+            Case lvL.HideSelection
+                CurComb = cbPjL
+                CurPanel = lvL
+            Case lvR.HideSelection
+                CurComb = cbPjR
+                CurPanel = lvR
+        End Select
+
+        Dim item As String = Path.GetFileName(fdnDest)
+        For i = 0 To CurComb.Items.Count - 1
+            ' Setting SelectedIndex to the index already selected raises no SelectedIndexChanged
+            ' event, so the handler is called directly to refresh the panel.
+            If item.CompareTo(CurComb.Items(i)) = 0 Then
+                If CurComb.SelectedIndex = i Then
+                    cbPj_SelectedIndexChanged(CurComb, Nothing)
+                    Exit For
+                Else
+                    CurComb.SelectedIndex = i
+                    Exit For
+                End If
+            End If
+        Next
+
+
+        If arrFfnSrcDest IsNot Nothing Then
+            ' Trims the pair table to the n pairs actually filled.
+            ReDim Preserve arrFfnSrcDest(1, n - 1)
+        End If
+
+        Dim ffnSrc As String = ""
+        Dim ffnDest As String = ""
+
+        Dim ns As String = ""
+
+EndOfSub:
+        Cursor = Cursors.Default
+        Refresh()
+    End Sub
+
+
+    ''' <summary>
+    ''' Rebuilds a file's folders under fdnDest, without the projects root and the project's own
+    ''' folder, and returns the destination file name. ffn must start with gsProjectsPath followed
+    ''' by a backslash.
+    ''' </summary>
+    Private Function MakeSubFolders(ByVal fdnDest As String, ByVal ffn As String) As String
+        Dim fn As String = Path.GetFileName(ffn)
+
+        Dim sSubFolder As String
+        ' For example, root C:\P and file C:\P\Proj\Asm\Sub\x.m3d give "Proj\Asm\Sub" here and
+        ' "Asm\Sub" on the next line, so the result is fdnDest\Asm\Sub\x.m3d.
+        sSubFolder = Path.GetDirectoryName(ffn).Substring(gsProjectsPath.Length + 1)
+        sSubFolder = sSubFolder.Substring(sSubFolder.IndexOf("\"c) + 1)
+        Dim arr() As String
+        arr = Split(sSubFolder, "\")
+        Dim fdn As String
+        Dim i As Integer
+        fdn = fdnDest
+        For i = 0 To arr.GetUpperBound(0)
+            fdn += "\" & arr(i)
+            ' Existing folders are kept; only missing levels are created.
+            If Directory.Exists(fdn) Then
+                Continue For
+            End If
+            Try
+                Directory.CreateDirectory(fdn)
+            Catch ex As Exception
+                MsgExcl("MakeSubFolders" & vbCrLf & ex.Message, MessageBoxButtons.OK)
+                ' A creation error is shown and "" is returned in place of a path.
+                Return ""
+            End Try
+        Next i
+        Return fdn & "\" & fn
+    End Function
+
+
+    ''' <summary>
+    ''' Collects the .cdw files listed in column 0 of gConRef whose column 2 is "in_this" and whose
+    ''' column 1 equals ffnModel, ignoring case.
+    ''' </summary>
+    Private Function ArrayThisPartDrawings(ByVal ffnModel As String) As String()
+
+        Dim cnt As Integer = 0
+        ' Room for 101 names; a 102nd match raises IndexOutOfRangeException.
+        Dim af(100) As String : af(0) = Nothing
+
+        For i As Integer = 0 To gConRef.GetUpperBound(1)
+            If gConRef(0, i) Like "*.[cC][dD][wW]" _
+            AndAlso gConRef(2, i).Equals("in_this") _
+            AndAlso gConRef(1, i).Equals(ffnModel, StringComparison.CurrentCultureIgnoreCase) Then
+                af(cnt) = gConRef(0, i)
+                cnt += 1
+            End If
+        Next
+
+        ' Returns Nothing rather than an empty array when there are no matches.
+        If af(0) Is Nothing Then Return Nothing
+
+        ReDim Preserve af(cnt - 1)
+
+        Return af
+    End Function
+
+    ''' <summary>
+    ''' Lists the top assembly first, then every .m3d/.a3d row of gConRef whose column 0 is the
+    ''' assembly and whose column 3 is "in_this", descending into each child.
+    ''' </summary>
+    Private Function ArrayThisTopAsseParts(ByVal ffnTopAsse As String) As String()
+
+        Dim cnt As Integer = 0
+        Dim af(100) As String
+
+        ToArrayFFN(ffnTopAsse, af, cnt)
+
+        For i As Integer = 0 To gConRef.GetUpperBound(1)
+            If gConRef(0, i).Equals(ffnTopAsse, StringComparison.CurrentCultureIgnoreCase) _
+            AndAlso (gConRef(1, i) Like "*.[mM]3[dD]" Or gConRef(1, i) Like "*.[aA]3[dD]") _
+            AndAlso gConRef(3, i).Equals("in_this") Then
+                ToArrayFFN(gConRef(1, i), af, cnt)
+                ArrayRefsPaths(gConRef(1, i), af, cnt)
+            End If
+        Next
+
+        ' Returns Nothing when af(0) was never filled.
+        If af(0) Is Nothing Then Return Nothing
+
+        ReDim Preserve af(cnt - 1)
+
+        Return af
+    End Function
+
+    ''' <summary>
+    ''' Recursive step of ArrayThisTopAsseParts. The depth follows the nesting of the assemblies in
+    ''' gConRef.
+    ''' </summary>
+    Private Sub ArrayRefsPaths(ByVal ffnCont As String, ByRef arrFfn() As String, ByRef i As Integer)
+
+        For j As Integer = 0 To gConRef.GetUpperBound(1)
+            If gConRef(0, j).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
+            AndAlso (gConRef(1, j) Like "*.[mM]3[dD]" Or gConRef(1, j) Like "*.[aA]3[dD]") _
+            AndAlso gConRef(3, j).Equals("in_this") Then
+                ToArrayFFN(gConRef(1, j), arrFfn, i)
+                ArrayRefsPaths(gConRef(1, j), arrFfn, i)
+            End If
+        Next
+
+    End Sub
+
+
+    ''' <summary>
+    ''' A changed projects root is saved and applied; picking the same folder, compared without
+    ''' case, changes nothing.
+    ''' </summary>
+    Private Sub tsmProjectsPath_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        mnuSettsHide_Click(Nothing, Nothing)
+        Dim s As String
+
+        With fbdDir
+            .RootFolder = Environment.SpecialFolder.MyComputer
+            .Description = "Выберите папку проектов"
+
+            If .ShowDialog = DialogResult.OK Then
+                s = .SelectedPath
+
+                If s.Equals(gsProjectsPath, StringComparison.CurrentCultureIgnoreCase) = False Then
+                    gsProjectsPath = s
+
+                    ProjectsPathChange()
+                End If
+            End If
+        End With
+
+        MenuShowDropDown(mnuSetts, tsmProjectsPath)
+    End Sub
+
+    ''' <summary>
+    ''' Applies the typed projects root on Enter. Text naming a missing folder is replaced by the
+    ''' current root.
+    ''' </summary>
+    Private Sub tstbProjectsPath_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If e.KeyCode <> Keys.Enter Then Exit Sub
+
+        Dim s As String = tstbProjectsPath.Text
+
+        ' One Replace halves each run of backslashes, so the loop repeats; "C:\\\a" becomes
+        ' "C:\\a" and then "C:\a". Text starting with "\\" has IndexOf 0 and is left as typed.
+        While s.IndexOf("\\") > 0
+            s = s.Replace("\\", "\")
+        End While
+
+        ' Trailing backslashes are removed, so "C:\P\\" becomes "C:\P".
+        While s.Substring(s.Length - 1).Equals("\")
+            s = s.Substring(0, s.Length - 1)
+        End While
+
+        If Directory.Exists(s) Then
+            If s.Equals(gsProjectsPath, StringComparison.CurrentCultureIgnoreCase) Then Exit Sub
+
+            gsProjectsPath = s
+
+            ProjectsPathChange()
+
+            tsmProjectsPath.Text = "Папка проектов: " & gsProjectsPath
+        Else
+            tstbProjectsPath.Text = gsProjectsPath
+        End If
+
+        mnuSettsHide_Click(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Colours the text red while it does not name an existing folder.
+    ''' </summary>
+    Private Sub tstbProjectsPath_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        Dim s As String = tstbProjectsPath.Text
+        If Directory.Exists(s) Then
+            tstbProjectsPath.ForeColor = Color.FromName(CONTROL_TEXT)
+        Else
+            tstbProjectsPath.ForeColor = Color.Red
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Saves the new root first, then updates the labels and log, refills both panels, and runs the
+    ''' search only when that option is on.
+    ''' </summary>
+    Private Sub ProjectsPathChange()
+        SaveSetting(gsAppName, "Settings", PROJECTS_PATH, gsProjectsPath)
+
+        tsmProjectsPath.Text = "Папка проектов: " & gsProjectsPath
+        lblProjectsPath.Text = "       " & gsProjectsPath
+
+        FileLogAppend("Папка проектов: " & gsProjectsPath)
+
+        FillingLeftAndRight()
+
+        If mbFindAfterProjsPathChange = True Then
+            FindFilesAndRefs(True, False)
+        End If
+    End Sub
+
+    Private Sub mnuSettsStartInCenter_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsStartInCenter.CheckedChanged
+        If MyBaseLoad() Then Exit Sub
+
+        mbStartInCenter = CType(mnuSettsStartInCenter.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", START_IN_CENTER _
+        , CStr(IIf(mbStartInCenter, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsStartInCenter)
+    End Sub
+
+    Private Sub mnuSettsStartWithLastDirs_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsStartWithLastDirs.CheckedChanged
+        If MyBaseLoad() Then Exit Sub
+
+        mbStartWithLastDirs = CType(mnuSettsStartWithLastDirs.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", START_WITH_LAST_DIRS _
+        , CStr(IIf(mbStartWithLastDirs, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsStartWithLastDirs)
+    End Sub
+
+    Private Sub mnuSettsRequestToWorkingMode_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsRequestToWorkingMode.CheckedChanged
+        If MyBaseLoad() Then Exit Sub
+
+        mbRequestToWorkingMode = CType(mnuSettsRequestToWorkingMode.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", REQUEST_TO_WORKING_MODE _
+        , CStr(IIf(mbRequestToWorkingMode, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsRequestToWorkingMode)
+    End Sub
+
+    Private Sub mnuSettsFindAfterLoad_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsFindAfterLoad.CheckedChanged
+        If MyBaseLoad() Then Exit Sub
+
+        mbFindAfterLoad = CType(mnuSettsFindAfterLoad.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", FIND_AFTER_LOAD _
+        , CStr(IIf(mbFindAfterLoad, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsFindAfterLoad)
+    End Sub
+
+    Private Sub mnuSettsFindAfterProjsPathChange_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbFindAfterProjsPathChange = CType(mnuSettsFindAfterProjsPathChange.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", FIND_AFTER_PROJS_PATH_CHANGE _
+        , CStr(IIf(mbFindAfterProjsPathChange, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsFindAfterProjsPathChange)
+    End Sub
+
+    ''' <summary>
+    ''' Any change of this item clears mnuSettsRenRenCopy if it was checked.
+    ''' </summary>
+    Private Sub mnuSettsRen_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If mnuSettsRenRenCopy.Checked = False Then Return
+        mnuSettsRenRenCopy.Checked = False
+        MenuShowDropDown(mnuSetts, mnuSettsRenRenCopy)
+    End Sub
+
+
+    Private Sub mnuSettsNewFnToObNa_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbNewFnToObNa = CType(mnuSettsNewFnToObNa.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", NEW_FN_TO_OBNA _
+        , CStr(IIf(mbNewFnToObNa, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsNewFnToObNa)
+    End Sub
+
+    Private Sub mnuSettsWithounSqrBrakets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbWithoutSqrBrakets = CType(mnuSettsWithoutSqrBrakets.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", WITHOUT_SQR_BRAKETS _
+        , CStr(IIf(mbWithoutSqrBrakets, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsWithoutSqrBrakets)
+    End Sub
+
+    Private Sub mnuSettsRenDrawContainer_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbRenDrawContainer = CType(mnuSettsRenDrawContainer.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", REN_DRAW_CONTAINER _
+        , CStr(IIf(mbRenDrawContainer, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsRenDrawContainer)
+    End Sub
+
+    Private Sub mnuSettsUncheckReadOnly_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If MyBaseLoad() Then Exit Sub
+
+        mbUncheckReadOnly = CType(mnuSettsUncheckReadOnly.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", UNCHECK_READ_ONLY _
+        , CStr(IIf(mbUncheckReadOnly, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsUncheckReadOnly)
+    End Sub
+
+    Private Sub mnuSettsCheckBeforeReplce_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsCheckBeforeReplace.CheckedChanged
+        If MyBaseLoad() Then Exit Sub
+
+        mbCheckBeforeReplace = CType(mnuSettsCheckBeforeReplace.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", CHECK_BEFORE_REPLACE _
+        , CStr(IIf(mbCheckBeforeReplace, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsCheckBeforeReplace)
+    End Sub
+
+    Private Sub mnuSettsSplitFiftyFifty_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsSplitFiftyFifty.CheckedChanged
+        If MyBaseLoad() Then Exit Sub
+
+        mbSplitFiftyFifty = CType(mnuSettsSplitFiftyFifty.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", SPLIT_50_50 _
+        , CStr(IIf(mbSplitFiftyFifty, "1", "0")))
+
+        ' Calls the splitter handler directly so the new split setting takes effect at once.
+        SplitContainerPanels_SplitterMoved(SplitContainerPanels, Nothing)
+
+        MenuShowDropDown(mnuSetts, mnuSettsSplitFiftyFifty)
+    End Sub
+
+    ''' <summary>
+    ''' This handler has no MyBaseLoad() check, so the value is saved whenever Checked changes.
+    ''' </summary>
+    Private Sub mnuSendToRecycleBin_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsSendToRecycleBin.CheckedChanged
+        gbSendToRecycleBin = CType(mnuSettsSendToRecycleBin.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", SEND_TO_RECYCLEBIN _
+        , CStr(IIf(gbSendToRecycleBin, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsSendToRecycleBin)
+    End Sub
+
+    Private Sub mnuSettsRequestToDelete_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsRequestToDelete.CheckedChanged
+        gbRequestToDelete = CType(mnuSettsRequestToDelete.Checked, Boolean)
+
+        SaveSetting(gsAppName, "Settings", REQUEST_TO_DELETE _
+        , CStr(IIf(gbRequestToDelete, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsRequestToDelete)
+    End Sub
+
+    Private Sub mnuSettsShowImage_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsShowImage.CheckedChanged
+        mbShowImage = CType(mnuSettsShowImage.Checked, Boolean)
+
+        ' Keeps the toolbar button in step with the menu item.
+        tsbShowImage.Checked = mnuSettsShowImage.Checked
+
+        SaveSetting(gsAppName, "Settings", SHOW_IMAGE _
+        , CStr(IIf(mbShowImage, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsShowImage)
+
+
+        ' Turning the preview on shows the active panel's selected item; turning it off hides
+        ' frmImage.
+        If mbShowImage Then
+            ListViewItemSelect(ActivePanel(Nothing))
+        Else
+            frmImage.Hide()
+        End If
+    End Sub
+
+    Private Sub mnuSettsShowImageInCorner_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        gbShowImageInCorner = CType(mnuSettsShowImageInCorner.Checked, Boolean)
+
+        tsbPreviewInCorner.Checked = mnuSettsShowImageInCorner.Checked
+
+        SaveSetting(gsAppName, "Settings", SHOW_IMAGE_IN_CORNER _
+        , CStr(IIf(gbShowImageInCorner, "1", "0")))
+
+        MenuShowDropDown(mnuSetts, mnuSettsShowImageInCorner)
+
+        ' Moves the preview into the corner at once when this option is switched on.
+        If gbShowImageInCorner Then
+            frmImage.frmImage_Move(Nothing, Nothing)
+        End If
+    End Sub
+
+
+#End Region
+
+End Class
+#End Region
