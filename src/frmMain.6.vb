@@ -6,13 +6,6 @@ Partial Public Class frmMain
 #Region "Declarations"
 
 #Region "Constanты"
-    Private Const LL2 As String = "__"
-    Private Const INPUT_OBNA As String = _
-        "Введите новые Обозначение" & vbCrLf & _
-        "и, через пробел, Наименование:"
-    Private Const INPUT_NA As String = _
-        "Введите новое Наименование" & vbCrLf & _
-        "(Обозначение будет удалено):"
 #End Region
 
 #Region "Переменные"

@@ -3123,7 +3123,7 @@ Partial Class frmMain
         Me.tsbDesi.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbDesi.Name = "tsbDesi"
         Me.tsbDesi.Size = New System.Drawing.Size(82, 28)
-        Me.tsbDesi.Tag = "ShowDesi"
+        Me.tsbDesi.Tag = SHOW_DESI
         Me.tsbDesi.Text = "Разработал"
         '
         'bgw

@@ -26,21 +26,21 @@ Partial Public Class frmMain
     ''' </summary>
     Private Const MASK_X_RAZRABOTKA_SOFT As String = "X:\*\РАЗРАБОТКА\_SOFT*"
     ''' <summary>
-    ''' Built by concatenation, so each pattern follows the value of AST. Changing AST changes all
+    ''' Built by concatenation, so each pattern follows the value of SYM_ASTERICS. Changing SYM_ASTERICS changes all
     ''' of them at once.
     ''' </summary>
-    Private Const LL_AST As String = "_" & AST    '"_*"
-    Private Const AST_LL As String = AST & "_"    '"*_"
+    Private Const LL_AST As String = "_" & SYM_ASTERICS    '"_*"
+    Private Const AST_LL As String = SYM_ASTERICS & "_"    '"*_"
     ''' <summary>
     ''' A name starting with "___" also fits "__*" and "_*". When these patterns are tested in turn,
     ''' the longer ones have to come first or the shorter one decides.
     ''' </summary>
     Private Const LL2 As String = "_" & "_"
-    Private Const LL2_AST As String = "_" & "_" & AST    '"__*"
-    Private Const AST_LL2 As String = AST & "_" & "_"    '"*__"
+    Private Const LL2_AST As String = "_" & "_" & SYM_ASTERICS    '"__*"
+    Private Const AST_LL2 As String = SYM_ASTERICS & "_" & "_"    '"*__"
     Private Const LL3 As String = "_" & "_" & "_"
-    Private Const LL3_AST As String = "_" & "_" & "_" & AST    '"___*"
-    Private Const AST_LL3 As String = AST & "_" & "_" & "_"    '"*___"
+    Private Const LL3_AST As String = "_" & "_" & "_" & SYM_ASTERICS    '"___*"
+    Private Const AST_LL3 As String = SYM_ASTERICS & "_" & "_" & "_"    '"*___"
     ''' <summary>
     ''' Kept as color names rather than Color values, so a misspelled name is not caught by the
     ''' compiler.

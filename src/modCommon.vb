@@ -173,7 +173,8 @@ Module modCommon
     End Function
 
     Public Sub Main()
-
+        Application.EnableVisualStyles()
+        Application.Run(frmMain)
     End Sub
 
 #Region "Иконки"

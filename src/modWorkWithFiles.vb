@@ -1397,7 +1397,7 @@ Module modWorkWithFiles
             MsgExce("FileReadAllLines", ex)
         End Try
 
-        Return Nothing
+        Return arrContents
     End Function
 
     ''' <summary>
