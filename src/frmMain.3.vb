@@ -23,7 +23,7 @@ Partial Public Class frmMain
     ''' Chooses the destination folder for project copies. The folder must lie inside the projects
     ''' root; the dialog repeats until such a folder is chosen or the user cancels.
     ''' </summary>
-    Private Sub tsmProjCopyPath_Click(sender As Object, e As EventArgs)
+    Private Sub tsmProjCopyPath_Click(sender As Object, e As EventArgs) Handles tsmProjCopyPath.Click
         ' A saved path whose folder no longer exists is dropped, so the dialog does not open on a
         ' missing folder.
         If DirectoryExists(msProjCopyDestPath, False) = False Then
@@ -62,6 +62,8 @@ Partial Public Class frmMain
             ' Only a folder inside the projects root gets past this point and is saved.
             If q = False Then Exit While
 
+            ' A refused folder gives way to the saved one, so Cancel leaves no refused destination.
+            msProjCopyDestPath = GetSetting(gsAppName, "Settings", PROJ_COPY_DEST_PATH, "Не задано")
             If MsgExcl("Выберите папку в Папке проектов для размещения копии проекта" _
             , MessageBoxButtons.RetryCancel) <> DialogResult.Retry Then Exit Sub
         End While
@@ -100,7 +102,7 @@ Partial Public Class frmMain
     ''' The four copy modes act as one radio group. Unchecking the only checked mode checks it
     ''' again.
     ''' </summary>
-    Private Sub mnuProjCopyCurToOne_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub mnuProjCopyCurToOne_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyCurToOne.CheckedChanged
         ' Nothing is stored or reshown while MyBaseLoad() is true.
         If MyBaseLoad() Then Exit Sub
 
@@ -129,7 +131,7 @@ Partial Public Class frmMain
         MenuShowDropDown(mnuProjCopier, mnuProjCopyCurToOne)
     End Sub
 
-    Private Sub mnuProjCopyCurToSub_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub mnuProjCopyCurToSub_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyCurToSub.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbProjCopyCurToSub = CBool(mnuProjCopyCurToSub.Checked)
@@ -155,7 +157,7 @@ Partial Public Class frmMain
         MenuShowDropDown(mnuProjCopier, mnuProjCopyCurToSub)
     End Sub
 
-    Private Sub mnuProjCopyAllToOne_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub mnuProjCopyAllToOne_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyAllToOne.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbProjCopyAllToOne = CBool(mnuProjCopyAllToOne.Checked)
@@ -181,7 +183,7 @@ Partial Public Class frmMain
         MenuShowDropDown(mnuProjCopier, mnuProjCopyAllToOne)
     End Sub
 
-    Private Sub mnuProjCopyAllToSub_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub mnuProjCopyAllToSub_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyAllToSub.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbProjCopyAllToSub = CBool(mnuProjCopyAllToSub.Checked)
@@ -208,7 +210,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub mnuProjCopyRepPef_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub mnuProjCopyRepPef_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyRepRef.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbProjCopyRepRef = CBool(mnuProjCopyRepRef.Checked)
@@ -224,7 +226,7 @@ Partial Public Class frmMain
     ''' Copies the selected .a3d assembly, its parts and sub-assemblies, and their drawings into
     ''' msProjCopyDestPath.
     ''' </summary>
-    Private Sub mnuProjCopy_Click_1(sender As Object, e As EventArgs)
+    Private Sub mnuProjCopy_Click_1(sender As Object, e As EventArgs) Handles mnuProjCopy.Click
 
         Dim fdnDest As String = msProjCopyDestPath
         If DirectoryExists(fdnDest, False) = False Then
@@ -268,14 +270,14 @@ Partial Public Class frmMain
         Dim cnt2 As Integer = 0
 
 
-        ' CurToOne sets both bOnlyCur and bCur, and CurToSub sets both bCurToSub and bSub. In the
-        ' "Cur" modes only files under the assembly's own project folder are taken; in the "Sub"
+        ' CurToOne sets both bOnlyCur and bCur, CurToSub sets bCurToSub and AllToSub sets bSub. In
+        ' the "Cur" modes only files under the assembly's own project folder are taken; in the "Sub"
         ' modes subfolders are rebuilt.
         Dim bOnlyCur As Boolean = mbProjCopyCurToOne
 
         Dim bCurToSub As Boolean = mbProjCopyCurToSub
         Dim bCur As Boolean = mbProjCopyCurToOne
-        Dim bSub As Boolean = mbProjCopyCurToSub
+        Dim bSub As Boolean = mbProjCopyAllToSub
 
         Cursor = Cursors.WaitCursor
         Refresh()
@@ -419,7 +421,7 @@ EndOfSub:
         ' For example, root C:\P and file C:\P\Proj\Asm\Sub\x.m3d give "Proj\Asm\Sub" here and
         ' "Asm\Sub" on the next line, so the result is fdnDest\Asm\Sub\x.m3d.
         sSubFolder = Path.GetDirectoryName(ffn).Substring(gsProjectsPath.Length + 1)
-        sSubFolder = sSubFolder.Substring(sSubFolder.IndexOf("\"c) + 1)
+        sSubFolder = sSubFolder.Substring(sSubFolder.IndexOf(Path.DirectorySeparatorChar) + 1)
         Dim arr() As String
         arr = Split(sSubFolder, "\")
         Dim fdn As String
@@ -440,6 +442,26 @@ EndOfSub:
             End Try
         Next i
         Return fdn & "\" & fn
+    End Function
+
+    ''' <summary>
+    ''' The project folder of a file: the first folder under the projects root that holds it. For
+    ''' example, root C:\P and file C:\P\Proj\Asm\x.a3d give C:\P\Proj.
+    ''' </summary>
+    Private Function ProjectFdnFromFfn(ByVal ffn As String) As String
+        Dim fdn As String = Path.GetDirectoryName(ffn)
+        While Len(Path.GetDirectoryName(fdn)) > gsProjectsPath.Length
+            fdn = Path.GetDirectoryName(fdn)
+        End While
+        Return fdn
+    End Function
+
+    ''' <summary>
+    ''' Copies sFfn over dFfn (File.Copy keeps the date) and says whether the copy is there. A
+    ''' failed copy is shown.
+    ''' </summary>
+    Private Function FileHasBeenCopied(ByVal sFfn As String, ByVal dFfn As String) As Boolean
+        Return FileCopy(sFfn, dFfn, True)
     End Function
 
 
@@ -520,7 +542,7 @@ EndOfSub:
     ''' A changed projects root is saved and applied; picking the same folder, compared without
     ''' case, changes nothing.
     ''' </summary>
-    Private Sub tsmProjectsPath_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tsmProjectsPath_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmProjectsPath.Click
         mnuSettsHide_Click(Nothing, Nothing)
         Dim s As String
 
@@ -546,7 +568,7 @@ EndOfSub:
     ''' Applies the typed projects root on Enter. Text naming a missing folder is replaced by the
     ''' current root.
     ''' </summary>
-    Private Sub tstbProjectsPath_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub tstbProjectsPath_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tstbProjectsPath.KeyUp
         If e.KeyCode <> Keys.Enter Then Exit Sub
 
         Dim s As String = tstbProjectsPath.Text
@@ -580,7 +602,7 @@ EndOfSub:
     ''' <summary>
     ''' Colours the text red while it does not name an existing folder.
     ''' </summary>
-    Private Sub tstbProjectsPath_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tstbProjectsPath_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tstbProjectsPath.TextChanged
         If MyBaseLoad() Then Exit Sub
 
         Dim s As String = tstbProjectsPath.Text
@@ -654,7 +676,7 @@ EndOfSub:
         MenuShowDropDown(mnuSetts, mnuSettsFindAfterLoad)
     End Sub
 
-    Private Sub mnuSettsFindAfterProjsPathChange_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSettsFindAfterProjsPathChange_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsFindAfterProjsPathChange.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbFindAfterProjsPathChange = CType(mnuSettsFindAfterProjsPathChange.Checked, Boolean)
@@ -675,7 +697,7 @@ EndOfSub:
     End Sub
 
 
-    Private Sub mnuSettsNewFnToObNa_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSettsNewFnToObNa_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsNewFnToObNa.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbNewFnToObNa = CType(mnuSettsNewFnToObNa.Checked, Boolean)
@@ -686,7 +708,7 @@ EndOfSub:
         MenuShowDropDown(mnuSetts, mnuSettsNewFnToObNa)
     End Sub
 
-    Private Sub mnuSettsWithounSqrBrakets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSettsWithounSqrBrakets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsWithoutSqrBrakets.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbWithoutSqrBrakets = CType(mnuSettsWithoutSqrBrakets.Checked, Boolean)
@@ -697,7 +719,7 @@ EndOfSub:
         MenuShowDropDown(mnuSetts, mnuSettsWithoutSqrBrakets)
     End Sub
 
-    Private Sub mnuSettsRenDrawContainer_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSettsRenDrawContainer_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsRenDrawContainer.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbRenDrawContainer = CType(mnuSettsRenDrawContainer.Checked, Boolean)
@@ -708,7 +730,7 @@ EndOfSub:
         MenuShowDropDown(mnuSetts, mnuSettsRenDrawContainer)
     End Sub
 
-    Private Sub mnuSettsUncheckReadOnly_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSettsUncheckReadOnly_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsUncheckReadOnly.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbUncheckReadOnly = CType(mnuSettsUncheckReadOnly.Checked, Boolean)
@@ -786,7 +808,7 @@ EndOfSub:
         End If
     End Sub
 
-    Private Sub mnuSettsShowImageInCorner_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSettsShowImageInCorner_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsShowImageInCorner.CheckedChanged
         gbShowImageInCorner = CType(mnuSettsShowImageInCorner.Checked, Boolean)
 
         tsbPreviewInCorner.Checked = mnuSettsShowImageInCorner.Checked

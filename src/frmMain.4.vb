@@ -21,7 +21,7 @@ Partial Public Class frmMain
         MenuShowDropDown(mnuSetts, mnuSettsShowRefsBySelFold)
     End Sub
 
-    Private Sub mnuSettsShowOnlyCADFiles_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuSettsShowOnlyCADFiles_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSettsShowOnlyCADFiles.CheckedChanged
         ' While MyBaseLoad() is true nothing is saved or refreshed, so a check state restored
         ' during loading does not write itself back.
         If MyBaseLoad() Then Return
@@ -32,7 +32,7 @@ Partial Public Class frmMain
         mnuCmdRefresh_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub mnuSettsShowHiddenFiles_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuSettsShowHiddenFiles_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSettsShowHiddenFiles.CheckedChanged
         If MyBaseLoad() Then Return
         mbShowHiddenFiles = mnuSettsShowHiddenFiles.Checked
         SaveSetting(gsAppName, "Settings", SHOW_HIDDEN_FILES, CStr(IIf(mbShowHiddenFiles, "1", "0")))
@@ -46,7 +46,7 @@ Partial Public Class frmMain
         MenuShowDropDown(mnuSetts, mnuSettsGoToNewFold)
     End Sub
 
-    Private Sub mnuMessAboutBadFiles_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuMessAboutBadFiles_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMessAboutBadFiles.Click
         gbMessAboutBadFiles = mnuMessAboutBadFiles.Checked
         SaveSetting(gsAppName, "Settings", MESS_ABOUT_BAD_FILES, CStr(IIf(gbMessAboutBadFiles, "1", "0")))
         MenuShowDropDown(mnuSetts, mnuMessAboutBadFiles)
@@ -58,7 +58,7 @@ Partial Public Class frmMain
         MenuShowDropDown(mnuSetts, mnuShowSearchReport)
     End Sub
 
-    Private Sub mnuWriteOpenFileNames_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuWriteOpenFileNames_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mnuWriteOpenFileNames.CheckedChanged
         gbWriteOpenFileNames = mnuWriteOpenFileNames.Checked
         SaveSetting(gsAppName, "Settings", WRITE_OPEN_FILE_NAMES, CStr(IIf(gbWriteOpenFileNames, "1", "0")))
         MenuShowDropDown(mnuSetts, mnuWriteOpenFileNames)
@@ -144,7 +144,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub mnuHelpAbout_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuHelpAbout_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpAbout.Click
 
         Dim sAbout As String = "Брагин Коммандер 3"
         sAbout &= ControlChars.NewLine & String.Format("Версия файла {0}", My.Application.Info.Version.ToString)
@@ -156,7 +156,7 @@ Partial Public Class frmMain
         mnuCmdReplaceCheck_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub tsbFindRefs_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbFindRefs_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbFindRefs.Click, tsbFindRefsKO.Click, mnuCmdFindRefs.Click, mnuCmdFindRefsKO.Click
         If MyBaseLoad() Then Return
 
         tsbUserStop.Visible = True
@@ -173,8 +173,8 @@ Partial Public Class frmMain
         Dim sArrKoRefs As String() = mArrKoRefs
         Dim sConRef As String(,) = gConRef
 
-        ' The second argument is True only when the click came from tsbFindRefsKO.
-        FindFilesAndRefs(True, (sender Is tsbFindRefsKO))
+        ' The second argument is True only when the click came from tsbFindRefsKO or mnuCmdFindRefsKO.
+        FindFilesAndRefs(True, (sender Is tsbFindRefsKO Or sender Is mnuCmdFindRefsKO))
 
         If gbUserStop Then
             MsgExcl(STOPED_BY_USER, MessageBoxButtons.OK)
@@ -191,7 +191,84 @@ Partial Public Class frmMain
         gbUserStop = False
     End Sub
 
-    Private Sub tsbUserStop_Click(ByVal sender As Object, ByVal e As EventArgs)
+    ''' <summary>
+    ''' Gathers the projects folder's KOMPAS-3D files into mArrKoFiles (when bFindFiles) and
+    ''' searches them for references; bKO opens every file through KOMPAS-3D, ignoring the cache.
+    ''' </summary>
+    Private Sub FindFilesAndRefs(ByVal bFindFiles As Boolean, ByVal bKO As Boolean)
+        Dim sbNoAccessFiles As New StringBuilder
+        Dim sSearchResult As String = ""
+
+        Cursor = Cursors.WaitCursor
+        ConsRefsClear(SEARCH_FILES_KO, SEARCH_FILES_KO)
+
+        If bFindFiles Then
+            Dim arrFiles() As String = TeldenexFilesList()
+            If ArrayIsEmpty(arrFiles) Then
+                MainStatus(SEARCH_FILES_KO)
+                arrFiles = DirectoryGetFiles(gsProjectsPath)
+            Else
+                ' The list holds every file, so only the projects folder's KOMPAS-3D files are kept.
+                arrFiles = Array.FindAll(arrFiles, Function(f) f.StartsWith(gsProjectsPath & "\", IGNORE_CASE) _
+                                                             AndAlso f Like MASK_FFN_MODEL_GRAPHIC)
+            End If
+            MainStatus("")
+            ' The form looks files up with BinarySearch, so the order must ignore case.
+            If Not ArrayIsEmpty(arrFiles) Then Array.Sort(arrFiles, StringComparer.CurrentCultureIgnoreCase)
+            mArrKoFiles = arrFiles
+        End If
+
+        If ArrayIsEmpty(mArrKoFiles) Then
+            Cursor = Cursors.Default
+            ConsRefsClear(CONS_NOT_SEARCHING, REFS_NOT_SEARCHING)
+            MsgExcl(FILES_NOT_FOUND)
+            Exit Sub
+        End If
+
+        ConsRefsClear(FOUND_FILES_KO & mArrKoFiles.Length, FOUND_FILES_KO & mArrKoFiles.Length)
+        ' FindReferences writes its progress and time into rows 1 and 2 of both lists.
+        Dim oUsingItem As ListViewItem = lvCons.Items.Add("")
+        Dim oUsingItemSearchTime As ListViewItem = lvCons.Items.Add("")
+        Dim oRefsItem As ListViewItem = lvRefs.Items.Add("")
+        Dim oRefsItemSearchTime As ListViewItem = lvRefs.Items.Add("")
+
+        FindReferences(mArrKoFiles, mArrObNa, mArrKoCons, mArrKoRefs,
+                       oUsingItem, oUsingItemSearchTime, oRefsItem, oRefsItemSearchTime,
+                       sbNoAccessFiles, sSearchResult, bKO)
+
+        Cursor = Cursors.Default
+        ' A stopped search leaves its percentage in the caption.
+        Text = AppTitle()
+        ' A stopped search leaves the lists and the arrays to the caller.
+        If UserStop() Then Exit Sub
+
+        mbFindWasExec = True
+        MainStatus(sSearchResult)
+        FillingListViewConsAndRefs()
+        FileSubMenusEnabled(ActivePanel())
+
+        If mbShowSearchReport AndAlso sbNoAccessFiles.Length > 0 Then
+            MsgExcl(NOT_DATA_FROM_FILES & sbNoAccessFiles.ToString)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Empties both lists, restores their headers and shows one line of text in each.
+    ''' </summary>
+    Private Sub ConsRefsClear(ByVal sCons As String, ByVal sRefs As String)
+        With lvCons
+            .Columns(0).Text = CType(.Columns(0).Tag, String)
+            .Items.Clear()
+            .Items.Add(sCons)
+        End With
+        With lvRefs
+            .Columns(0).Text = CType(.Columns(0).Tag, String)
+            .Items.Clear()
+            .Items.Add(sRefs)
+        End With
+    End Sub
+
+    Private Sub tsbUserStop_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbUserStop.Click
         gbUserStop = True
     End Sub
 
@@ -200,7 +277,7 @@ Partial Public Class frmMain
         mnuCmdFindFiles_Click(mnuCmdFindFiles, Nothing)
     End Sub
 
-    Private Sub tsbShowAllFiles_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbShowAllFiles_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tsbShowAllFiles.CheckedChanged
         If MyBaseLoad() Then Return
         ' Skipped while mbPanelGotFocus is set, so no setting is saved and no refresh is done
         ' then.
@@ -228,13 +305,13 @@ Partial Public Class frmMain
         mbShowImageChecked = False
     End Sub
 
-    Private Sub tsbPreviewInCorner_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbPreviewInCorner_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tsbPreviewInCorner.CheckedChanged
         bPreviewInCornerChecked = True
         mnuSettsShowImageInCorner.Checked = tsbPreviewInCorner.Checked
         bPreviewInCornerChecked = False
     End Sub
 
-    Private Sub tsbShoeCollumns_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbShoeCollumns_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbType.Click, tsbSize.Click, tsbDate.Click, tsbAttr.Click, tsbOpen.Click, tsbObNa.Click, tsbDesi.Click
         If MyBaseLoad() Then Return
 
         Dim tsbBtn As ToolStripButton = DirectCast(sender, ToolStripButton)
@@ -270,19 +347,64 @@ Partial Public Class frmMain
         ColumnsVisibility()
     End Sub
 
-    Private Sub tsbEmptyDel_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbEmptyDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbEmptyDel.Click
         mnuCmdEmptyDel_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub mnuCmdEmptyDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdEmptyDel.Click
+        DeleteEmptyDirs(SEARCH_EMPTY_DIRS_PPP, PATTERN_EMPTY, MASK_PATH_ALL, FOUND_EMPTY_DIRS, NOT_FOUND_EMPTY_DIRS, DELETED_EMPTY_DIRS, EMPTY_DIRS_DELETE_QUESTION)
+        mnuCmdRefresh_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub mnuCmdHiddenDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdHiddenDel.Click
+        DeleteFiles(gsProjectsPath, SEARCH_HIDDEN_PPP, PATTERN_HIDDEN, MASK_PATH_HIDDEN, NOT_FOUND_HIDDEN, DELETED_HIDDEN, OBJ_HIDDEN)
+        mnuCmdRefresh_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub mnuCmdBackupAllDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdBackupAllDel.Click
+        DeleteFiles(gsProjectsPath, SEARCH_BACKUP_PPP, PATTERN_BACKUP, MASK_PATH_BACKUP, NOT_FOUND_BACKUP, DELETED_BACKUP, OBJ_BACKUP)
+        mnuCmdRefresh_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub mnuCmdBackupCurDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdBackupCurDel.Click
+        ' The first row of the active panel names the folder it shows; its subfolders are searched too.
+        DeleteFiles(ActivePanel(Nothing).Items(0).Name, SEARCH_BACKUP_PPP, PATTERN_BACKUP, MASK_PATH_BACKUP, NOT_FOUND_BACKUP, DELETED_BACKUP, OBJ_BACKUP)
+        mnuCmdRefresh_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub mnuCmdFindFiles_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdFindFiles.Click
+        ' FoundFiles looks through the files of the last search only; the first file found is shown.
+        If ArrayIsEmpty(mArrKoFiles) Then MsgExcl(REFS_NOT_SEARCHING) : Return
+        Dim sMask As String = InputBox(INPUT_FIND_MASK, "Брагин Коммандер 3 " & gsAppVer, "").Trim
+        If sMask.Length = 0 Then Return
+        Dim sArrFound As String() = FoundFiles(sMask)
+        If sArrFound Is Nothing Then MsgExcl(FILES_BY_MASK_NOT_FOUND & sMask) : Return
+        GoToFile(sArrFound(0))
+    End Sub
+
+    Private Sub mnuCmdRefresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdRefresh.Click
+        ' FillingPanelLR keeps only the active panel's focused row, so the rows selected in both
+        ' panels are kept by name and selected again; the active panel is counted last, so the
+        ' path shown is its own.
+        Dim sArrSelL As String() = (From lvi As ListViewItem In lvL.SelectedItems Select lvi.Name).ToArray
+        Dim sArrSelR As String() = (From lvi As ListViewItem In lvR.SelectedItems Select lvi.Name).ToArray
+        FillingPanelsLR("", lvL, "", lvR)
+        mbSelectFiles = True
+        For Each lvi As ListViewItem In lvL.Items : lvi.Selected = sArrSelL.Contains(lvi.Name) : Next
+        For Each lvi As ListViewItem In lvR.Items : lvi.Selected = sArrSelR.Contains(lvi.Name) : Next
+        mbSelectFiles = False
+        If lvL Is ActivePanel(Nothing) Then FoldsFilesCount(lvR) : FoldsFilesCount(lvL) Else FoldsFilesCount(lvL) : FoldsFilesCount(lvR)
     End Sub
 
     Private Sub tsbHiddenDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbHiddenDel.Click
         mnuCmdHiddenDel_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub tsbBackupAllDel_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbBackupAllDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbBackupAllDel.Click
         mnuCmdBackupAllDel_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub tsbBackupCurDel_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tsbBackupCurDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbBackupCurDel.Click
         mnuCmdBackupCurDel_Click(Nothing, Nothing)
     End Sub
 
@@ -459,15 +581,15 @@ Partial Public Class frmMain
         End Try
     End Function
 
-    Private Sub lvConsRefs_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles lvRefs.MouseDoubleClick
+    Private Sub lvConsRefs_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles lvCons.MouseDoubleClick, lvRefs.MouseDoubleClick
         If FileSubMenusEnabled(DirectCast(sender, ListView)) Then mnuFileOpen_Click(mnuFileOpen, Nothing)
     End Sub
 
-    Private Sub lvConsRefs_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvRefs.MouseDown
+    Private Sub lvConsRefs_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvCons.MouseDown, lvRefs.MouseDown
         FileSubMenusEnabled(DirectCast(sender, ListView))
     End Sub
 
-    Private Sub lvConsRefs_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvRefs.SelectedIndexChanged
+    Private Sub lvConsRefs_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvCons.SelectedIndexChanged, lvRefs.SelectedIndexChanged
         ' Выделение должно быть только в тек. строке,
         ' но в сересельном случае лишние строки надо принудительно отменять выделение.
         Dim lvx As ListView = DirectCast(sender, ListView)
@@ -519,7 +641,7 @@ Partial Public Class frmMain
         FillingListViewConsOrRefs2(lvCons)
     End Sub
 
-    Private Sub chkAll_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkAllCons.CheckedChanged, chkAllRefs.CheckedChanged
+    Private Sub chkAll_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkAllCons.CheckedChanged, chkAllRefs.CheckedChanged, chkOnlyInThis.CheckedChanged
         If MyBaseLoad() Then Return
         Select Case True
             Case sender Is chkAllCons Or sender Is chkOnlyInThis : FillingListViewConsOrRefs2(lvCons)
@@ -527,7 +649,7 @@ Partial Public Class frmMain
         End Select
     End Sub
 
-    Private Sub chkShowContainers_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkShowA3d.CheckedChanged, chkShowA3dNoKO.CheckedChanged, chkShowM3dNoKO.CheckedChanged, chkShowM3dM3d.CheckedChanged, chkShowM3dA3d.CheckedChanged, chkShowCdw.CheckedChanged
+    Private Sub chkShowContainers_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkShowA3d.CheckedChanged, chkShowA3dNoKO.CheckedChanged, chkShowM3dNoKO.CheckedChanged, chkShowM3dM3d.CheckedChanged, chkShowM3dA3d.CheckedChanged, chkShowCdw.CheckedChanged, chkShowCdwNoKO.CheckedChanged, chkShowFrw.CheckedChanged, chkShowFrwNoKO.CheckedChanged
         If Not Me.Visible Then Return
         Dim chk As CheckBox = DirectCast(sender, CheckBox)
         ' Drops the first seven characters of the control name to get the image key, e.g.
@@ -545,7 +667,7 @@ Partial Public Class frmMain
         FillingListViewConsOrRefs2(lvCons)
     End Sub
 
-    Private Sub chkRefs_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkExistingRefs.CheckedChanged, chkMissingRefs.CheckedChanged, chkFilesModelsFromTop.CheckedChanged, chkFilesOther.CheckedChanged
+    Private Sub chkRefs_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkExistingRefs.CheckedChanged, chkMissingRefs.CheckedChanged, chkFilesModelsFromTop.CheckedChanged, chkFilesOther.CheckedChanged, chkFilesModelsFromSub.CheckedChanged, chkFilesLibs.CheckedChanged, chkExistingContext.CheckedChanged, chkMissingContext.CheckedChanged
         If MyBaseLoad() Then Return
         FillingListViewConsOrRefs2(lvRefs)
     End Sub

@@ -193,6 +193,8 @@ Partial Public Class frmMain
         lblFileMove.Enabled = False
         lblFileMakeDir.Enabled = False
         lblFileDelete.Enabled = False
+        mnuCmdReplaceCheck.Enabled = False
+        tsbReplaceCheck.Enabled = False
 
     End Sub
 
@@ -285,8 +287,8 @@ Partial Public Class frmMain
         ' Requires a drive letter, a backslash, at least one name character and a three-letter
         ' extension, e.g. "C:\p\part.m3d" or "C:\p\sheet.cdw". The second pattern keeps only
         ' extensions with "3" in the middle and "d" at the end.
-        Dim b4KOD As Boolean = sFFN Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]"
-        Dim b4M3D As Boolean = sFFN Like "[aA-zZ]:\*?*.[aAmMtT]3[dD]"
+        Dim b4KOD As Boolean = FullPathLike(sFFN, "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]")
+        Dim b4M3D As Boolean = FullPathLike(sFFN, "[aA-zZ]:\*?*.[aAmMtT]3[dD]")
 
         Dim b4WorkWithFiles As Boolean = b4KOD Or b4RefIsUsed
         Dim b4FileExists As Boolean = FileExists(sFFN, False)
@@ -350,7 +352,8 @@ Partial Public Class frmMain
                 ) _
             )
 
-        ' For a folder the file-path tags are blanked; only Open Folder stays enabled for it.
+        ' For a folder the file-path tags are blanked; only Open Folder stays enabled for it, and
+        ' keeps the folder's path.
         If Not b4FileExists And b4DirExists Then sFFN = ""
 
         ' Reference actions get an empty tag when the reference file does not exist.
@@ -362,8 +365,8 @@ Partial Public Class frmMain
         popupFileOpen.Tag = sFFN
         mnuFileOpenFold.Enabled = b4FileExists Or b4DirExists
         popupFileOpenFold.Enabled = b4FileExists Or b4DirExists
-        mnuFileOpenFold.Tag = sFFN
-        popupFileOpenFold.Tag = sFFN
+        mnuFileOpenFold.Tag = oSelectedItem.Name
+        popupFileOpenFold.Tag = oSelectedItem.Name
         mnuFileOpenUsing.Enabled = b4RefExists
         popupFileOpenUsing.Enabled = b4RefExists
         mnuFileOpenUsing.Tag = oRefsFFN
@@ -409,6 +412,11 @@ Partial Public Class frmMain
         mnuFileDelete.Enabled = b4DISK
         popupFileDelete.Enabled = b4DISK
         lblFileDelete.Enabled = b4DISK
+
+        ' The replace check saves each container, so it needs a KOMPAS file in use after a search.
+        Dim b4ReplaceCheck As Boolean = b4KOD And b4RefIsUsed And mbFindWasExec And Not gbModeReadOnly
+        mnuCmdReplaceCheck.Enabled = b4ReplaceCheck
+        tsbReplaceCheck.Enabled = b4ReplaceCheck
 
         mnuFileCopyName.Enabled = True
         popupFileCopyName.Enabled = True
@@ -536,12 +544,12 @@ Partial Public Class frmMain
                 sSelectedItemFFN = oListItem.Name
 
                 ' Items(0) of a panel holds the panel's own folder, so its path is the directory
-                ' itself. Any other item is cut at the last backslash, e.g. "C:\P\a.m3d" gives
-                ' "C:\P".
+                ' itself. Any other item is cut at the last backslash (or the platform's
+                ' separator), e.g. "C:\P\a.m3d" gives "C:\P".
                 If .SelectedItems(0) Is .Items(0) Then
                     sSelectedItemDir = sSelectedItemFFN
                 Else
-                    sSelectedItemDir = sSelectedItemFFN.Substring(0, sSelectedItemFFN.LastIndexOf("\"c))
+                    sSelectedItemDir = sSelectedItemFFN.Substring(0, sSelectedItemFFN.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}))
                 End If
 
                 ' Column 4 holds the read-only status text of the item.
@@ -636,6 +644,9 @@ Partial Public Class frmMain
                 Catch ex As Exception
 
                 End Try
+                ' Again, now that lvCons holds this file's containers: the WithDraw items and the
+                ' read-only check look at them.
+                FileSubMenusEnabled(lv)
 
             End With
 
@@ -720,6 +731,37 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub mnuSel_Click(ByVal sender As Object, ByVal e As EventArgs) _
+        Handles mnuSelAllFiles.Click, mnuSelOnlyAssm.Click, mnuSelOnlyPart.Click, mnuSelOnlyDraw.Click, mnuSelAssmPart.Click
+
+        Dim lv As ListView = ActivePanel(Nothing)
+        If lv Is Nothing Then Exit Sub
+
+        Dim sMask As String = MASK_PATH_ALL
+        Select Case True
+            Case sender Is mnuSelOnlyAssm : sMask = MASK_A3D
+            Case sender Is mnuSelOnlyPart : sMask = MASK_M3D
+            Case sender Is mnuSelOnlyDraw : sMask = MASK_CDW
+            Case sender Is mnuSelAssmPart : sMask = MASK_T3D_A3D_M3D
+        End Select
+
+        ' As in FoldsFilesCount, an empty extension column marks a folder; ".." is left out too.
+        mbSelectFiles = True
+        For Each lvi As ListViewItem In lv.Items
+            lvi.Selected = lvi.SubItems(1).Text.Length > 0 AndAlso Not lvi.Text.Equals(DIR_UP) AndAlso lvi.Name Like sMask
+        Next
+        mbSelectFiles = False
+
+        FoldsFilesCount(lv)
+        FileSubMenusEnabled(lv)
+    End Sub
+
+    Private Sub mnuCmdReplaceCheck_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdReplaceCheck.Click
+        ' ReplaceCheck clears the flag when it ends.
+        mbReplaceCheck = True
+        ReplaceCheck()
+    End Sub
+
     Private Function ReplaceCheck() As Integer
 
         ReplaceCheck = 0
@@ -794,6 +836,15 @@ Partial Public Class frmMain
                                 ' icon and green text, and mbReplaceCheck is not cleared.
                                 If UserStop() Then Return 0
                                 Me.Refresh()
+
+                                ' The container must still hold the selected file and take a save.
+                                If ReferencesReplaced(sLVICText, "", SelectedItemPath(), True) > 0 Then
+                                    ListViewItem.ImageKey = sStateOfListViewItem & SUFF_REP
+                                    iContainersChecked += 1
+                                Else
+                                    ListViewItem.ImageKey = sStateOfListViewItem & SUFF_NOREP
+                                    iContainersNoReplaceableQuantity += 1
+                                End If
 
                                 ' Здесь очищается Green
                                 ListViewItem.ForeColor = lvCons.ForeColor

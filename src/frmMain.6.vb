@@ -51,7 +51,7 @@ Partial Public Class frmMain
             ' Only a full path with a drive letter and a three-letter extension from these
             ' character sets passes, for example "C:\a\x.cdw" or "C:\a\x.m3d". Folders and other
             ' files are skipped.
-            If Not fda Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" Then Continue For
+            If Not FullPathLike(fda, "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then Continue For
 
             If bOnlyDraw Then
                 If Not fda Like "*.[cC][dD][wW]" Then Continue For
@@ -142,7 +142,9 @@ ExitProc:
 
     Private Sub UpdateArrayKOPnum(ByVal ffn As String, ByVal sNewPnum As String)
         ' The BinarySearch calls need mArrKoFiles, mArrKoCons and mArrKoRefs kept sorted without
-        ' regard to case. mArrObNa matches mArrKoFiles index by index.
+        ' regard to case. mArrObNa matches mArrKoFiles index by index. Before a search there are
+        ' none.
+        If mArrKoFiles Is Nothing Then Exit Sub
         Dim i As Integer = Array.BinarySearch(mArrKoFiles, ffn, System.Collections.CaseInsensitiveComparer.Default)
         If i < 0 Then Exit Sub
         mArrObNa(i) = sNewPnum
@@ -321,14 +323,16 @@ ExitProc:
 #Region " Labels & menu "
 
     Private Sub lblF_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
-                Handles lblFileDelete.MouseDown
+                Handles lblFileRename.MouseDown, lblFileCopy.MouseDown, lblFileMove.MouseDown, _
+                        lblFileMakeDir.MouseDown, lblFileDelete.MouseDown, lblAltF4.MouseDown
 
         sender.BorderStyle = BorderStyle.Fixed3D
 
     End Sub
 
     Private Sub lblF_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) _
-                Handles lblFileDelete.MouseHover
+                Handles lblFileRename.MouseHover, lblFileCopy.MouseHover, lblFileMove.MouseHover, _
+                        lblFileMakeDir.MouseHover, lblFileDelete.MouseHover, lblAltF4.MouseHover
 
         If sender.MouseButtons = MouseButtons.Left Then
             sender.BorderStyle = BorderStyle.Fixed3D
@@ -339,14 +343,16 @@ ExitProc:
     End Sub
 
     Private Sub lblF_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) _
-                Handles lblFileDelete.MouseLeave
+                Handles lblFileRename.MouseLeave, lblFileCopy.MouseLeave, lblFileMove.MouseLeave, _
+                        lblFileMakeDir.MouseLeave, lblFileDelete.MouseLeave, lblAltF4.MouseLeave
 
         sender.BorderStyle = BorderStyle.None
 
     End Sub
 
     Private Sub lblF_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
-                Handles lblFileDelete.MouseUp
+                Handles lblFileRename.MouseUp, lblFileCopy.MouseUp, lblFileMove.MouseUp, _
+                        lblFileMakeDir.MouseUp, lblFileDelete.MouseUp, lblAltF4.MouseUp
 
         sender.BorderStyle = BorderStyle.None
         Select Case True
@@ -382,6 +388,137 @@ ExitProc:
             Case (sender Is lblAltF4) : mnuFileExit_Click(mnuFileExit, Nothing)
 
         End Select
+
+    End Sub
+
+    ' The Open, Show and Copy items act on the path FileSubMenusEnabled stored in their Tag.
+    Private Sub mnuFileOpen_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileOpen.Click, popupFileOpen.Click, mnuFileOpenUsing.Click, popupFileOpenUsing.Click, _
+                        mnuFileOpenRefer.Click, popupFileOpenRefer.Click
+        ProcessStart(sender.Tag)
+    End Sub
+
+    Private Sub mnuFileOpenFold_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileOpenFold.Click, popupFileOpenFold.Click
+        ExplorerOpen(sender.Tag)
+    End Sub
+
+    Private Sub mnuFileShow_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileShow.Click, popupFileShow.Click, mnuFileShowUsing.Click, popupFileShowUsing.Click, _
+                        mnuFileShowRefer.Click, popupFileShowRefer.Click
+        GoToFile(sender.Tag)
+    End Sub
+
+    Private Sub mnuFileCopyName_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileCopyName.Click, popupFileCopyName.Click, mnuFileCopyPath.Click, popupFileCopyPath.Click, _
+                        mnuFileCopyObNa.Click, popupFileCopyObNa.Click
+        If sender Is mnuFileCopyName Or sender Is popupFileCopyName Then
+            Clipboard.SetText(Path.GetFileName(sender.Tag))
+        Else
+            Clipboard.SetText(sender.Tag)
+        End If
+    End Sub
+
+    ' The WithDraw items rename or move the model's drawing too, as the RenDrawContainer setting
+    ' does, for this one call.
+    Private Sub mnuFileRename_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileRename.Click, popupFileRename.Click, mnuFileRenameWithDraw.Click, popupFileRenameWithDraw.Click
+
+        Dim lv As ListView = Nothing, sName As String = "", ffn As String = ""
+        If Not ListViewFocused(lv, sName, Nothing, ffn) Then Exit Sub
+        sName = InputEntryName(INPUT_FILE_NAME, Path.GetFileNameWithoutExtension(ffn))
+        If sName.Length = 0 Then Exit Sub
+
+        Dim bRenDrawContainer As Boolean = mbRenDrawContainer
+        mbRenDrawContainer = mbRenDrawContainer Or sender Is mnuFileRenameWithDraw Or sender Is popupFileRenameWithDraw
+        MoveRenameEntries(lv, sName)
+        mbRenDrawContainer = bRenDrawContainer
+
+    End Sub
+
+    Private Sub mnuFileMove_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileMove.Click, popupFileMove.Click, mnuFileMoveWithDraw.Click, popupFileMoveWithDraw.Click
+
+        Dim lv As ListView = Nothing, lvOther As ListView = Nothing, sName As String = "", ffn As String = ""
+        If Not ListViewFocused(lv, sName, lvOther, ffn) Then Exit Sub
+        sName = InputEntryName(INPUT_FILE_NAME_AFTER_MOVE, Path.GetFileNameWithoutExtension(ffn))
+        If sName.Length = 0 Then Exit Sub
+
+        Dim bRenDrawContainer As Boolean = mbRenDrawContainer
+        mbRenDrawContainer = mbRenDrawContainer Or sender Is mnuFileMoveWithDraw Or sender Is popupFileMoveWithDraw
+        MoveRenameEntries(lv, sName, lvOther)
+        mbRenDrawContainer = bRenDrawContainer
+
+    End Sub
+
+    ''' <summary>
+    ''' Copies the file into the folder of the other panel; with drawing, the model's drawing of
+    ''' the same name follows it and its copy refers to the model's copy. The copy gets the
+    ''' containers' entries of its source.
+    ''' </summary>
+    Private Sub mnuFileCopy_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileCopy.Click, popupFileCopy.Click, mnuFileCopyWithDraw.Click, popupFileCopyWithDraw.Click
+
+        Dim lv As ListView = Nothing, lvOther As ListView = Nothing, s As String = "", sfn As String = ""
+        If Not ListViewFocused(lv, s, lvOther, sfn) Then Exit Sub
+        Dim dfn As String = PathCombine(lvOther.Items(0).Name, Path.GetFileName(sfn))
+        Dim sfnDraw As String = Path.ChangeExtension(sfn, ".cdw")
+        Dim dfnDraw As String = Path.ChangeExtension(dfn, ".cdw")
+        Dim arrSfn() As String = {sfn}
+        If sender Is mnuFileCopyWithDraw Or sender Is popupFileCopyWithDraw Then arrSfn = New String() {sfn, sfnDraw}
+
+        For Each s In arrSfn
+            Dim d As String = PathCombine(lvOther.Items(0).Name, Path.GetFileName(s))
+            If FileExists(d, False) Then
+                MsgExcl(FILE_WITH_NAME & vbCrLf & d & vbCrLf & ALREADY_EXIST, MessageBoxButtons.OK)
+                Exit For
+            End If
+            MainStatus(COPYING_FILE_P3, "")
+            If Not FileCopy(s, d, True) Then Exit For
+            UpdateArraysConsRefs(s, d, "", "", True)
+            UpdateArrayFilesListNew(DateSizePath(s, ""), "", "", "", d)
+            FileLogAppend(FILE_COPY & s & ARROW & d)
+        Next
+        If FileExists(dfnDraw, False) And arrSfn.Length > 1 Then ReferencesReplaced(dfnDraw, sfn, dfn, False, mbUncheckReadOnly)
+
+        MainStatus("", "")
+        FillingPanelsLR(lvOther.Items(0).Name, lvOther, "", Nothing)
+        FileWriteProjectsPathTXT()
+
+    End Sub
+
+    Private Sub mnuFileMakeDir_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileMakeDir.Click, popupFileMakeDir.Click
+        MakeDirectory()
+    End Sub
+
+    ''' <summary>
+    ''' FileSubMenusEnabled lets through only a file nothing refers to, or an empty folder. The
+    ''' next row is selected afterwards.
+    ''' </summary>
+    Private Sub mnuFileDelete_Click(ByVal sender As Object, ByVal e As EventArgs) _
+                Handles mnuFileDelete.Click, popupFileDelete.Click
+
+        Dim lv As ListView = Nothing, s As String = "", ffn As String = ""
+        If Not ListViewFocused(lv, s, Nothing, ffn) Then Exit Sub
+        Dim idx As Integer = lv.SelectedItems(0).Index
+
+        If FileExists(ffn, False) Then
+            s = DateSizePath(ffn, "")
+            If Not FileDelete(ffn, True, gbRequestToDelete) Then Exit Sub
+            UpdateArraysConsRefs(ffn)
+            UpdateArrayKoFiles(ffn, "")
+            UpdateArrayFilesListNew(s)
+            FileLogAppend(FILE_DELETE & ffn)
+        Else
+            If Not DirectoryDelete(ffn, False, True, gbRequestToDelete) Then Exit Sub
+            FileLogAppend(FOLD_DELETE & ffn)
+        End If
+
+        EqualItemsDelete(lvL, ffn) : FoldsFilesCount(lvL)
+        EqualItemsDelete(lvR, ffn) : FoldsFilesCount(lvR)
+        FileWriteProjectsPathTXT()
+        ListViewSelect(lv, lv.Items(Math.Min(idx, lv.Items.Count - 1)).Name)
 
     End Sub
 
@@ -700,6 +837,13 @@ ExitProc:
                 FileLogAppend("Перемещение  " & sfn & "  ==>  " & dfn)
 
                 If mbRenDrawContainer Then
+                    ' The model's drawing of the same name, one of its containers, follows it.
+                    If Not sfn Like "*.[cC][dD][wW]" AndAlso lvCons.Items.ContainsKey(Path.ChangeExtension(sfn, ".cdw")) _
+                       AndAlso Not FileExists(Path.ChangeExtension(dfn, ".cdw"), False) Then
+                        MoveRenameEntry(Path.ChangeExtension(sfn, ".cdw"), Path.ChangeExtension(dfn, ".cdw"), True, False)
+                        EqualItemsDelete(lvL, Path.ChangeExtension(sfn, ".cdw"))
+                        EqualItemsDelete(lvR, Path.ChangeExtension(sfn, ".cdw"))
+                    End If
                 Else
                 End If
 

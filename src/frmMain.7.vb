@@ -42,7 +42,7 @@ Partial Public Class frmMain
       Next iRef
       'Заполняем массивы структур после замены ссылок из списка gConRef,
       'но только в том случае, если заменяемая ссылка - файл КОМПАС или библиотека
-      If ffnRefOld Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" Then
+      If FullPathLike(ffnRefOld, "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then
         ' Only drive paths matching the KOMPAS mask update the structure arrays.
         UpdateArrayKoRefs(ffnRefOld, ffnRefNew)
         UpdateArrayKoCons(ffnRefOld, ffnRefNew, "")
@@ -234,7 +234,7 @@ Partial Public Class frmMain
         End If
 
         'Заменяем ссылки в контейнере ffn
-        iItems = ReferencesReplaced(ffn, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly, False, False, False)
+        iItems = ReferencesReplaced(ffn, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly, mbRenDrawContainer, False, False)
         ' On a stop, both the table update and the restore are skipped. Only the backups are
         ' deleted, and the header and flag are reset below.
         If UserStop() Then GoTo Exit_
@@ -315,6 +315,83 @@ Exit_:
     mbReplacesReference = False
 
   End Function
+
+  ''' <summary>
+  ''' Replaces the reference selected in lvRefs, or deletes it (the Delete items), in that row's
+  ''' container: the file FileSubMenusEnabled put in mnuFileOpenUsing.Tag.
+  ''' </summary>
+  Private Sub mnuFileRefReplace_Click(sender As Object, e As EventArgs) _
+  Handles mnuFileRefReplace.Click, popupFileRefReplace.Click, mnuFileRefDelete.Click, popupFileRefDelete.Click
+    Dim bDelete As Boolean = sender Is mnuFileRefDelete Or sender Is popupFileRefDelete
+    Dim ffnRefOld As String, ffnRefNew As String = "", ffnCont As String = mnuFileOpenUsing.Tag
+
+    ' The shortcut keys reach hidden items too; only what FileSubMenusEnabled shows is done.
+    If Not (sender.Available And sender.Enabled) Or lvRefs.SelectedItems.Count = 0 Then Exit Sub
+    If ffnCont Is Nothing OrElse ffnCont.Length = 0 Then Exit Sub
+    ffnRefOld = lvRefs.SelectedItems(0).Name
+
+    If Not bDelete Then
+      MainStatus(SELECT_NEW_REFERENCE, "")
+      With ofdFile
+        .Filter = FILTER_A3D & "|" & FILTER_T3D & "|" & FILTER_M3D & "|" & FILTER_FRW & "|" & FILTER_STEP
+        ' The old reference's kind is offered first (FilterIndex counts from 1).
+        .FilterIndex = Array.IndexOf({".a3d", ".t3d", ".m3d", ".frw", ".stp"}, Path.GetExtension(ffnRefOld).ToLower) + 1
+        .InitialDirectory = Path.GetDirectoryName(ffnCont)
+        .FileName = ""
+        If .ShowDialog() = Windows.Forms.DialogResult.OK Then ffnRefNew = .FileName
+      End With
+      MainStatus("", "")
+      If ffnRefNew.Length = 0 Then Exit Sub
+    End If
+
+    If MsgQues(REPLACE_REFERENCE_Q & vbCrLf & vbCrLf & RelativePath(ffnCont) & vbCrLf & _
+               RelativePath(ffnRefOld) & ARROW & RelativePath(ffnRefNew), MessageBoxButtons.YesNo) _
+       <> Windows.Forms.DialogResult.Yes Then Exit Sub
+
+    ' The cache key is taken before the container is written, as in ReferencesReplace.
+    Dim sDateSizePath As String = DateSizePath(ffnCont, "")
+    Cursor = Cursors.WaitCursor
+    If ReferencesReplaced(ffnCont, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly) > 0 Then
+      UpdateArraysConsRefs(ffnCont, , ffnRefOld, ffnRefNew)
+      UpdateArrayFilesListNew(sDateSizePath, ffnCont, ffnRefOld, ffnRefNew, "")
+      FileWriteProjectsPathTXT()
+      FileLogAppend(IIf(bDelete, REF_DELETE & ffnRefOld, REF_REPLACE & ffnRefOld & ARROW & ffnRefNew) & IN_FILE & ffnCont)
+      FillingListViewConsAndRefs()
+    Else
+      MsgExcl(REFERENCE_NOT_REPLACED)
+    End If
+    MainStatus("", "")
+    Cursor = Cursors.Default
+  End Sub
+
+  ''' <summary>
+  ''' File name to designation and name (FnTo items) or input of them (Change items), into the
+  ''' chosen files of the focused list.
+  ''' </summary>
+  Private Sub mnuFileObNa_Click(sender As Object, e As EventArgs) _
+  Handles mnuFileFnToObNa.Click, popupFileFnToObNa.Click, mnuFileFnToNa.Click, popupFileFnToNa.Click, _
+          mnuFileChangeObNa.Click, popupFileChangeObNa.Click, mnuFileChangeNa.Click, popupFileChangeNa.Click
+    Dim lv As ListView = GetFocusedListView()
+    If lv Is Nothing Or Not sender.Enabled Then Exit Sub
+    ObNaToFiles(lv, _
+                sender Is mnuFileChangeObNa Or sender Is popupFileChangeObNa Or _
+                sender Is mnuFileChangeNa Or sender Is popupFileChangeNa, _
+                sender Is mnuFileFnToNa Or sender Is popupFileFnToNa Or _
+                sender Is mnuFileChangeNa Or sender Is popupFileChangeNa)
+  End Sub
+
+  ''' <summary>
+  ''' Designation and name, name only or designation only, into the file name: the rename of the
+  ''' focused panel item, its containers following.
+  ''' </summary>
+  Private Sub mnuFileObNaToFn_Click(sender As Object, e As EventArgs) _
+  Handles mnuFileObNaToFn.Click, popupFileObNaToFn.Click, mnuFileNaToFn.Click, popupFileNaToFn.Click, _
+          mnuFileObToFn.Click, popupFileObToFn.Click
+    Dim lv As ListView = ActivePanel(Nothing)
+    If lv Is Nothing OrElse lv.FocusedItem Is Nothing Or Not sender.Enabled Then Exit Sub
+    MoveRenameEntries(lv, FnFromObNa(lv, sender Is mnuFileObToFn Or sender Is popupFileObToFn, _
+                                         sender Is mnuFileNaToFn Or sender Is popupFileNaToFn))
+  End Sub
 
   Private Function FileNameWithIndex(ffn As String, iIndex As Integer) As String
     'Только субстрока, без адреса
@@ -442,8 +519,9 @@ Exit_:
     Dim i As Integer, j As Integer
 
     ' A bare drive such as "C:" becomes "C:\". Without this, GetDirectories would read the current
-    ' directory of that drive, not its root.
-    If sDir.IndexOf("\"c) < 0 Then sDir += "\"
+    ' directory of that drive, not its root. A "/" path is left as it is, so its entries keep one
+    ' kind of separator.
+    If sDir.IndexOf("\"c) < 0 And sDir.IndexOf("/"c) < 0 Then sDir += "\"
     Try
       mArrFolds = Directory.GetDirectories(sDir)
     Catch ex As Exception
@@ -505,8 +583,8 @@ Exit_:
         For j = 0 To fi
           ' With mbShowOnlyCADFiles set, only paths matching the KOMPAS mask are listed. Hidden
           ' lock files starting "~$" are skipped unless mbShowHiddenFiles is set.
-          If mbShowOnlyCADFiles AndAlso Not mArrFiles(j) Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" Then Continue For
-          If Not mbShowHiddenFiles AndAlso mArrFiles(j) Like "[aA-zZ]:*\~$*.[aAcCmM][3dD]~" Then Continue For
+          If mbShowOnlyCADFiles AndAlso Not FullPathLike(mArrFiles(j), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then Continue For
+          If Not mbShowHiddenFiles AndAlso FullPathLike(mArrFiles(j), "[aA-zZ]:*\~$*.[aAcCmM][3dD]~") Then Continue For
 
           a = a + 1
           arr(0, a) = Path.GetFileNameWithoutExtension(mArrFiles(j))

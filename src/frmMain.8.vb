@@ -226,7 +226,7 @@ Partial Public Class frmMain
                                     sbFileExt.Append(System.IO.Path.GetExtension(gConRef(1, i)).Substring(1))
                                 End If
                             Else
-                                If Not gConRef(1, i) Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" Then
+                                If Not FullPathLike(gConRef(1, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then
                                     sbFileExt.Append("noko")
                                 End If
                             End If
@@ -310,12 +310,12 @@ DoubleContinue:
                                 nCountU2 += 1
                             End If
                             '
-                            Dim bIsModelFromTop As Boolean = gConRef(nColC_R, i) Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" _
+                            Dim bIsModelFromTop As Boolean = FullPathLike(gConRef(nColC_R, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
                                                              And gConRef(3, i).Length > 0
                             ' Top and sub models differ only in whether column 3 is filled.
-                            Dim bIsModelFromSub As Boolean = gConRef(nColC_R, i) Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" _
+                            Dim bIsModelFromSub As Boolean = FullPathLike(gConRef(nColC_R, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
                                                              And gConRef(3, i).Length = 0
-                            Dim bIsLib As Boolean = gConRef(nColC_R, i) Like "[aA-zZ]:\*?*.[lL][cChHtTyY][tTsS]"
+                            Dim bIsLib As Boolean = FullPathLike(gConRef(nColC_R, i), "[aA-zZ]:\*?*.[lL][cChHtTyY][tTsS]")
                             If bIsModelFromTop Then nCountFromTop += 1
                             If bIsModelFromSub Then nCountFromSub += 1
                             If bIsLib Then nCountLibs += 1
@@ -482,7 +482,7 @@ DoubleContinue:
     Private Function ReferOrNotRefer(ByVal ffn As String) As String
         If MyBaseLoad() Then Return ""
         ' Only paths of the accepted kinds get a state; others get "".
-        If ffn Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" Then
+        If FullPathLike(ffn, "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then
             Try
                 ' An exception here is reported as no references found.
                 Return IIf(FileIsContainer(ffn), REFS_EXISTS, REFS_NOT_FOUND)

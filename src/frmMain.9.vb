@@ -67,11 +67,11 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub SplitContainerVertical_SplitterMoved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
+    Private Sub SplitContainerVertical_SplitterMoved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles SplitContainerVertical.SplitterMoved
         ComboBoxProjDropDownHeight()
     End Sub
 
-    Private Sub SplitContainerTop_SplitterMoved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
+    Private Sub SplitContainerTop_SplitterMoved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles SplitContainerTop.SplitterMoved
         ComboBoxProjDropDownHeight()
     End Sub
 

@@ -597,7 +597,6 @@ Partial Class frmMain
         'ВыделениеToolStripMenuItem
         '
         Me.ВыделениеToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSelAllFiles, Me.mnuSelOnlyAssm, Me.mnuSelOnlyPart, Me.mnuSelOnlyDraw, Me.mnuSelAssmPart})
-        Me.ВыделениеToolStripMenuItem.Enabled = False
         Me.ВыделениеToolStripMenuItem.Name = "ВыделениеToolStripMenuItem"
         Me.ВыделениеToolStripMenuItem.Size = New System.Drawing.Size(85, 24)
         Me.ВыделениеToolStripMenuItem.Text = "&Выделение"

@@ -285,6 +285,9 @@ Partial Public Class frmMain
         "(Обозначение будет удалено):"
     Private Const INPUT_FILE_NAME_AFTER_MOVE As String = "Введите имя файла после перемещения" & vbCrLf & _
         "(без расширения):"
+    Private Const INPUT_FIND_MASK As String = "Искать файлы по маске имени" & vbCrLf & _
+        "(например, *.m3d):"
+    Private Const FILES_BY_MASK_NOT_FOUND As String = "Не найдены файлы по маске "
 
     ''' <summary>
     ''' Keys looked up in the image lists. Each must match an image added under that exact name; the

@@ -164,6 +164,17 @@ Module modCommon
         Return (ZENDETEC_R & " " & gsAppVer & S2 & SQR_L & gsProjectsPath & SQR_R) + IIf(gbModeReadOnly, MINUS_READ_ONLY, NS)
     End Function
 
+    ''' <summary>
+    ''' ffn Like sMask, where sMask names a full path by a drive letter ("[aA-zZ]:\*…"). Where the
+    ''' platform separates with "/", a rooted path ("/home/…", maybe with "\" the code wrote) is
+    ''' tried too, against the same mask without the drive letter and with "/" for "\".
+    ''' </summary>
+    Public Function FullPathLike(ByVal ffn As String, ByVal sMask As String) As Boolean
+        If ffn Like sMask Then Return True
+        If IO.Path.DirectorySeparatorChar = "\"c Then Return False
+        Return ffn.Replace("\", SOLIDUS) Like sMask.Replace("[aA-zZ]:", NS).Replace("[A-Z]:", NS).Replace("\", SOLIDUS)
+    End Function
+
     ' Остановка выполнения основной программы
     Public Function UserStop() As Boolean
         ' DoEvents lets queued clicks run, so a stop handler can set gbUserStop before the flags
@@ -289,10 +300,11 @@ Module modCommon
             For i As Integer = iInd + 1 To gArrFilesListNew.GetUpperBound(0)
                 If gArrFilesListNew(i).IndexOf(" * ") > MINUS_1 Then Exit For
 
-                ' Reference lines are stored as two spaces followed by the path, and are matched
-                ' without regard to case.
-                If String.Compare(gArrFilesListNew(i), S2 & ffnRefOld, True) = 0 Then
-                    gArrFilesListNew(i) = S2 & ffnRefNew
+                ' Reference lines are stored as a space and a marker (" •", " §" or a second space)
+                ' followed by the path; the path is matched without regard to case and the marker
+                ' kept.
+                If String.Compare(Mid(gArrFilesListNew(i), 3), ffnRefOld, True) = 0 Then
+                    gArrFilesListNew(i) = Left(gArrFilesListNew(i), 2) & ffnRefNew
                 End If
             Next
 

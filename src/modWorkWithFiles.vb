@@ -529,7 +529,7 @@ Module modWorkWithFiles
                             ' Only paths that start with an uppercase drive letter, a colon and a
                             ' backslash are recorded. The flags computed above are thrown away for
                             ' any other entry.
-                            If Not sRef Like "[A-Z]:\*" Then Continue For
+                            If Not FullPathLike(sRef, "[A-Z]:\*") Then Continue For
 
                             If UserStop() Then
                                 Exit For
@@ -759,7 +759,7 @@ Module modWorkWithFiles
     Public Function GetDesignerFromFilesList(ffn As String) As String
         ' Any KOMPAS document type is accepted, unlike the model-only check in
         ' GetPartNumberFromFilesList.
-        If Not ffn Like MASK_FFN_KO Then Return ""
+        If Not FullPathLike(ffn, MASK_FFN_KO) Then Return ""
 
         Dim sFFN As String = ffn
         Dim iIndexOf As Integer
@@ -918,7 +918,7 @@ Module modWorkWithFiles
                 For Each sObjectForDeleteFile As String In arrFilesToDelete
                     ' The returned array is unfiltered, so paths that do not match sMaskPath fall
                     ' through this empty branch and are not deleted.
-                    If Not sObjectForDeleteFile Like sMaskPath Then
+                    If Not FullPathLike(sObjectForDeleteFile, sMaskPath) Then
 
                     ElseIf Not FileExists(sObjectForDeleteFile) Then
                         Dim sMessF As String = "Файл" & vbNewLine & sObjectForDeleteFile & vbNewLine & "не найден." &
@@ -1010,7 +1010,7 @@ Module modWorkWithFiles
                 For Each sObjectForDeleteFile As String In arrFilesToDelete
                     ' The returned array is unfiltered, so the mask is checked again before each
                     ' delete.
-                    If Not sObjectForDeleteFile Like sMaskPath Then
+                    If Not FullPathLike(sObjectForDeleteFile, sMaskPath) Then
                         Continue For
                     End If
 
@@ -1139,7 +1139,7 @@ Module modWorkWithFiles
             If Not (arrFiles Is Nothing) AndAlso arrFiles.Length > ZERO Then
                 For Each sObjectForDeleteFile As String In arrFiles
 
-                    If Not sObjectForDeleteFile Like sMaskPath Then Continue For
+                    If Not FullPathLike(sObjectForDeleteFile, sMaskPath) Then Continue For
 
                     ' The preview lists the first 26 matching paths, and "..." follows the 26th.
                     ' All matches are still counted.
@@ -1372,8 +1372,9 @@ Module modWorkWithFiles
 
     Public Function ProjectsPathTXT() As String
         ' The cache file name is derived from the projects path. For example, "W:\РАЗРАБОТКА\DATA"
-        ' gives "W%РАЗРАБОТКА%DATA.txt".
-        Return gsProjectsPath.Replace(":", "").Replace("\", "%") & DOT_TXT
+        ' gives "W%РАЗРАБОТКА%DATA.txt". "/" is replaced too, so a rooted "/" path stays a file name
+        ' inside the ZendeTec folder.
+        Return gsProjectsPath.Replace(":", "").Replace("\", "%").Replace("/", "%") & DOT_TXT
     End Function
 
     Public Function FileReadAllLines(ffn As String,
@@ -1760,7 +1761,7 @@ Module modWorkWithFiles
     End Function
 
     Public Function WhoOpenedFile(ffn As String) As String
-        If Not ffn Like MASK_FFN_KO Then Return ""
+        If Not FullPathLike(ffn, MASK_FFN_KO) Then Return ""
 
         Dim sBaseName As String
         Dim sDirectoryName As String

@@ -700,7 +700,7 @@ NotDocument:
 
         If ffnKo Is Nothing Then Exit Function
 
-        If ffnKo Like "[aA-zZ]:*\~$*.[aAcCmM][3dD]~" Then
+        If FullPathLike(ffnKo, "[aA-zZ]:*\~$*.[aAcCmM][3dD]~") Then
             GoTo ExitFn
         End If
 
@@ -1187,7 +1187,7 @@ ItWasFontFileRef:
         nIndex = sFileNameWithoutExt.IndexOf(" ")
         sIzmRnd = ""
 
-        If 0 = nIndex Then Return sFileNameWithoutExt
+        If -1 = nIndex Then Return sFileNameWithoutExt
 
         sFileNameWithoutExt = sFileNameWithoutExt.Substring(nIndex)
 
@@ -1624,7 +1624,7 @@ Exceptio:
                         arrParts = Split(s, DOT2)
 
                         If arrParts.GetUpperBound(0) = 0 Then
-                            If s Like MASK_FULL_PATH Then GoTo AddRef
+                            If FullPathLike(s, MASK_FULL_PATH) Then GoTo AddRef
                             s = path & s
                         Else
                             Try
