@@ -97,7 +97,6 @@ Partial Public Class frmMain
         If arrWin.Length = 5 Then Bounds = New Rectangle(arrWin(1), arrWin(2), arrWin(3), arrWin(4))
         If mbStartInCenter Then CenterToScreen()
         WindowState = [Enum].Parse(GetType(FormWindowState), arrWin(0))
-        SplitContainerPanels_SplitterMoved(SplitContainerPanels, Nothing)
 
         ' Панели и списки проектов
         mColPanel = Enumerable.Repeat(NS, lvL.Columns.Count - 1).ToArray
@@ -124,6 +123,7 @@ Partial Public Class frmMain
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         gbAppExit = True
+        SaveSetting(gsAppName, SETTS, WINDOW_LOC_SIZE, MainWinLocSize)
         FileLogAppend(END_SESSION & gsAppVer & IIf(gbModeReadOnly, S2_READ_ONLY, NS))
         If IsKOOpen(0, False, False, Nothing, NS, False) Then DocumentsClosed()
         IsKOQuit()

@@ -413,8 +413,9 @@ Partial Public Class frmMain
         popupFileDelete.Enabled = b4DISK
         lblFileDelete.Enabled = b4DISK
 
-        ' The replace check saves each container, so it needs a KOMPAS file in use after a search.
-        Dim b4ReplaceCheck As Boolean = b4KOD And b4RefIsUsed And mbFindWasExec And Not gbModeReadOnly
+        ' The replace check saves each container, so it needs a KOMPAS file in use (or one of its
+        ' containers, where the check leaves the focus) after a search.
+        Dim b4ReplaceCheck As Boolean = (b4LVCons Or (b4KOD And b4RefIsUsed)) And mbFindWasExec And Not gbModeReadOnly
         mnuCmdReplaceCheck.Enabled = b4ReplaceCheck
         tsbReplaceCheck.Enabled = b4ReplaceCheck
 

@@ -359,9 +359,9 @@ ExitProc:
 
             Case (sender Is lblFileRename)
                 ' Only Ctrl alone selects the WithDraw variant. If that menu item is hidden, the
-                ' click does nothing.
+                ' click does nothing (Available, as Visible is False while the menu is closed).
                 If ModifierKeys = Windows.Forms.Keys.Control Then
-                    If mnuFileRenameWithDraw.Visible Then _
+                    If mnuFileRenameWithDraw.Available Then _
                        mnuFileRename_Click(mnuFileRenameWithDraw, Nothing)
                 Else
                     mnuFileRename_Click(mnuFileRename, Nothing)
@@ -369,7 +369,7 @@ ExitProc:
 
             Case (sender Is lblFileCopy)
                 If ModifierKeys = Windows.Forms.Keys.Control Then
-                    If mnuFileCopyWithDraw.Visible Then _
+                    If mnuFileCopyWithDraw.Available Then _
                        mnuFileCopy_Click(mnuFileCopyWithDraw, Nothing)
                 Else
                     mnuFileCopy_Click(mnuFileCopy, Nothing)
@@ -377,7 +377,7 @@ ExitProc:
 
             Case (sender Is lblFileMove)
                 If ModifierKeys = Windows.Forms.Keys.Control Then
-                    If mnuFileMoveWithDraw.Visible Then _
+                    If mnuFileMoveWithDraw.Available Then _
                        mnuFileMove_Click(mnuFileMoveWithDraw, Nothing)
                 Else
                     mnuFileMove_Click(mnuFileMove, Nothing)
@@ -425,7 +425,8 @@ ExitProc:
                 Handles mnuFileRename.Click, popupFileRename.Click, mnuFileRenameWithDraw.Click, popupFileRenameWithDraw.Click
 
         Dim lv As ListView = Nothing, sName As String = "", ffn As String = ""
-        If Not ListViewFocused(lv, sName, Nothing, ffn) Then Exit Sub
+        ' The shortcut keys reach the WithDraw items while they are hidden too.
+        If Not sender.Available Or Not ListViewFocused(lv, sName, Nothing, ffn) Then Exit Sub
         sName = InputEntryName(INPUT_FILE_NAME, Path.GetFileNameWithoutExtension(ffn))
         If sName.Length = 0 Then Exit Sub
 
@@ -440,7 +441,7 @@ ExitProc:
                 Handles mnuFileMove.Click, popupFileMove.Click, mnuFileMoveWithDraw.Click, popupFileMoveWithDraw.Click
 
         Dim lv As ListView = Nothing, lvOther As ListView = Nothing, sName As String = "", ffn As String = ""
-        If Not ListViewFocused(lv, sName, lvOther, ffn) Then Exit Sub
+        If Not sender.Available Or Not ListViewFocused(lv, sName, lvOther, ffn) Then Exit Sub
         sName = InputEntryName(INPUT_FILE_NAME_AFTER_MOVE, Path.GetFileNameWithoutExtension(ffn))
         If sName.Length = 0 Then Exit Sub
 
@@ -452,34 +453,49 @@ ExitProc:
     End Sub
 
     ''' <summary>
-    ''' Copies the file into the folder of the other panel; with drawing, the model's drawing of
-    ''' the same name follows it and its copy refers to the model's copy. The copy gets the
-    ''' containers' entries of its source.
+    ''' Copies the file into the folder of the other panel; the copy gets the container entries of
+    ''' its source. With drawing, the model's drawings among its containers are copied under the
+    ''' copy's name too, and the drawing's copy is made to refer to the model's copy.
     ''' </summary>
     Private Sub mnuFileCopy_Click(ByVal sender As Object, ByVal e As EventArgs) _
                 Handles mnuFileCopy.Click, popupFileCopy.Click, mnuFileCopyWithDraw.Click, popupFileCopyWithDraw.Click
 
         Dim lv As ListView = Nothing, lvOther As ListView = Nothing, s As String = "", sfn As String = ""
-        If Not ListViewFocused(lv, s, lvOther, sfn) Then Exit Sub
-        Dim dfn As String = PathCombine(lvOther.Items(0).Name, Path.GetFileName(sfn))
-        Dim sfnDraw As String = Path.ChangeExtension(sfn, ".cdw")
-        Dim dfnDraw As String = Path.ChangeExtension(dfn, ".cdw")
-        Dim arrSfn() As String = {sfn}
-        If sender Is mnuFileCopyWithDraw Or sender Is popupFileCopyWithDraw Then arrSfn = New String() {sfn, sfnDraw}
+        If Not sender.Available Or Not ListViewFocused(lv, s, lvOther, sfn) Then Exit Sub
+        Dim dfn As String = PathCombine(lvOther.Items(0).Name, Path.GetFileName(sfn)), d As String
+        Dim arrSfn As New ArrayList
+        arrSfn.Add(sfn)
+        If sender Is mnuFileCopyWithDraw Or sender Is popupFileCopyWithDraw Then
+            For Each lvi As ListViewItem In lvCons.Items
+                If lvi.Name Like "*.[cC][dD][wW]" Then arrSfn.Add(lvi.Name)
+            Next
+        End If
 
         For Each s In arrSfn
-            Dim d As String = PathCombine(lvOther.Items(0).Name, Path.GetFileName(s))
+            d = IIf(s Is sfn, dfn, Path.ChangeExtension(dfn, ".cdw"))
             If FileExists(d, False) Then
                 MsgExcl(FILE_WITH_NAME & vbCrLf & d & vbCrLf & ALREADY_EXIST, MessageBoxButtons.OK)
                 Exit For
             End If
             MainStatus(COPYING_FILE_P3, "")
             If Not FileCopy(s, d, True) Then Exit For
+            ' Added sorted here, ConToArray in UpdateArraysConsRefs then finds it already there.
+            UpdateArrayKoCons(s, d, d)
             UpdateArraysConsRefs(s, d, "", "", True)
             UpdateArrayFilesListNew(DateSizePath(s, ""), "", "", "", d)
             FileLogAppend(FILE_COPY & s & ARROW & d)
+
+            If Not s Is sfn AndAlso IsKOOpen(0, True, True, Nothing, "", False) _
+               AndAlso ReferencesReplaced(d, sfn, dfn, False, mbUncheckReadOnly) > 0 Then
+                For i As Integer = 0 To gConRef.GetUpperBound(1)
+                    If gConRef(0, i).Equals(d) And gConRef(1, i).Equals(sfn) Then gConRef(1, i) = dfn
+                Next
+                ReDim Preserve mArrKoRefs(mArrKoRefs.GetUpperBound(0) + 1)
+                mArrKoRefs(mArrKoRefs.GetUpperBound(0)) = dfn
+                Array.Sort(mArrKoRefs)
+                FileLogAppend(REF_REPLACE & sfn & ARROW & dfn & IN_FILE & d)
+            End If
         Next
-        If FileExists(dfnDraw, False) And arrSfn.Length > 1 Then ReferencesReplaced(dfnDraw, sfn, dfn, False, mbUncheckReadOnly)
 
         MainStatus("", "")
         FillingPanelsLR(lvOther.Items(0).Name, lvOther, "", Nothing)
@@ -837,13 +853,16 @@ ExitProc:
                 FileLogAppend("Перемещение  " & sfn & "  ==>  " & dfn)
 
                 If mbRenDrawContainer Then
-                    ' The model's drawing of the same name, one of its containers, follows it.
-                    If Not sfn Like "*.[cC][dD][wW]" AndAlso lvCons.Items.ContainsKey(Path.ChangeExtension(sfn, ".cdw")) _
-                       AndAlso Not FileExists(Path.ChangeExtension(dfn, ".cdw"), False) Then
-                        MoveRenameEntry(Path.ChangeExtension(sfn, ".cdw"), Path.ChangeExtension(dfn, ".cdw"), True, False)
-                        EqualItemsDelete(lvL, Path.ChangeExtension(sfn, ".cdw"))
-                        EqualItemsDelete(lvR, Path.ChangeExtension(sfn, ".cdw"))
-                    End If
+                    ' The model's drawings among its containers follow it under its new name, as far
+                    ' as that name is free; their panel rows go, their lvCons rows take the name.
+                    For Each lvi As ListViewItem In lvCons.Items
+                        If Not sfn Like "*.[cC][dD][wW]" AndAlso lvi.Name Like "*.[cC][dD][wW]" _
+                           AndAlso Not FileExists(Path.ChangeExtension(dfn, ".cdw"), False) _
+                           AndAlso MoveRenameEntry(lvi.Name, Path.ChangeExtension(dfn, ".cdw"), True, False) Then
+                            EqualItemsDelete(lvL, lvi.Name) : EqualItemsDelete(lvR, lvi.Name)
+                            lvi.Name = Path.ChangeExtension(dfn, ".cdw") : lvi.Text = RelativePath(lvi.Name)
+                        End If
+                    Next
                 Else
                 End If
 

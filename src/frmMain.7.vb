@@ -345,7 +345,7 @@ Exit_:
     End If
 
     If MsgQues(REPLACE_REFERENCE_Q & vbCrLf & vbCrLf & RelativePath(ffnCont) & vbCrLf & _
-               RelativePath(ffnRefOld) & ARROW & RelativePath(ffnRefNew), MessageBoxButtons.YesNo) _
+               RelativePath(ffnRefOld) & IIf(bDelete, "", ARROW & RelativePath(ffnRefNew)), MessageBoxButtons.YesNo) _
        <> Windows.Forms.DialogResult.Yes Then Exit Sub
 
     ' The cache key is taken before the container is written, as in ReferencesReplace.
@@ -357,6 +357,8 @@ Exit_:
       FileWriteProjectsPathTXT()
       FileLogAppend(IIf(bDelete, REF_DELETE & ffnRefOld, REF_REPLACE & ffnRefOld & ARROW & ffnRefNew) & IN_FILE & ffnCont)
       FillingListViewConsAndRefs()
+      ' The panels' size, date and in-use columns follow the new state.
+      FillingPanelsLR("", lvL, "", lvR)
     Else
       MsgExcl(REFERENCE_NOT_REPLACED)
     End If

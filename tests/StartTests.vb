@@ -7,6 +7,51 @@ Public Class StartTests
         Assert.True(frm.Visible)
         Assert.Contains(sProj, frm.Text)
         Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(lvi) lvi.Text = "Pr1")
+        Assert.Contains(frm.lvR.Items.Cast(Of ListViewItem), Function(lvi) lvi.Text = "Pr2")
+    End Sub
+
+    <Fact>
+    Public Sub ExitWritesBothSessionLines()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder())
+        frm.mnuFileExit.PerformClick()
+        Dim arrLog() As String = File.ReadAllLines(Directory.GetFiles(ZendeTecFolder, "*.log").Single)
+        Assert.Contains(" Загружено  ", arrLog(arrLog.Length - 2))
+        Assert.Contains(" Выгружено  ", arrLog.Last)
+    End Sub
+
+    <Fact>
+    Public Sub SessionLeftOpenByAnotherUserOffersReadOnly()
+        Dim sProj As String = NewProjectsFolder()
+        Directory.CreateDirectory(ZendeTecFolder)
+        File.WriteAllText(Path.Combine(ZendeTecFolder, "ivanov.log"), vbNewLine & "01.12.2026 9:00:00 Загружено  3.0")
+        Answer(DialogResult.Yes)
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj)
+        Assert.Contains("ivanov", gDialogTexts.Single)
+        Assert.EndsWith(" - Только чтение", frm.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SessionClosedByAnotherUserOrReadOnlyAsksNothing()
+        Dim sProj As String = NewProjectsFolder()
+        Directory.CreateDirectory(ZendeTecFolder)
+        File.WriteAllText(Path.Combine(ZendeTecFolder, "ivanov.log"), vbNewLine & "01.12.2026 9:00:00 Загружено  3.0" & vbNewLine & "01.12.2026 9:10:00 Выгружено  3.0")
+        File.WriteAllText(Path.Combine(ZendeTecFolder, "petrov.log"), vbNewLine & "01.12.2026 9:00:00 Загружено  3.0  Read only")
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj)
+        Assert.Empty(gDialogTexts)
+        Assert.DoesNotContain("Только чтение", frm.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAndColumnsSurviveARestart()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder())
+        Assert.False(frm.mnuSettsShowOnlyCADFiles.Checked)
+        frm.mnuSettsShowOnlyCADFiles.PerformClick()
+        frm.tsbType.PerformClick()
+        Assert.Equal(0, frm.lvL.Columns(1).Width)
+        frm = RestartMainForm()
+        Assert.True(frm.mnuSettsShowOnlyCADFiles.Checked)
+        Assert.Equal(0, frm.lvL.Columns(1).Width)
+        Assert.Equal(0, frm.lvCons.Columns(1).Width)
     End Sub
 
 End Class

@@ -4,6 +4,11 @@
 ''' </summary>
 Public Module TestHelpers
 
+    Private ReadOnly mQueueAnswers As New Queue(Of Object)
+    ''' <summary>What each dialog said (message box text or input box prompt), in order.</summary>
+    Public ReadOnly gDialogTexts As New List(Of String)
+    Private WithEvents mTimerDialogs As New Timer With {.Interval = 100}
+
     Public Function NewProjectsFolder() As String
         Dim sProj As String = Path.Combine(Path.GetTempPath(), "synetro-tests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.Combine(sProj, "Pr1", "Sub"))
@@ -12,6 +17,7 @@ Public Module TestHelpers
         WriteDoc(sProj, "Pr1/part1.m3d", "Обозначение=АБВ.101", "Наименование=Деталь1")
         WriteDoc(sProj, "Pr1/Sub/part2.m3d", "Обозначение=АБВ.102", "Наименование=Деталь2")
         WriteDoc(sProj, "Pr1/part1.cdw", "Обозначение=АБВ.101", "Наименование=Деталь1", "Ссылка=" & sProj & "/Pr1/part1.m3d")
+        If Directory.Exists(ZendeTecFolder) Then Directory.Delete(ZendeTecFolder, True)
         Return sProj
     End Function
 
@@ -19,12 +25,11 @@ Public Module TestHelpers
         File.WriteAllLines(Path.Combine(sProj, sRel), arrLines)
     End Sub
 
-    ''' <summary>Closes any earlier main form, writes the settings and shows a new one.</summary>
+    ''' <summary>
+    ''' Writes the settings (ProjectsPath, no start-up question, then the given pairs of key and
+    ''' value) in place of any earlier ones and starts the main form.
+    ''' </summary>
     Public Function StartMainForm(ByVal sProj As String, ByVal ParamArray arrSettings() As String) As SyneTro.frmMain
-        If SyneTro.My.MyProject.Forms.frmMain IsNot Nothing AndAlso SyneTro.My.MyProject.Forms.frmMain.Visible Then SyneTro.My.MyProject.Forms.frmMain.Close()
-        SyneTro.My.MyProject.Forms.frmMain = Nothing
-        Dim sZendeTec As String = Path.Combine(SyneTro.My.MyProject.Application.Info.DirectoryPath, "ZendeTec")
-        If Directory.Exists(sZendeTec) Then Directory.Delete(sZendeTec, True)
         ' The program keeps its settings under the product name of the running application.
         Dim sAppName As String = SyneTro.My.MyProject.Application.Info.ProductName
         Try
@@ -36,10 +41,64 @@ Public Module TestHelpers
         For i As Integer = 0 To arrSettings.Length - 2 Step 2
             SaveSetting(sAppName, "Settings", arrSettings(i), arrSettings(i + 1))
         Next
+        Return RestartMainForm()
+    End Function
+
+    ''' <summary>Closes the main form, if one is open, and shows a new one.</summary>
+    Public Function RestartMainForm() As SyneTro.frmMain
+        If SyneTro.My.MyProject.Forms.frmMain IsNot Nothing AndAlso SyneTro.My.MyProject.Forms.frmMain.Visible Then SyneTro.My.MyProject.Forms.frmMain.Close()
+        SyneTro.My.MyProject.Forms.frmMain = Nothing
+        mQueueAnswers.Clear()
+        gDialogTexts.Clear()
+        mTimerDialogs.Start()
         Dim frm As SyneTro.frmMain = SyneTro.My.MyProject.Forms.frmMain
         frm.Show()
         System.Windows.Forms.Application.DoEvents()
         Return frm
+    End Function
+
+    ''' <summary>The folder of the program's session logs.</summary>
+    Public Function ZendeTecFolder() As String
+        Return Path.Combine(SyneTro.My.MyProject.Application.Info.DirectoryPath, "ZendeTec")
+    End Function
+
+    ''' <summary>
+    ''' Answers the next dialogs in turn: a DialogResult presses that button of a message box, a
+    ''' String is typed into an input box (or a file dialog's name box) and confirmed. A dialog
+    ''' with no answer left is cancelled.
+    ''' </summary>
+    Public Sub Answer(ByVal ParamArray arrAnswers() As Object)
+        For Each oAnswer As Object In arrAnswers
+            mQueueAnswers.Enqueue(oAnswer)
+        Next
+    End Sub
+
+    Private Sub mTimerDialogs_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimerDialogs.Tick
+        Dim frmDialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If frmDialog Is Nothing Then Return
+        Dim oAnswer As Object = If(mQueueAnswers.Count > 0, mQueueAnswers.Dequeue, DialogResult.Cancel)
+        Dim arrControls() As Control = AllControls(frmDialog).ToArray
+        Dim oText As Reflection.FieldInfo = frmDialog.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        gDialogTexts.Add(If(oText IsNot Nothing, CStr(oText.GetValue(frmDialog)), String.Join(" ", arrControls.OfType(Of Label).Select(Function(l) l.Text))))
+        Dim arrButtons() As String
+        If TypeOf oAnswer Is String Then
+            arrControls.First(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).Text = CStr(oAnswer)
+            arrButtons = {"OK", "Open", "Save"}
+        Else
+            arrButtons = {CType(oAnswer, DialogResult).ToString, "Cancel", "OK"}
+        End If
+        For Each sButton As String In arrButtons
+            Dim btn As Button = arrControls.OfType(Of Button).FirstOrDefault(Function(b) b.Visible AndAlso b.Text.Replace("&", "") = sButton)
+            If btn IsNot Nothing Then
+                btn.PerformClick()
+                Return
+            End If
+        Next
+        frmDialog.Close()
+    End Sub
+
+    Private Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 
 End Module
