@@ -479,6 +479,12 @@ ExitProc:
             End If
             MainStatus(COPYING_FILE_P3, "")
             If Not FileCopy(s, d, True) Then Exit For
+            ' The copy joins the KOMPAS files with its source's designation and name, as
+            ' UpdateArrayKoFiles keeps them: sorted together.
+            Dim sObNa As String = PartNumberFromKOFiles(s)
+            ReDim Preserve mArrKoFiles(mArrKoFiles.Length), mArrObNa(mArrKoFiles.GetUpperBound(0))
+            mArrKoFiles(mArrKoFiles.GetUpperBound(0)) = d : mArrObNa(mArrObNa.GetUpperBound(0)) = sObNa
+            Array.Sort(mArrKoFiles, mArrObNa, StringComparer.CurrentCultureIgnoreCase)
             ' Added sorted here, ConToArray in UpdateArraysConsRefs then finds it already there.
             UpdateArrayKoCons(s, d, d)
             UpdateArraysConsRefs(s, d, "", "", True)

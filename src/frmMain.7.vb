@@ -326,7 +326,7 @@ Exit_:
     Dim ffnRefOld As String, ffnRefNew As String = "", ffnCont As String = mnuFileOpenUsing.Tag
 
     ' The shortcut keys reach hidden items too; only what FileSubMenusEnabled shows is done.
-    If Not (sender.Available And sender.Enabled) Or lvRefs.SelectedItems.Count = 0 Then Exit Sub
+    If Not sender.Available Or lvRefs.SelectedItems.Count = 0 Then Exit Sub
     If ffnCont Is Nothing OrElse ffnCont.Length = 0 Then Exit Sub
     ffnRefOld = lvRefs.SelectedItems(0).Name
 
@@ -374,7 +374,7 @@ Exit_:
   Handles mnuFileFnToObNa.Click, popupFileFnToObNa.Click, mnuFileFnToNa.Click, popupFileFnToNa.Click, _
           mnuFileChangeObNa.Click, popupFileChangeObNa.Click, mnuFileChangeNa.Click, popupFileChangeNa.Click
     Dim lv As ListView = GetFocusedListView()
-    If lv Is Nothing Or Not sender.Enabled Then Exit Sub
+    If lv Is Nothing Then Exit Sub
     ObNaToFiles(lv, _
                 sender Is mnuFileChangeObNa Or sender Is popupFileChangeObNa Or _
                 sender Is mnuFileChangeNa Or sender Is popupFileChangeNa, _
@@ -389,10 +389,13 @@ Exit_:
   Private Sub mnuFileObNaToFn_Click(sender As Object, e As EventArgs) _
   Handles mnuFileObNaToFn.Click, popupFileObNaToFn.Click, mnuFileNaToFn.Click, popupFileNaToFn.Click, _
           mnuFileObToFn.Click, popupFileObToFn.Click
-    Dim lv As ListView = ActivePanel(Nothing)
-    If lv Is Nothing OrElse lv.FocusedItem Is Nothing Or Not sender.Enabled Then Exit Sub
-    MoveRenameEntries(lv, FnFromObNa(lv, sender Is mnuFileObToFn Or sender Is popupFileObToFn, _
-                                         sender Is mnuFileNaToFn Or sender Is popupFileNaToFn))
+    Dim lv As ListView = ActivePanel(Nothing), sName As String
+    If lv Is Nothing OrElse lv.FocusedItem Is Nothing Then Exit Sub
+    sName = FnFromObNa(lv, sender Is mnuFileObToFn Or sender Is popupFileObToFn, _
+                           sender Is mnuFileNaToFn Or sender Is popupFileNaToFn)
+    ' As after the rename's input, an empty name renames nothing.
+    If sName.Length = 0 Then Exit Sub
+    MoveRenameEntries(lv, sName)
   End Sub
 
   Private Function FileNameWithIndex(ffn As String, iIndex As Integer) As String

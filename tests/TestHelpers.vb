@@ -48,6 +48,9 @@ Public Module TestHelpers
     Public Function RestartMainForm() As SyneTro.frmMain
         If SyneTro.My.MyProject.Forms.frmMain IsNot Nothing AndAlso SyneTro.My.MyProject.Forms.frmMain.Visible Then SyneTro.My.MyProject.Forms.frmMain.Close()
         SyneTro.My.MyProject.Forms.frmMain = Nothing
+        ' A new process of the program starts with these as the module sets them.
+        SyneTro.modCommon.gbAppExit = False
+        SyneTro.modCommon.gbModeReadOnly = False
         mQueueAnswers.Clear()
         gDialogTexts.Clear()
         mTimerDialogs.Start()
@@ -95,6 +98,17 @@ Public Module TestHelpers
             End If
         Next
         frmDialog.Close()
+    End Sub
+
+    ''' <summary>Selects the panel item whose file name is sName, as a click on it does.</summary>
+    Public Sub SelectItem(ByVal lv As ListView, ByVal sName As String)
+        lv.FindForm.Activate()
+        lv.Focus()
+        lv.SelectedItems.Clear()
+        Dim lvi As ListViewItem = lv.Items.Cast(Of ListViewItem).First(Function(i) Path.GetFileName(i.Name.Replace("\", "/")) = sName)
+        lvi.Selected = True
+        lvi.Focused = True
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Function AllControls(ByVal c As Control) As IEnumerable(Of Control)

@@ -1,0 +1,45 @@
+Public Class SearchTests
+
+    Private Shared Function Names(ByVal lv As ListView) As String()
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) Path.GetFileName(i.Name)).ToArray
+    End Function
+
+    <Fact>
+    Public Sub SearchShowsContainersOfAPartAndReferencesOfAnAssembly()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "Pr1")
+        frm.mnuCmdFindRefs.PerformClick()
+        SelectItem(frm.lvL, "part1.m3d")
+        Assert.Equal({"asm.a3d", "part1.cdw"}, Names(frm.lvCons).OrderBy(Function(s) s))
+        SelectItem(frm.lvL, "asm.a3d")
+        Assert.Equal({"missing.m3d", "part1.m3d", "part2.m3d"}, Names(frm.lvRefs).OrderBy(Function(s) s))
+        Assert.Equal({"missing.m3d"}, frm.lvRefs.Items.Cast(Of ListViewItem).Where(Function(i) i.ImageKey.Contains("miss")).Select(Function(i) Path.GetFileName(i.Name)))
+    End Sub
+
+    <Fact>
+    Public Sub FilterBoxHidesDrawingContainers()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "Pr1")
+        frm.mnuCmdFindRefs.PerformClick()
+        SelectItem(frm.lvL, "part1.m3d")
+        frm.chkShowCdw.Checked = False
+        Assert.Equal({"asm.a3d"}, Names(frm.lvCons))
+    End Sub
+
+    <Fact>
+    Public Sub SecondSearchReadsTheCacheAndTheKompasSearchDoesNot()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "Pr1")
+        frm.mnuCmdFindRefs.PerformClick()
+        ' The drawing now names another part; its size and date stay as the cache knows them.
+        Dim sCdw As String = Path.Combine(sProj, "Pr1", "part1.cdw")
+        Dim dtWrite As Date = File.GetLastWriteTime(sCdw)
+        File.WriteAllText(sCdw, File.ReadAllText(sCdw).Replace("part1.m3d", "part9.m3d"))
+        File.SetLastWriteTime(sCdw, dtWrite)
+        frm.mnuCmdFindRefs.PerformClick()
+        SelectItem(frm.lvL, "part1.m3d")
+        Assert.Contains("part1.cdw", Names(frm.lvCons))
+        frm.mnuCmdFindRefsKO.PerformClick()
+        SelectItem(frm.lvL, "part1.m3d")
+        Assert.DoesNotContain("part1.cdw", Names(frm.lvCons))
+    End Sub
+
+End Class
