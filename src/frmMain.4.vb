@@ -243,6 +243,8 @@ Partial Public Class frmMain
         If UserStop() Then Exit Sub
 
         mbFindWasExec = True
+        ' The panels' columns of use follow the new search.
+        mnuCmdRefresh_Click(Nothing, Nothing)
         MainStatus(sSearchResult)
         FillingListViewConsAndRefs()
         FileSubMenusEnabled(ActivePanel())

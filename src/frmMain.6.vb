@@ -741,8 +741,10 @@ ExitProc:
                     FoldsFilesCount(lv)
                     lv.EndUpdate()
                 Else
-                    ' lvCons is not refilled. Its item is renamed in place below.
+                    ' lvCons is not refilled. Its item is renamed in place below; the panels, which
+                    ' may show the renamed file, are refilled in their own folders.
                     If bCons Then
+                        FillingPanelsLR("", lvL, "", lvR)
                     ElseIf lblL.Text.Equals(lblR.Text) Then
                         FillingPanelsLR(sOldPath, lvL, sOldPath, lvR)
                     Else

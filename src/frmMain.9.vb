@@ -152,14 +152,14 @@ Partial Public Class frmMain
         If lnLen > 0 Then
             ' A leading backslash is dropped so the saved folder stays relative to gsProjectsPath
             ' when FillingLeftAndRight joins the two.
-            If msLastDirL.IndexOf("\"c) = 0 Then
+            If msLastDirL.IndexOf(IO.Path.DirectorySeparatorChar) = 0 Then
                 msLastDirL = msLastDirL.Substring(1)
             End If
         End If
         msLastDirR = GetSetting(gsAppName, "Settings", LAST_DIR_RIGHT, "")
         lnLen = msLastDirR.Length
         If lnLen > 0 Then
-            If msLastDirR.IndexOf("\"c) = 0 Then
+            If msLastDirR.IndexOf(IO.Path.DirectorySeparatorChar) = 0 Then
                 msLastDirR = msLastDirR.Substring(1)
             End If
         End If

@@ -6,7 +6,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub SearchShowsContainersOfAPartAndReferencesOfAnAssembly()
-        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "Pr1")
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1")
         frm.mnuCmdFindRefs.PerformClick()
         SelectItem(frm.lvL, "part1.m3d")
         Assert.Equal({"asm.a3d", "part1.cdw"}, Names(frm.lvCons).OrderBy(Function(s) s))
@@ -17,7 +17,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub FilterBoxHidesDrawingContainers()
-        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "Pr1")
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1")
         frm.mnuCmdFindRefs.PerformClick()
         SelectItem(frm.lvL, "part1.m3d")
         frm.chkShowCdw.Checked = False
@@ -27,7 +27,7 @@ Public Class SearchTests
     <Fact>
     Public Sub SecondSearchReadsTheCacheAndTheKompasSearchDoesNot()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "Pr1")
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
         frm.mnuCmdFindRefs.PerformClick()
         ' The drawing now names another part; its size and date stay as the cache knows them.
         Dim sCdw As String = Path.Combine(sProj, "Pr1", "part1.cdw")

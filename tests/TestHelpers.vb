@@ -85,7 +85,8 @@ Public Module TestHelpers
         gDialogTexts.Add(If(oText IsNot Nothing, CStr(oText.GetValue(frmDialog)), String.Join(" ", arrControls.OfType(Of Label).Select(Function(l) l.Text))))
         Dim arrButtons() As String
         If TypeOf oAnswer Is String Then
-            arrControls.First(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).Text = CStr(oAnswer)
+            ' An input box has one text box; a file dialog's name box is its only editable combo box.
+            arrControls.First(Function(c) TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)).Text = CStr(oAnswer)
             arrButtons = {"OK", "Open", "Save"}
         Else
             arrButtons = {CType(oAnswer, DialogResult).ToString, "Cancel", "OK"}

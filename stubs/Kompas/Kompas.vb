@@ -200,7 +200,8 @@ Namespace KompasStandIn
             Return ok
         End Function
         Public Function Save() As Boolean Implements KompasDocument.Save
-            If _readOnly Then Return False
+            ' A file with the read-only attribute is not written, as by KOMPAS-3D (root could write it).
+            If _readOnly OrElse (File.Exists(PathName) AndAlso (File.GetAttributes(PathName) And FileAttributes.ReadOnly) <> 0) Then Return False
             Try
                 If File.Exists(PathName) Then
                     Dim last As DateTime = File.GetLastWriteTime(PathName)

@@ -1,0 +1,83 @@
+Public Class ReferenceTests
+
+    Private Shared Function SearchedForm(ByVal sProj As String) As SyneTro.frmMain
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
+        frm.mnuCmdFindRefs.PerformClick()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub DeletingTheReferenceToAMissingFileRemovesItFromTheContainer()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "asm.a3d")
+        SelectItem(frm.lvRefs, "missing.m3d")
+        Answer(DialogResult.Yes)
+        frm.mnuFileRefDelete.PerformClick()
+        Assert.DoesNotContain("missing.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "asm.a3d")))
+        Assert.DoesNotContain(frm.lvRefs.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("missing.m3d"))
+    End Sub
+
+    <Fact>
+    Public Sub AnExistingReferenceIsNotOfferedForDeletion()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "asm.a3d")
+        SelectItem(frm.lvRefs, "part1.m3d")
+        frm.mnuFileRefDelete.PerformClick()
+        Assert.Contains("part1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "asm.a3d")))
+        Assert.Empty(gDialogTexts)
+    End Sub
+
+    <Fact>
+    Public Sub ReplacingAReferencePointsTheContainerAtTheChosenFile()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "asm.a3d")
+        SelectItem(frm.lvRefs, "missing.m3d")
+        Answer(Path.Combine(sProj, "Pr1", "Sub", "part2.m3d"), DialogResult.Yes)
+        frm.mnuFileRefReplace.PerformClick()
+        Dim sAsm As String = File.ReadAllText(Path.Combine(sProj, "Pr1", "asm.a3d"))
+        Assert.DoesNotContain("missing.m3d", sAsm)
+        Assert.Equal(2, sAsm.Split(vbLf).Count(Function(l) l.Contains("Sub/part2.m3d")))
+    End Sub
+
+    <Fact>
+    Public Sub DesignationAndNameAreWrittenIntoTheFileAndShown()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer("АБВ.001 Корпус")
+        frm.mnuFileChangeObNa.PerformClick()
+        Dim arrLines() As String = File.ReadAllLines(Path.Combine(sProj, "Pr1", "part1.m3d"))
+        Assert.Contains("Обозначение=АБВ.001", arrLines)
+        Assert.Contains("Наименование=Корпус", arrLines)
+        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d") AndAlso i.SubItems(6).Text.Contains("АБВ.001 Корпус"))
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyDesignationIsRefused()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim sPart As String = Path.Combine(sProj, "Pr1", "part1.m3d")
+        Dim sBefore As String = File.ReadAllText(sPart)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer("")
+        frm.mnuFileChangeObNa.PerformClick()
+        Assert.Equal(sBefore, File.ReadAllText(sPart))
+    End Sub
+
+    <Fact>
+    Public Sub FileNamedAfterDesignationAndNameKeepsItsContainers()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer(DialogResult.Yes, DialogResult.OK, DialogResult.OK)
+        frm.mnuFileObNaToFn.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "АБВ.101 Деталь1.m3d")))
+        Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
+        Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "asm.a3d")))
+        Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "part1.cdw")))
+    End Sub
+
+End Class
