@@ -1,0 +1,115 @@
+Public Class FileTests
+
+    Private Shared Function SearchedForm(ByVal sProj As String) As SyneTro.frmMain
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1", "LastDirRight", "/Pr2", "LastActivePanelName", "lvL")
+        frm.mnuCmdFindRefs.PerformClick()
+        Return frm
+    End Function
+
+    Private Shared Function Text(ByVal sProj As String, ByVal sRel As String) As String
+        Return File.ReadAllText(Path.Combine(sProj, sRel))
+    End Function
+
+    <Fact>
+    Public Sub RenamingAPartChangesItsReferencesInTheContainers()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer("part9")
+        frm.mnuFileRename.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part9.m3d")))
+        Assert.Contains("Pr1/part9.m3d", Text(sProj, "Pr1/asm.a3d"))
+        Assert.DoesNotContain("part1.m3d", Text(sProj, "Pr1/part1.cdw"))
+        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part9.m3d"))
+        Assert.Contains("part9.m3d", File.ReadAllLines(Directory.GetFiles(ZendeTecFolder, "*.log").Single).Last)
+    End Sub
+
+    <Fact>
+    Public Sub AnInvalidNameIsRefused()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer("pa/rt", DialogResult.Cancel)
+        frm.mnuFileRename.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
+        Assert.Contains("Pr1/part1.m3d", Text(sProj, "Pr1/asm.a3d"))
+    End Sub
+
+    <Fact>
+    Public Sub RenamingWithTheDrawingRenamesTheDrawingToo()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer("bolt")
+        frm.mnuFileRenameWithDraw.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "bolt.cdw")))
+        Assert.Contains("Pr1/bolt.m3d", Text(sProj, "Pr1/bolt.cdw"))
+    End Sub
+
+    <Fact>
+    Public Sub MovingAPartToTheOtherPanelKeepsItsContainers()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        Answer("part1")
+        frm.mnuFileMove.PerformClick()
+        Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
+        Assert.Contains("Pr2/part1.m3d", Text(sProj, "Pr1/asm.a3d"))
+        Assert.Contains("Pr2/part1.m3d", Text(sProj, "Pr1/part1.cdw"))
+        Assert.Contains(frm.lvR.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d"))
+    End Sub
+
+    <Fact>
+    Public Sub CopyingAPartLeavesTheContainersOnTheOriginal()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        frm.mnuFileCopy.PerformClick()
+        Assert.Equal(Text(sProj, "Pr1/part1.m3d"), Text(sProj, "Pr2/part1.m3d"))
+        Assert.Contains("Pr1/part1.m3d", Text(sProj, "Pr1/asm.a3d"))
+        Assert.Contains(frm.lvR.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d"))
+        frm.mnuFileCopy.PerformClick()
+        Assert.Contains("уже существует", gDialogTexts.Last)
+    End Sub
+
+    <Fact>
+    Public Sub NewFolderIsMadeInThePanelsFolder()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "asm.a3d")
+        Answer("Новая")
+        frm.mnuFileMakeDir.PerformClick()
+        Assert.True(Directory.Exists(Path.Combine(sProj, "Pr1", "Новая")))
+    End Sub
+
+    <Fact>
+    Public Sub OnlyAFileThatNothingUsesIsDeleted()
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr1/free.m3d", "Наименование=Свободная")
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        frm.mnuFileDelete.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
+        SelectItem(frm.lvL, "free.m3d")
+        Answer(DialogResult.No)
+        frm.mnuFileDelete.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "free.m3d")))
+        SelectItem(frm.lvL, "free.m3d")
+        Answer(DialogResult.Yes)
+        frm.mnuFileDelete.PerformClick()
+        Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "free.m3d")))
+        Assert.DoesNotContain(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("free.m3d"))
+    End Sub
+
+    <Fact>
+    Public Sub NameAndPathAreCopiedToTheClipboard()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        SelectItem(frm.lvL, "part1.m3d")
+        frm.mnuFileCopyName.PerformClick()
+        Assert.Equal("part1.m3d", Clipboard.GetText)
+        frm.mnuFileCopyPath.PerformClick()
+        Assert.EndsWith("Pr1/part1.m3d", Clipboard.GetText.Replace("\", "/"))
+    End Sub
+
+End Class
