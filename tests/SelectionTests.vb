@@ -27,6 +27,7 @@ Public Class SelectionTests
         Assert.EndsWith("rep", lviAsm.ImageKey)
         Assert.DoesNotContain("norep", lviAsm.ImageKey)
         Assert.EndsWith("norep", lviCdw.ImageKey)
+        Assert.Equal("refsnoreplaceable", frm.lvCons.Columns(0).ImageKey)
     End Sub
 
 End Class
