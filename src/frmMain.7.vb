@@ -234,7 +234,7 @@ Partial Public Class frmMain
         End If
 
         'Заменяем ссылки в контейнере ffn
-        iItems = ReferencesReplaced(ffn, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly, mbRenDrawContainer, False, False)
+        iItems = ReferencesReplaced(ffn, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly, mbRenDrawContainer, mbNewFnToObNa, False)
         ' On a stop, both the table update and the restore are skipped. Only the backups are
         ' deleted, and the header and flag are reset below.
         If UserStop() Then GoTo Exit_

@@ -38,12 +38,16 @@ Public Class FileTests
     <Fact>
     Public Sub RenamingWithTheDrawingRenamesTheDrawingToo()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1", "LastDirRight", "/Pr2", "LastActivePanelName", "lvL", "NewFnToObNa", "1")
+        frm.mnuCmdFindRefs.PerformClick()
         SelectItem(frm.lvL, "part1.m3d")
-        Answer("bolt")
+        Answer("АБВ.200 Болт")
         frm.mnuFileRenameWithDraw.PerformClick()
-        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "bolt.cdw")))
-        Assert.Contains("Pr1/bolt.m3d", Text(sProj, "Pr1/bolt.cdw"))
+        Dim sCdw As String = Text(sProj, "Pr1/АБВ.200 Болт.cdw")
+        Assert.Contains("Pr1/АБВ.200 Болт.m3d", sCdw)
+        ' With NewFnToObNa the drawing takes its designation and name from the new file name.
+        Assert.Contains("Обозначение=АБВ.200", sCdw)
+        Assert.Contains("Наименование=Болт", sCdw)
     End Sub
 
     <Fact>
