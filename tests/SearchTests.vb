@@ -16,6 +16,13 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub SearchRunsRightAfterLoadWhenSet()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1", "FindAfterLoad", "1")
+        SelectItem(frm.lvL, "part1.m3d")
+        Assert.Equal({"asm.a3d", "part1.cdw"}, Names(frm.lvCons).OrderBy(Function(s) s))
+    End Sub
+
+    <Fact>
     Public Sub FilterBoxHidesDrawingContainers()
         Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1")
         frm.mnuCmdFindRefs.PerformClick()

@@ -8,6 +8,8 @@ Public Class StartTests
         Assert.Contains(sProj, frm.Text)
         Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(lvi) lvi.Text = "Pr1")
         Assert.Contains(frm.lvR.Items.Cast(Of ListViewItem), Function(lvi) lvi.Text = "Pr2")
+        Assert.Equal({"Pr1", "Pr2"}, frm.cbPjL.Items.Cast(Of String).Skip(1))
+        Assert.Contains("отключен", frm.lvCons.Items(0).Text)
     End Sub
 
     <Fact>
