@@ -27,9 +27,14 @@ Public Class StartTests
         Directory.CreateDirectory(ZendeTecFolder)
         File.WriteAllText(Path.Combine(ZendeTecFolder, "ivanov.log"), vbNewLine & "01.12.2026 9:00:00 Загружено  3.0")
         Answer(DialogResult.Yes)
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj)
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
         Assert.Contains("ivanov", gDialogTexts.Single)
         Assert.EndsWith(" - Только чтение", frm.Text)
+        ' Read only: after a search nothing that changes the files is offered.
+        frm.mnuCmdFindRefs.PerformClick()
+        SelectItem(frm.lvL, "part1.m3d")
+        Assert.False(frm.mnuFileRename.Enabled)
+        Assert.False(frm.mnuFileChangeObNa.Enabled)
     End Sub
 
     <Fact>
