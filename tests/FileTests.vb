@@ -1,11 +1,5 @@
 Public Class FileTests
 
-    Private Shared Function SearchedForm(ByVal sProj As String) As SyneTro.frmMain
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1", "LastDirRight", "/Pr2", "LastActivePanelName", "lvL")
-        frm.mnuCmdFindRefs.PerformClick()
-        Return frm
-    End Function
-
     Private Shared Function Text(ByVal sProj As String, ByVal sRel As String) As String
         Return File.ReadAllText(Path.Combine(sProj, sRel))
     End Function
@@ -13,7 +7,7 @@ Public Class FileTests
     <Fact>
     Public Sub RenamingAPartChangesItsReferencesInTheContainers()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         Answer("part9")
         frm.mnuFileRename.PerformClick()
@@ -27,7 +21,7 @@ Public Class FileTests
     <Fact>
     Public Sub AnInvalidNameIsRefused()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         Answer("pa/rt", DialogResult.Cancel)
         frm.mnuFileRename.PerformClick()
@@ -38,8 +32,7 @@ Public Class FileTests
     <Fact>
     Public Sub RenamingWithTheDrawingRenamesTheDrawingToo()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1", "LastDirRight", "/Pr2", "LastActivePanelName", "lvL", "NewFnToObNa", "1")
-        frm.mnuCmdFindRefs.PerformClick()
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj, "NewFnToObNa", "1")
         SelectItem(frm.lvL, "part1.m3d")
         Answer("АБВ.200 Болт")
         frm.mnuFileRenameWithDraw.PerformClick()
@@ -53,7 +46,7 @@ Public Class FileTests
     <Fact>
     Public Sub MovingAPartToTheOtherPanelKeepsItsContainers()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         Answer("part1")
         frm.mnuFileMove.PerformClick()
@@ -66,7 +59,7 @@ Public Class FileTests
     <Fact>
     Public Sub CopyingAPartLeavesTheContainersOnTheOriginal()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         frm.mnuFileCopy.PerformClick()
         Assert.Equal(Text(sProj, "Pr1/part1.m3d"), Text(sProj, "Pr2/part1.m3d"))
@@ -79,7 +72,7 @@ Public Class FileTests
     <Fact>
     Public Sub NewFolderIsMadeInThePanelsFolder()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "asm.a3d")
         Answer("Новая")
         frm.mnuFileMakeDir.PerformClick()
@@ -90,7 +83,7 @@ Public Class FileTests
     Public Sub OnlyAFileThatNothingUsesIsDeleted()
         Dim sProj As String = NewProjectsFolder()
         WriteDoc(sProj, "Pr1/free.m3d", "Наименование=Свободная")
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         frm.mnuFileDelete.PerformClick()
         Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
@@ -108,7 +101,7 @@ Public Class FileTests
     <Fact>
     Public Sub NameAndPathAreCopiedToTheClipboard()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         frm.mnuFileCopyName.PerformClick()
         Assert.Equal("part1.m3d", Clipboard.GetText)

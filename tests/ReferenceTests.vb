@@ -1,15 +1,9 @@
 Public Class ReferenceTests
 
-    Private Shared Function SearchedForm(ByVal sProj As String) As SyneTro.frmMain
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
-        frm.mnuCmdFindRefs.PerformClick()
-        Return frm
-    End Function
-
     <Fact>
     Public Sub DeletingTheReferenceToAMissingFileRemovesItFromTheContainer()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "asm.a3d")
         SelectItem(frm.lvRefs, "missing.m3d")
         Answer(DialogResult.Yes)
@@ -21,7 +15,7 @@ Public Class ReferenceTests
     <Fact>
     Public Sub AnExistingReferenceIsNotOfferedForDeletion()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "asm.a3d")
         SelectItem(frm.lvRefs, "part1.m3d")
         frm.mnuFileRefDelete.PerformClick()
@@ -32,7 +26,7 @@ Public Class ReferenceTests
     <Fact>
     Public Sub ReplacingAReferencePointsTheContainerAtTheChosenFile()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "asm.a3d")
         SelectItem(frm.lvRefs, "missing.m3d")
         Answer(Path.Combine(sProj, "Pr1", "Sub", "part2.m3d"), DialogResult.Yes)
@@ -45,7 +39,7 @@ Public Class ReferenceTests
     <Fact>
     Public Sub DesignationAndNameAreWrittenIntoTheFileAndShown()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         Answer("АБВ.001 Корпус")
         frm.mnuFileChangeObNa.PerformClick()
@@ -58,7 +52,7 @@ Public Class ReferenceTests
     <Fact>
     Public Sub AnEmptyDesignationIsRefused()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         Dim sPart As String = Path.Combine(sProj, "Pr1", "part1.m3d")
         Dim sBefore As String = File.ReadAllText(sPart)
         SelectItem(frm.lvL, "part1.m3d")
@@ -70,7 +64,7 @@ Public Class ReferenceTests
     <Fact>
     Public Sub FileNamedAfterDesignationAndNameKeepsItsContainers()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = SearchedForm(sProj)
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         Answer(DialogResult.Yes, DialogResult.OK, DialogResult.OK)
         frm.mnuFileObNaToFn.PerformClick()

@@ -6,8 +6,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub SearchShowsContainersOfAPartAndReferencesOfAnAssembly()
-        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1")
-        frm.mnuCmdFindRefs.PerformClick()
+        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder())
         SelectItem(frm.lvL, "part1.m3d")
         Assert.Equal({"asm.a3d", "part1.cdw"}, Names(frm.lvCons).OrderBy(Function(s) s))
         SelectItem(frm.lvL, "asm.a3d")
@@ -24,8 +23,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub FilterBoxHidesDrawingContainers()
-        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1")
-        frm.mnuCmdFindRefs.PerformClick()
+        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder())
         SelectItem(frm.lvL, "part1.m3d")
         frm.chkShowCdw.Checked = False
         Assert.Equal({"asm.a3d"}, Names(frm.lvCons))
@@ -34,8 +32,7 @@ Public Class SearchTests
     <Fact>
     Public Sub SecondSearchReadsTheCacheAndTheKompasSearchDoesNot()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
-        frm.mnuCmdFindRefs.PerformClick()
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         ' The drawing now names another part; its size and date stay as the cache knows them.
         Dim sCdw As String = Path.Combine(sProj, "Pr1", "part1.cdw")
         Dim dtWrite As Date = File.GetLastWriteTime(sCdw)

@@ -14,8 +14,7 @@ Public Class SelectionTests
     <Fact>
     Public Sub ReplaceCheckMarksAReadOnlyContainerNotReplaceable()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1", "LastActivePanelName", "lvL")
-        frm.mnuCmdFindRefs.PerformClick()
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         Dim sCdw As String = Path.Combine(sProj, "Pr1", "part1.cdw")
         File.SetAttributes(sCdw, FileAttributes.ReadOnly)
         SelectItem(frm.lvL, "part1.m3d")

@@ -44,6 +44,16 @@ Public Module TestHelpers
         Return RestartMainForm()
     End Function
 
+    ''' <summary>
+    ''' Starts the main form with the left panel in Pr1 (active) and the right one in Pr2, then
+    ''' searches the references (Ctrl+U). Further settings follow as pairs of key and value.
+    ''' </summary>
+    Public Function StartAndSearch(ByVal sProj As String, ByVal ParamArray arrSettings() As String) As SyneTro.frmMain
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, {"LastDirLeft", "/Pr1", "LastDirRight", "/Pr2", "LastActivePanelName", "lvL"}.Concat(arrSettings).ToArray)
+        frm.mnuCmdFindRefs.PerformClick()
+        Return frm
+    End Function
+
     ''' <summary>Closes the main form, if one is open, and shows a new one.</summary>
     Public Function RestartMainForm() As SyneTro.frmMain
         If SyneTro.My.MyProject.Forms.frmMain IsNot Nothing AndAlso SyneTro.My.MyProject.Forms.frmMain.Visible Then SyneTro.My.MyProject.Forms.frmMain.Close()
