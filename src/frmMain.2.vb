@@ -92,21 +92,16 @@ Partial Public Class frmMain
         tstbProjectsPath.Text = gsProjectsPath
         lblProjectsPath.Text = S7 & gsProjectsPath
 
-        ' Окно
+        ' Окно: the saved position stands (with CenterScreen Mono centres the window after Load)
         Dim arrWin() As String = msWinLocSize.Split(SYM_SEMICOLON)
-        If arrWin.Length = 5 Then Bounds = New Rectangle(arrWin(1), arrWin(2), arrWin(3), arrWin(4))
+        If arrWin.Length = 5 Then StartPosition = FormStartPosition.Manual : Bounds = New Rectangle(arrWin(1), arrWin(2), arrWin(3), arrWin(4))
         If mbStartInCenter Then CenterToScreen()
         WindowState = [Enum].Parse(GetType(FormWindowState), arrWin(0))
 
         ' Панели и списки проектов
         mColPanel = Enumerable.Repeat(NS, lvL.Columns.Count - 1).ToArray
         mColConsRefs = Enumerable.Repeat(NS, lvCons.Columns.Count - 1).ToArray
-        mArrProjectPaths = IO.Directory.GetDirectories(gsProjectsPath)
-        Array.Sort(mArrProjectPaths, CaseInsensitiveComparer.Default)
-        For Each cbPj As ComboBox In New ComboBox() {cbPjL, cbPjR}
-            cbPj.Items.Add(IO.Path.GetFileName(gsProjectsPath))
-            cbPj.Items.AddRange(mArrProjectPaths.Select(Function(s) IO.Path.GetFileName(s)).ToArray)
-        Next
+        ProjectListsFill()
         Text = AppTitle()
         ColumnsVisibility()
         FillingLeftAndRight()
@@ -119,6 +114,19 @@ Partial Public Class frmMain
         Else
             ConsRefsClear(AUTO_SEARCH_OFF, AUTO_SEARCH_OFF)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The projects of gsProjectsPath: mArrProjectPaths and both project combos, the root first.
+    ''' </summary>
+    Private Sub ProjectListsFill()
+        mArrProjectPaths = IO.Directory.GetDirectories(gsProjectsPath)
+        Array.Sort(mArrProjectPaths, CaseInsensitiveComparer.Default)
+        For Each cbPj As ComboBox In New ComboBox() {cbPjL, cbPjR}
+            cbPj.Items.Clear()
+            cbPj.Items.Add(IO.Path.GetFileName(gsProjectsPath))
+            cbPj.Items.AddRange(mArrProjectPaths.Select(Function(s) IO.Path.GetFileName(s)).ToArray)
+        Next
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

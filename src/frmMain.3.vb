@@ -227,6 +227,8 @@ Partial Public Class frmMain
     ''' msProjCopyDestPath.
     ''' </summary>
     Private Sub mnuProjCopy_Click_1(sender As Object, e As EventArgs) Handles mnuProjCopy.Click
+        ' The copier works from the search's results.
+        If Not mbFindWasExec Then MsgExcl(REFS_NOT_SEARCHING) : Exit Sub
 
         Dim fdnDest As String = msProjCopyDestPath
         If DirectoryExists(fdnDest, False) = False Then
@@ -303,7 +305,7 @@ Partial Public Class frmMain
                 If bSub Or bCurToSub Then
                     sFfnDest = MakeSubFolders(fdnDest, arrFfnTopAsse(i))
                 Else
-                    sFfnDest = fdnDest & "\" & Path.GetFileName(arrFfnTopAsse(i))
+                    sFfnDest = fdnDest & Path.DirectorySeparatorChar & Path.GetFileName(arrFfnTopAsse(i))
                 End If
 
                 ' The first copy that fails stops the whole run. Files copied before it stay in
@@ -347,7 +349,7 @@ Partial Public Class frmMain
                                     = MakeSubFolders(fdnDest, arrFfnThisPart(j))
                             Else
                                 sFfnDest _
-                                    = fdnDest & "\" & Path.GetFileName(arrFfnThisPart(j))
+                                    = fdnDest & Path.DirectorySeparatorChar & Path.GetFileName(arrFfnThisPart(j))
                             End If
 
                             If FileHasBeenCopied(arrFfnThisPart(j), sFfnDest) = False Then
@@ -403,6 +405,20 @@ Partial Public Class frmMain
 
         Dim ns As String = ""
 
+        ' With "Заменить ссылки" each copy's references to files copied in this run (as the search
+        ' found them in its source) are replaced by those copies.
+        If mbProjCopyRepRef Then
+            For i = 0 To n - 1
+                For j = 0 To gConRef.GetUpperBound(1)
+                    If Not gConRef(0, j).Equals(arrFfnSrcDest(0, i), StringComparison.CurrentCultureIgnoreCase) Then Continue For
+                    For k = 0 To n - 1
+                        ffnSrc = arrFfnSrcDest(0, k) : ffnDest = arrFfnSrcDest(1, k)
+                        If gConRef(1, j).Equals(ffnSrc, StringComparison.CurrentCultureIgnoreCase) Then ReferencesReplaced(arrFfnSrcDest(1, i), ffnSrc, ffnDest, False, mbUncheckReadOnly)
+                    Next
+                Next
+            Next
+        End If
+
 EndOfSub:
         Cursor = Cursors.Default
         Refresh()
@@ -421,14 +437,16 @@ EndOfSub:
         ' For example, root C:\P and file C:\P\Proj\Asm\Sub\x.m3d give "Proj\Asm\Sub" here and
         ' "Asm\Sub" on the next line, so the result is fdnDest\Asm\Sub\x.m3d.
         sSubFolder = Path.GetDirectoryName(ffn).Substring(gsProjectsPath.Length + 1)
+        ' A file in the project's own folder ("Proj") goes to the top of fdnDest.
+        If sSubFolder.IndexOf(Path.DirectorySeparatorChar) = -1 Then Return fdnDest & Path.DirectorySeparatorChar & fn
         sSubFolder = sSubFolder.Substring(sSubFolder.IndexOf(Path.DirectorySeparatorChar) + 1)
         Dim arr() As String
-        arr = Split(sSubFolder, "\")
+        arr = Split(sSubFolder, Path.DirectorySeparatorChar)
         Dim fdn As String
         Dim i As Integer
         fdn = fdnDest
         For i = 0 To arr.GetUpperBound(0)
-            fdn += "\" & arr(i)
+            fdn += Path.DirectorySeparatorChar & arr(i)
             ' Existing folders are kept; only missing levels are created.
             If Directory.Exists(fdn) Then
                 Continue For
@@ -441,7 +459,7 @@ EndOfSub:
                 Return ""
             End Try
         Next i
-        Return fdn & "\" & fn
+        Return fdn & Path.DirectorySeparatorChar & fn
     End Function
 
     ''' <summary>
@@ -579,8 +597,8 @@ EndOfSub:
             s = s.Replace("\\", "\")
         End While
 
-        ' Trailing backslashes are removed, so "C:\P\\" becomes "C:\P".
-        While s.Substring(s.Length - 1).Equals("\")
+        ' Trailing backslashes are removed, so "C:\P\\" becomes "C:\P"; an empty text stays empty.
+        While s.Length > 0 AndAlso s.Substring(s.Length - 1).Equals("\")
             s = s.Substring(0, s.Length - 1)
         End While
 
@@ -625,6 +643,7 @@ EndOfSub:
 
         FileLogAppend("Папка проектов: " & gsProjectsPath)
 
+        ProjectListsFill()
         FillingLeftAndRight()
 
         If mbFindAfterProjsPathChange = True Then

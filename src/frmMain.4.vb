@@ -344,6 +344,7 @@ Partial Public Class frmMain
                 mbShowOpener = bColorIsText
             Case sender Is tsbDesi
                 mbShowDesi = bColorIsText
+                FillingDesigner()
         End Select
 
         ColumnsVisibility()

@@ -758,8 +758,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuCmdReplaceCheck_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCmdReplaceCheck.Click
-        ' ReplaceCheck clears the flag when it ends.
-        mbReplaceCheck = True
+        ' ReplaceCheck sets the flag where the check starts and clears it when it ends.
         ReplaceCheck()
     End Sub
 
@@ -770,6 +769,7 @@ Partial Public Class frmMain
         ' A list whose first row has an empty name is treated as having no containers.
         If lvCons.Items.Count = 0 Then Return 0
         If lvCons.Items(0).Name.Length = 0 Then Return 0
+        mbReplaceCheck = True
 
         Try
 

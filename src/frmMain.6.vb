@@ -34,7 +34,7 @@ Partial Public Class frmMain
 
         ' In lvCons, bold marking rather than selection decides which items are processed.
         Dim bCons As Boolean = (oListView Is lvCons)
-        Dim fda As String, fdo As String
+        Dim fda As String, fdo As String, sObNaGiven As String = sNewObNa
         Dim lvItem As ListViewItem, sIcon As String, s As String
         Cursor = Cursors.WaitCursor
 
@@ -66,7 +66,8 @@ Partial Public Class frmMain
                 If sNewObNa Is Nothing Then GoTo ExitProc
                 If sNewObNa.Length = 0 Then GoTo ExitProc
             Else
-                If sNewObNa.Length = 0 Then sNewObNa = fdo
+                ' Each file takes the value from its own name, unless the caller gave one.
+                sNewObNa = IIf(sObNaGiven.Length = 0, fdo, sObNaGiven)
             End If
 
             Do
@@ -863,12 +864,14 @@ ExitProc:
                 If mbRenDrawContainer Then
                     ' The model's drawings among its containers follow it under its new name, as far
                     ' as that name is free; their panel rows go, their lvCons rows take the name.
+                    ' A rename (the same folder) keeps each drawing in its own folder; a move takes it
+                    ' into the model's new folder.
                     For Each lvi As ListViewItem In lvCons.Items
-                        If Not sfn Like "*.[cC][dD][wW]" AndAlso lvi.Name Like "*.[cC][dD][wW]" _
-                           AndAlso Not FileExists(Path.ChangeExtension(dfn, ".cdw"), False) _
-                           AndAlso MoveRenameEntry(lvi.Name, Path.ChangeExtension(dfn, ".cdw"), True, False) Then
+                        If sfn Like "*.[cC][dD][wW]" OrElse Not lvi.Name Like "*.[cC][dD][wW]" Then Continue For
+                        Dim ffnDraw As String = Path.ChangeExtension(If(Path.GetDirectoryName(sfn).Equals(Path.GetDirectoryName(dfn), StringComparison.CurrentCultureIgnoreCase), PathCombine(Path.GetDirectoryName(lvi.Name), Path.GetFileName(dfn)), dfn), ".cdw")
+                        If Not FileExists(ffnDraw, False) AndAlso MoveRenameEntry(lvi.Name, ffnDraw, True, False) Then
                             EqualItemsDelete(lvL, lvi.Name) : EqualItemsDelete(lvR, lvi.Name)
-                            lvi.Name = Path.ChangeExtension(dfn, ".cdw") : lvi.Text = RelativePath(lvi.Name)
+                            lvi.Name = ffnDraw : lvi.Text = RelativePath(lvi.Name)
                         End If
                     Next
                 Else

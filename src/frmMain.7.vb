@@ -529,6 +529,7 @@ Exit_:
     If sDir.IndexOf("\"c) < 0 And sDir.IndexOf("/"c) < 0 Then sDir += "\"
     Try
       mArrFolds = Directory.GetDirectories(sDir)
+      Array.Sort(mArrFolds, CaseInsensitiveComparer.Default)
     Catch ex As Exception
       MsgExcl("FillingArray: " & vbNewLine & "Папка " & sDir & vbNewLine & ex.Message, MessageBoxButtons.OK)
       Return 0
@@ -538,6 +539,7 @@ Exit_:
     '5 Из-под чей УЗ открыт, 6 С-серийный номер, 7 Об-Обозначение детали из объекта,
     '8 R-расширение (в списки это не добавлять!!!), 9 - путь, 10 - используется, 11 - комплект
     mArrFiles = Directory.GetFiles(sDir)
+    Array.Sort(mArrFiles, CaseInsensitiveComparer.Default)
     ' GetUpperBound gives -1 for an empty array. With 2 folders (fo=1) and 3 files (fi=2), tf =
     ' 1+2+1 = 4, then 5 after the increment below. That gives columns 0..5: the up row plus five
     ' entries. With neither, only column 0 exists.

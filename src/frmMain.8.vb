@@ -89,14 +89,14 @@ Partial Public Class frmMain
         '
         Dim sWildkardForCons As String = ""
         If bDirExists Then
-            ' The trailing backslash makes the substring test match only paths inside this folder;
+            ' The trailing separator makes the substring test match only paths inside this folder;
             ' without it "C:\A" would also match "C:\AB\x.m3d".
-            sFFN &= "\"
+            sFFN &= IO.Path.DirectorySeparatorChar
         ElseIf bDirNotExists Then
             If chkConsWithFileName.Checked Then
                 ' Matches the same file name in any folder; rows found only this way are shown
                 ' gray. The refs list clears this pattern.
-                sWildkardForCons = "*\" & System.IO.Path.GetFileName(sFFN)
+                sWildkardForCons = "*" & IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(sFFN)
             End If
         End If
         '
@@ -583,7 +583,7 @@ DoubleContinue:
     Private Function FileNameEqualObNa(ByVal ffn As String, ByVal sType As String, ByVal sObNa As String) As Boolean
         ' While MyBaseLoad is true, every name counts as matching.
         If MyBaseLoad() Then Return True
-        If sType.Length = 0 OrElse Not ("." & sType) Like "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]" Then Return True
+        If sType.Length = 0 OrElse Not ("." & sType) Like "*.[aAcCfFmMtT][3dDrR][dDwW]" Then Return True
         If sObNa.Length = 0 And ("." & sType) Like "*.[cC][dD][wW]" Then Return True
         If sObNa.Length = 0 Then Return False
         Return ObNaFromFFN(ffn).Equals(sObNa, StringComparison.CurrentCultureIgnoreCase)

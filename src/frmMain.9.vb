@@ -78,7 +78,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' An empty or blank entry returns "" so the caller can treat it as cancelled. An invalid name
     ''' asks again with the rejected text as the default so the user can edit it, and Cancel in the
-    ''' error box returns oldName.
+    ''' error box gives up: it returns "" too.
     ''' </summary>
     Private Function InputEntryName(ByVal sPrompt As String, ByVal oldName As String) As String
 
@@ -93,7 +93,7 @@ Partial Public Class frmMain
                 Exit Do
             End If
             If MsgExcl(INVALID_ENTRY_NAME, MessageBoxButtons.RetryCancel) = DialogResult.Cancel Then
-                Return oldName
+                Return ""
             End If
             oldName = lsName
         Loop

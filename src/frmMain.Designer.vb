@@ -799,7 +799,6 @@ Partial Class frmMain
         'mnuProjCopyRepRef
         '
         Me.mnuProjCopyRepRef.CheckOnClick = True
-        Me.mnuProjCopyRepRef.Enabled = False
         Me.mnuProjCopyRepRef.Image = CType(resources.GetObject("mnuProjCopyRepRef.Image"), System.Drawing.Image)
         Me.mnuProjCopyRepRef.Name = "mnuProjCopyRepRef"
         Me.mnuProjCopyRepRef.Size = New System.Drawing.Size(447, 22)

@@ -145,7 +145,7 @@ Module modCommon
     ' Получение информации об объекте файловой системы
     Public Declare Function SHGetFileInfo Lib "shell32.dll" Alias "SHGetFileInfoA" _
                 ( _
-                ByVal pszPath As String, _
+                <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pszPath As String, _
                 ByVal dwFileAttributes As Integer, _
                 ByRef psfi As SHFILEINFO, _
                 ByVal cbFileInfo As Integer, _

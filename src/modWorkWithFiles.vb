@@ -1643,10 +1643,10 @@ Module modWorkWithFiles
     End Function
 
     Public Function DirectoryExisting(fdn As String) As String
-        ' Walks up one backslash at a time until a folder exists. At least one ancestor must
-        ' exist; once no backslash is left, LastIndexOf returns -1 and Substring throws.
+        ' Walks up one separator at a time until a folder exists. At least one ancestor must
+        ' exist; once no separator is left, LastIndexOfAny returns -1 and Substring throws.
         Do While Not DirectoryExists(fdn)
-            fdn = fdn.Substring(0, fdn.LastIndexOf(CChar("\")))
+            fdn = fdn.Substring(0, fdn.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}))
         Loop
         Return fdn
     End Function

@@ -56,12 +56,22 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub RefreshShowsAFileMadeOutsideTheProgram()
+    Public Sub RefreshShowsFilesMadeOutsideTheProgramInOrder()
         Dim sProj As String = NewProjectsFolder()
-        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
-        WriteDoc(sProj, "Pr1/new.m3d", "Наименование=Новая")
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1/Sub")
+        WriteDoc(sProj, "Pr1/Sub/new.m3d", "Наименование=Новая")
+        WriteDoc(sProj, "Pr1/Sub/Расчёт.docx", "")
+        WriteDoc(sProj, "Pr1/Sub/Вал.m3d", "")
+        Directory.CreateDirectory(Path.Combine(sProj, "Pr1", "Sub", "Узлы"))
         frm.mnuCmdRefresh.PerformClick()
-        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("new.m3d"))
+        ' Folders, then files, each by name; a Cyrillic name is listed like any other.
+        Dim arrFiles() As String = {"new.m3d", "part2.m3d", "Вал.m3d", "Расчёт.docx"}
+        Assert.Equal({"Узлы"}.Concat(arrFiles.OrderBy(Function(s) s, StringComparer.CurrentCultureIgnoreCase)), frm.lvL.Items.Cast(Of ListViewItem).Skip(1).Select(Function(i) Path.GetFileName(i.Name)))
+        Assert.Empty(gDialogTexts)
+        ' The folder shown is deleted on disk: the up button still goes up.
+        Directory.Delete(Path.Combine(sProj, "Pr1", "Sub"), True)
+        frm.btnUpDirL.PerformClick()
+        Assert.True(Directory.Exists(frm.lvL.Items(0).Name))
     End Sub
 
 End Class

@@ -18,6 +18,34 @@ Public Class CopierTests
         SelectItem(frm.lvL, "asm.a3d")
         frm.mnuProjCopy.PerformClick()
         Assert.True(File.Exists(Path.Combine(sCopy, "Sub", "part2.m3d")))
+        ' A file in the project's own folder goes to the top of the destination.
+        Assert.True(File.Exists(Path.Combine(sCopy, "asm.a3d")))
+    End Sub
+
+    <Fact>
+    Public Sub CopiesReferToTheCopiesWhenReferencesAreReplaced()
+        Dim sProj As String = NewProjectsFolder()
+        Dim sCopy As String = Path.Combine(sProj, "Copy")
+        Directory.CreateDirectory(sCopy)
+        ' A part of another project is not copied in this mode.
+        WriteDoc(sProj, "Pr2/bolt.m3d", "Наименование=Болт")
+        WriteDoc(sProj, "Pr1/asm.a3d", "Ссылка=" & sProj & "/Pr1/part1.m3d", "Ссылка=" & sProj & "/Pr1/Sub/part2.m3d", "Ссылка=" & sProj & "/Pr2/bolt.m3d")
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "ProjCopyDestPath", sCopy, "LastDirLeft", "/Pr1", "LastActivePanelName", "lvL")
+        ' Before a search the copier only says so.
+        SelectItem(frm.lvL, "asm.a3d")
+        frm.mnuProjCopy.PerformClick()
+        Assert.Equal({"Поиск ссылок не произведен"}, gDialogTexts)
+        Assert.Empty(Directory.GetFiles(sCopy))
+
+        frm.mnuCmdFindRefs.PerformClick()
+        frm.mnuProjCopyRepRef.PerformClick()
+        SelectItem(frm.lvL, "asm.a3d")
+        frm.mnuProjCopy.PerformClick()
+        Dim arrAsm() As String = File.ReadAllLines(Path.Combine(sCopy, "asm.a3d"))
+        Assert.Contains("Ссылка=" & Path.Combine(sCopy, "part1.m3d"), arrAsm)
+        Assert.Contains("Ссылка=" & Path.Combine(sCopy, "part2.m3d"), arrAsm)
+        Assert.Contains("Ссылка=" & sProj & "/Pr2/bolt.m3d", arrAsm)
+        Assert.Contains("Ссылка=" & Path.Combine(sCopy, "part1.m3d"), File.ReadAllLines(Path.Combine(sCopy, "part1.cdw")))
     End Sub
 
 End Class

@@ -23,10 +23,12 @@ Public Class FileTests
         Dim sProj As String = NewProjectsFolder()
         Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
-        Answer("pa/rt", DialogResult.Cancel)
+        ' Cancel after a second invalid name gives up: neither name is taken, nothing more is said.
+        Answer("pa?rt", DialogResult.Retry, "pa/rt", DialogResult.Cancel)
         frm.mnuFileRename.PerformClick()
         Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
         Assert.Contains("Pr1/part1.m3d", Text(sProj, "Pr1/asm.a3d"))
+        Assert.Equal(4, gDialogTexts.Count)
     End Sub
 
     <Fact>
@@ -41,6 +43,23 @@ Public Class FileTests
         ' With NewFnToObNa the drawing takes its designation and name from the new file name.
         Assert.Contains("Обозначение=АБВ.200", sCdw)
         Assert.Contains("Наименование=Болт", sCdw)
+    End Sub
+
+    <Fact>
+    Public Sub RenamingWithTheDrawingKeepsTheDrawingsFolderAndMovingTakesItAlong()
+        Dim sProj As String = NewProjectsFolder()
+        Directory.CreateDirectory(Path.Combine(sProj, "Pr1", "Sub", "Draw"))
+        WriteDoc(sProj, "Pr1/Sub/Draw/part2.cdw", "Ссылка=" & sProj & "/Pr1/Sub/part2.m3d")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj, "LastDirLeft", "/Pr1/Sub")
+        SelectItem(frm.lvL, "part2.m3d")
+        Answer("part3")
+        frm.mnuFileRenameWithDraw.PerformClick()
+        Assert.Contains("Pr1/Sub/part3.m3d", Text(sProj, "Pr1/Sub/Draw/part3.cdw"))
+        Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "Sub", "part3.cdw")))
+        SelectItem(frm.lvL, "part3.m3d")
+        Answer("part3")
+        frm.mnuFileMoveWithDraw.PerformClick()
+        Assert.Contains("Pr2/part3.m3d", Text(sProj, "Pr2/part3.cdw"))
     End Sub
 
     <Fact>

@@ -46,7 +46,21 @@ Public Class ReferenceTests
         Dim arrLines() As String = File.ReadAllLines(Path.Combine(sProj, "Pr1", "part1.m3d"))
         Assert.Contains("Обозначение=АБВ.001", arrLines)
         Assert.Contains("Наименование=Корпус", arrLines)
-        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d") AndAlso i.SubItems(6).Text.Contains("АБВ.001 Корпус"))
+        ' The file's name differs from its designation and name: marked.
+        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d") AndAlso i.SubItems(6).Text = "• АБВ.001 Корпус")
+    End Sub
+
+    <Fact>
+    Public Sub EachSelectedFileTakesTheDesignationAndNameOfItsOwnName()
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr1/АБВ.200 Опора.m3d", "")
+        WriteDoc(sProj, "Pr1/АБВ.400 Плита.m3d", "")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
+        SelectItem(frm.lvL, "АБВ.200 Опора.m3d")
+        frm.lvL.Items.Cast(Of ListViewItem).Single(Function(i) i.Name.EndsWith("АБВ.400 Плита.m3d")).Selected = True
+        frm.mnuFileFnToObNa.PerformClick()
+        Assert.Contains("Наименование=Опора", File.ReadAllLines(Path.Combine(sProj, "Pr1", "АБВ.200 Опора.m3d")))
+        Assert.Contains("Наименование=Плита", File.ReadAllLines(Path.Combine(sProj, "Pr1", "АБВ.400 Плита.m3d")))
     End Sub
 
     <Fact>
@@ -72,6 +86,8 @@ Public Class ReferenceTests
         Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))
         Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "asm.a3d")))
         Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "part1.cdw")))
+        ' Name and properties now agree: no mark.
+        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("АБВ.101 Деталь1.m3d") AndAlso i.SubItems(6).Text = "АБВ.101 Деталь1")
     End Sub
 
 End Class

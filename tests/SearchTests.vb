@@ -6,9 +6,12 @@ Public Class SearchTests
 
     <Fact>
     Public Sub SearchShowsContainersOfAPartAndReferencesOfAnAssembly()
-        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder())
+        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder(), "ShowContainersBySelFolder", "1")
         SelectItem(frm.lvL, "part1.m3d")
         Assert.Equal({"asm.a3d", "part1.cdw"}, Names(frm.lvCons).OrderBy(Function(s) s))
+        ' A selected folder shows the containers of its files.
+        SelectItem(frm.lvL, "Sub")
+        Assert.Equal({"asm.a3d"}, Names(frm.lvCons))
         SelectItem(frm.lvL, "asm.a3d")
         Assert.Equal({"missing.m3d", "part1.m3d", "part2.m3d"}, Names(frm.lvRefs).OrderBy(Function(s) s))
         Assert.Equal({"missing.m3d"}, frm.lvRefs.Items.Cast(Of ListViewItem).Where(Function(i) i.ImageKey.Contains("miss")).Select(Function(i) Path.GetFileName(i.Name)))
@@ -22,11 +25,26 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub FilterBoxHidesDrawingContainers()
-        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder())
+    Public Sub FilterBoxesHideDrawingContainersAndAddThoseOfTheSameName()
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr2/part1.m3d", "Наименование=Другая")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         frm.chkShowCdw.Checked = False
         Assert.Equal({"asm.a3d"}, Names(frm.lvCons))
+        ' Pr2/part1.m3d has no container of its own; the box adds those of Pr1/part1.m3d.
+        frm.chkConsWithFileName.Checked = True
+        SelectItem(frm.lvR, "part1.m3d")
+        Assert.Equal({"asm.a3d"}, Names(frm.lvCons))
+    End Sub
+
+    <Fact>
+    Public Sub DesignerColumnIsFilledWhenSwitchedOn()
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr1/part1.m3d", "Обозначение=АБВ.101", "Наименование=Деталь1", "Разработал=Иванов")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj, "ShowDesigner", "0")
+        frm.tsbDesi.PerformClick()
+        Assert.Equal("Иванов", frm.lvL.Items.Cast(Of ListViewItem).Single(Function(i) i.Name.EndsWith("part1.m3d")).SubItems(9).Text)
     End Sub
 
     <Fact>

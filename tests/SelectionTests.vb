@@ -29,4 +29,16 @@ Public Class SelectionTests
         Assert.Equal("refsnoreplaceable", frm.lvCons.Columns(0).ImageKey)
     End Sub
 
+    <Fact>
+    Public Sub ReplaceCheckOnAnEmptyContainersListLeavesTheFileCommands()
+        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder())
+        SelectItem(frm.lvL, "part1.m3d")
+        ' The filter boxes leave its containers list empty.
+        frm.chkShowA3d.Checked = False
+        frm.chkShowCdw.Checked = False
+        frm.mnuCmdReplaceCheck.PerformClick()
+        SelectItem(frm.lvL, "asm.a3d")
+        Assert.True(frm.mnuFileRename.Enabled)
+    End Sub
+
 End Class

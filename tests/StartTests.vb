@@ -13,6 +13,30 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub WindowOpensWhereItWasLeft()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "StartInCenter", "0", "WindowLocationAndSize", "Normal;60;40;500;400")
+        Assert.Equal(New Drawing.Point(60, 40), frm.Location)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsPathBoxChangesTheRootAndItsProjectLists()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj)
+        Dim oKeyUp As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' An empty box and Enter put the current root back.
+        frm.tstbProjectsPath.Text = ""
+        oKeyUp.Invoke(frm.tstbProjectsPath.TextBox, {New KeyEventArgs(Keys.Enter)})
+        Assert.Equal(sProj, frm.tstbProjectsPath.Text)
+        ' A new root: both lists hold its projects, and picking one opens it.
+        frm.tstbProjectsPath.Text = Path.Combine(sProj, "Pr1")
+        oKeyUp.Invoke(frm.tstbProjectsPath.TextBox, {New KeyEventArgs(Keys.Enter)})
+        Assert.Equal({"Sub"}, frm.cbPjL.Items.Cast(Of String).Skip(1))
+        Assert.Equal({"Sub"}, frm.cbPjR.Items.Cast(Of String).Skip(1))
+        frm.cbPjR.SelectedIndex = 1
+        Assert.Equal(Path.Combine(sProj, "Pr1", "Sub"), frm.lvR.Items(0).Name)
+    End Sub
+
+    <Fact>
     Public Sub ExitWritesBothSessionLines()
         Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder())
         frm.mnuFileExit.PerformClick()

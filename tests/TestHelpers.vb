@@ -32,6 +32,8 @@ Public Module TestHelpers
     Public Function StartMainForm(ByVal sProj As String, ByVal ParamArray arrSettings() As String) As SyneTro.frmMain
         ' The program keeps its settings under the product name of the running application.
         Dim sAppName As String = SyneTro.My.MyProject.Application.Info.ProductName
+        ' The program that ran before has ended (its closing saves the window) before these are set.
+        If SyneTro.My.MyProject.Forms.frmMain IsNot Nothing AndAlso SyneTro.My.MyProject.Forms.frmMain.Visible Then SyneTro.My.MyProject.Forms.frmMain.Close()
         Try
             DeleteSetting(sAppName)
         Catch ex As Exception
