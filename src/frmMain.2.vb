@@ -118,15 +118,18 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' The projects of gsProjectsPath: mArrProjectPaths and both project combos, the root first.
+    ''' Emptying a combo is no choice of the user's, so it refills no panel.
     ''' </summary>
     Private Sub ProjectListsFill()
         mArrProjectPaths = IO.Directory.GetDirectories(gsProjectsPath)
         Array.Sort(mArrProjectPaths, CaseInsensitiveComparer.Default)
+        mbSelectProject = True
         For Each cbPj As ComboBox In New ComboBox() {cbPjL, cbPjR}
             cbPj.Items.Clear()
             cbPj.Items.Add(IO.Path.GetFileName(gsProjectsPath))
             cbPj.Items.AddRange(mArrProjectPaths.Select(Function(s) IO.Path.GetFileName(s)).ToArray)
         Next
+        mbSelectProject = False
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

@@ -366,6 +366,30 @@ Partial Public Class frmMain
             End If
         Next
 
+        If arrFfnSrcDest IsNot Nothing Then
+            ' Trims the pair table to the n pairs actually filled.
+            ReDim Preserve arrFfnSrcDest(1, n - 1)
+        End If
+
+        Dim ffnSrc As String = ""
+        Dim ffnDest As String = ""
+
+        Dim ns As String = ""
+
+        ' With "Заменить ссылки" each copy's references to files copied in this run (as the search
+        ' found them in its source) are replaced by those copies.
+        If mbProjCopyRepRef Then
+            For i = 0 To n - 1
+                For j = 0 To gConRef.GetUpperBound(1)
+                    If Not gConRef(0, j).Equals(arrFfnSrcDest(0, i), StringComparison.CurrentCultureIgnoreCase) Then Continue For
+                    For k = 0 To n - 1
+                        ffnSrc = arrFfnSrcDest(0, k) : ffnDest = arrFfnSrcDest(1, k)
+                        If gConRef(1, j).Equals(ffnSrc, StringComparison.CurrentCultureIgnoreCase) Then ReferencesReplaced(arrFfnSrcDest(1, i), ffnSrc, ffnDest, False, mbUncheckReadOnly)
+                    Next
+                Next
+            Next
+        End If
+
         Dim CurPanel As ListView = Nothing
         Dim CurComb As ComboBox = Nothing
         ' The first panel whose HideSelection is True is the one whose combo gets switched to the
@@ -394,30 +418,6 @@ Partial Public Class frmMain
             End If
         Next
 
-
-        If arrFfnSrcDest IsNot Nothing Then
-            ' Trims the pair table to the n pairs actually filled.
-            ReDim Preserve arrFfnSrcDest(1, n - 1)
-        End If
-
-        Dim ffnSrc As String = ""
-        Dim ffnDest As String = ""
-
-        Dim ns As String = ""
-
-        ' With "Заменить ссылки" each copy's references to files copied in this run (as the search
-        ' found them in its source) are replaced by those copies.
-        If mbProjCopyRepRef Then
-            For i = 0 To n - 1
-                For j = 0 To gConRef.GetUpperBound(1)
-                    If Not gConRef(0, j).Equals(arrFfnSrcDest(0, i), StringComparison.CurrentCultureIgnoreCase) Then Continue For
-                    For k = 0 To n - 1
-                        ffnSrc = arrFfnSrcDest(0, k) : ffnDest = arrFfnSrcDest(1, k)
-                        If gConRef(1, j).Equals(ffnSrc, StringComparison.CurrentCultureIgnoreCase) Then ReferencesReplaced(arrFfnSrcDest(1, i), ffnSrc, ffnDest, False, mbUncheckReadOnly)
-                    Next
-                Next
-            Next
-        End If
 
 EndOfSub:
         Cursor = Cursors.Default

@@ -227,6 +227,7 @@ ExitProc:
                 ' the designation and title, and SubItems(1).Tag holds the extension.
                 If .Name.Equals(ffn, System.StringComparison.CurrentCultureIgnoreCase) Then
                     .SubItems(6).Text = ObozNaimForListView(ffn, CStr(.SubItems(1).Tag), sNewObNa)
+                    .SubItems(6).ForeColor = IIf(ListViewItemForeColor(ffn, CStr(.SubItems(1).Tag), sNewObNa) = Color.Blue, Color.Blue, .ForeColor)
                     .SubItems(2).Text = sSize
                     .SubItems(3).Text = sDate
                 End If

@@ -553,6 +553,13 @@ DoubleContinue:
             .SubItems(4).Text = arrF(4, i)
             .SubItems(5).Text = arrF(5, i)
             .SubItems(6).Text = ObozNaimForListView(arrF(F_PATH, i), arrF(1, i), arrF(6, i))
+            ' The columns keep the row's colour and font, but a designation and name that differ
+            ' from the file name show blue.
+            .UseItemStyleForSubItems = False
+            For Each oSubItem As ListViewItem.ListViewSubItem In .SubItems
+                oSubItem.ForeColor = .ForeColor : If .Font.Bold Then oSubItem.Font = .Font
+            Next
+            If ListViewItemForeColor(arrF(F_PATH, i), arrF(1, i), arrF(6, i)) = Color.Blue Then .SubItems(6).ForeColor = Color.Blue
 
             .Name = arrF(F_PATH, i)
             .ToolTipText = arrF(F_PATH, i)

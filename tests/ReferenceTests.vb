@@ -46,8 +46,8 @@ Public Class ReferenceTests
         Dim arrLines() As String = File.ReadAllLines(Path.Combine(sProj, "Pr1", "part1.m3d"))
         Assert.Contains("Обозначение=АБВ.001", arrLines)
         Assert.Contains("Наименование=Корпус", arrLines)
-        ' The file's name differs from its designation and name: marked.
-        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d") AndAlso i.SubItems(6).Text = "• АБВ.001 Корпус")
+        ' The file's name differs from its designation and name: marked and blue.
+        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("part1.m3d") AndAlso i.SubItems(6).Text = "• АБВ.001 Корпус" AndAlso i.SubItems(6).ForeColor = Drawing.Color.Blue)
     End Sub
 
     <Fact>
@@ -87,7 +87,7 @@ Public Class ReferenceTests
         Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "asm.a3d")))
         Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "part1.cdw")))
         ' Name and properties now agree: no mark.
-        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("АБВ.101 Деталь1.m3d") AndAlso i.SubItems(6).Text = "АБВ.101 Деталь1")
+        Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("АБВ.101 Деталь1.m3d") AndAlso i.SubItems(6).Text = "АБВ.101 Деталь1" AndAlso i.SubItems(6).ForeColor <> Drawing.Color.Blue)
     End Sub
 
 End Class
