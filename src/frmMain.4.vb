@@ -534,8 +534,9 @@ Partial Public Class frmMain
                 'Если одна папка
                 With PanelOther(lvFocused)
                     ' Remembers the other panel's scroll position and selected or focused item so
-                    ' the refill does not move the view.
-                    Dim iTopIndex As Integer = .TopItem.Index
+                    ' the refill does not move the view. Mono gives no top item while the list
+                    ' is scrolled sideways: then there is no top row to keep (-1).
+                    Dim iTopIndex As Integer = If(.TopItem Is Nothing, -1, .TopItem.Index)
                     Dim sSelectedName As String = ""
                     If .SelectedItems.Count > 0 Then
                         sSelectedName = .SelectedItems(0).Name
@@ -554,10 +555,12 @@ Partial Public Class frmMain
 
                     ' Scrolling to the last item and then back to iTopIndex leaves the former top
                     ' row at the top of the view rather than at the bottom.
-                    With .Items
-                        .Item(.Count - 1).EnsureVisible()
-                        .Item(iTopIndex).EnsureVisible()
-                    End With
+                    If iTopIndex >= 0 Then
+                        With .Items
+                            .Item(.Count - 1).EnsureVisible()
+                            .Item(iTopIndex).EnsureVisible()
+                        End With
+                    End If
                     If sSelectedName.Length > 0 Then
                         .Items(sSelectedName).Focused = True
                         .Items(sSelectedName).Selected = True

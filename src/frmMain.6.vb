@@ -676,8 +676,13 @@ ExitProc:
         End Select
 
         ' The top item is remembered so the scroll position can be restored after refilling.
-        eh = lv.TopItem.Index
-        sTopItem = lv.TopItem.Name
+        ' Mono gives none while the list is scrolled sideways: eh = idx then restores no top row.
+        If lv.TopItem Is Nothing Then
+            eh = idx
+        Else
+            eh = lv.TopItem.Index
+            sTopItem = lv.TopItem.Name
+        End If
 
         With lvItem
             sOldEntry = .Name

@@ -662,7 +662,8 @@ Exit_:
     ff = "" : tt = ""
     If Not lvPanel.HideSelection AndAlso lvPanel.Items.Count > 0 Then
       If lvPanel.FocusedItem IsNot Nothing Then ff = lvPanel.FocusedItem.Name Else If lvPanel.SelectedItems.Count > 0 Then ff = lvPanel.SelectedItems(0).Name
-      tt = lvPanel.TopItem.Name
+      ' Mono gives no top item while the list is scrolled sideways: then there is no top row to keep.
+      If lvPanel.TopItem IsNot Nothing Then tt = lvPanel.TopItem.Name
     End If
 
     SelectProject(sDir, lvPanel)

@@ -2898,6 +2898,7 @@ Partial Class frmMain
         Me.tsbUserStop.Name = "tsbUserStop"
         Me.tsbUserStop.Size = New System.Drawing.Size(28, 28)
         Me.tsbUserStop.ToolTipText = "Отказ от поиска ссылок"
+        Me.tsbUserStop.Visible = False
         '
         'tsbSepa0
         '

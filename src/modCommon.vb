@@ -368,7 +368,7 @@ Module modCommon
     End Function
 
     Public Function MsgExcl(ByVal sText As String, Optional ByVal mbb As MessageBoxButtons = MessageBoxButtons.OK) As DialogResult
-        Return MessageBox.Show(sText, "Брагин Коммандер 3 " & gsAppVer, mbb, MessageBoxIcon.Exclamation)
+        Return EscAsNo(MessageBox.Show(sText, "Брагин Коммандер 3 " & gsAppVer, mbb, MessageBoxIcon.Exclamation), mbb)
     End Function
 
     Public Function MsgInfo(ByVal sText As String, Optional ByVal mbb As MessageBoxButtons = MessageBoxButtons.OK) As DialogResult
@@ -376,7 +376,15 @@ Module modCommon
     End Function
 
     Public Function MsgQues(ByVal sText As String, Optional ByVal mbb As MessageBoxButtons = MessageBoxButtons.OK) As DialogResult
-        Return MessageBox.Show(sText, "Брагин Коммандер 3 " & gsAppVer, mbb, MessageBoxIcon.Question)
+        Return EscAsNo(MessageBox.Show(sText, "Брагин Коммандер 3 " & gsAppVer, mbb, MessageBoxIcon.Question), mbb)
+    End Function
+
+    ''' <summary>
+    ''' Esc on a Yes/No box: Mono answers Cancel, where Windows' Yes/No box ignores Esc; it reads as No.
+    ''' </summary>
+    Private Function EscAsNo(ByVal dr As DialogResult, ByVal mbb As MessageBoxButtons) As DialogResult
+        If mbb = MessageBoxButtons.YesNo AndAlso dr = DialogResult.Cancel Then Return DialogResult.No
+        Return dr
     End Function
 
     Public Sub MsgExce(ByVal sSubName As String, Optional ByVal ex As Exception = Nothing)

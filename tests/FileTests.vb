@@ -99,6 +99,26 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub PanelsScrolledSidewaysAreRefreshedAndTakeARenameAndANewFolder()
+        Dim sProj As String = NewProjectsFolder()
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj, "LastDirRight", "/Pr1")
+        ScrollSideways(frm.lvL)
+        ScrollSideways(frm.lvR)
+        Assert.Null(frm.lvL.TopItem)
+        frm.mnuCmdRefresh.PerformClick()
+        SelectItem(frm.lvL, "part1.m3d")
+        ScrollSideways(frm.lvL)
+        Answer("part9")
+        frm.mnuFileRename.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part9.m3d")))
+        ' Both panels show Pr1: the other one, scrolled, lists the new folder too.
+        ScrollSideways(frm.lvR)
+        Answer("Новая")
+        frm.mnuFileMakeDir.PerformClick()
+        Assert.Contains(frm.lvR.Items.Cast(Of ListViewItem), Function(i) i.Text = "Новая")
+    End Sub
+
+    <Fact>
     Public Sub OnlyAFileThatNothingUsesIsDeleted()
         Dim sProj As String = NewProjectsFolder()
         WriteDoc(sProj, "Pr1/free.m3d", "Наименование=Свободная")
@@ -115,6 +135,48 @@ Public Class FileTests
         frm.mnuFileDelete.PerformClick()
         Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "free.m3d")))
         Assert.DoesNotContain(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("free.m3d"))
+    End Sub
+
+    <Fact>
+    Public Sub EscOnADeleteQuestionKeepsTheFileAndTheBackups()
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr1/free.m3d", "Наименование=Свободная")
+        WriteDoc(sProj, "Pr1/asm.bak", "")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
+        ' No answer closes the Yes/No box as Esc does here, with Cancel.
+        SelectItem(frm.lvL, "free.m3d")
+        frm.mnuFileDelete.PerformClick()
+        frm.mnuCmdBackupAllDel.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "free.m3d")))
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "asm.bak")))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingToTheRecycleBinMovesFileAndFolderIntoTheTrash()
+        Dim sProj As String = NewProjectsFolder()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", sProj & "-data")
+        Dim sTrash As String = Path.Combine(sProj & "-data", "Trash")
+        WriteDoc(sProj, "Pr1/Эскиз.frw", "1")
+        WriteDoc(sProj, "Pr2/Эскиз.frw", "2")
+        Directory.CreateDirectory(Path.Combine(sProj, "Pr1", "Пустая"))
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj, "SendToRecycleBin", "1")
+        For Each sName As String In {"Эскиз.frw", "Пустая"}
+            SelectItem(frm.lvL, sName)
+            Answer(DialogResult.Yes)
+            frm.mnuFileDelete.PerformClick()
+            Dim sWas As String = Path.Combine(sProj, "Pr1", sName)
+            Assert.False(File.Exists(sWas) OrElse Directory.Exists(sWas))
+            Assert.DoesNotContain(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name = sWas)
+            Assert.Contains(sWas, File.ReadAllLines(Directory.GetFiles(ZendeTecFolder, "*.log").Single).Last)
+            ' The trash keeps the path escaped as in URLs.
+            Assert.Contains("Path=" & String.Join("/", sWas.Split("/"c).Select(AddressOf Uri.EscapeDataString)), File.ReadAllText(Path.Combine(sTrash, "info", sName & ".trashinfo")))
+        Next
+        Assert.True(Directory.Exists(Path.Combine(sTrash, "files", "Пустая")))
+        ' A second file of the same name takes another free name in the trash.
+        SelectItem(frm.lvR, "Эскиз.frw")
+        Answer(DialogResult.Yes)
+        frm.mnuFileDelete.PerformClick()
+        Assert.Equal({"1", "2"}, Directory.GetFiles(Path.Combine(sTrash, "files"), "Эскиз*.frw").Select(Function(f) File.ReadAllText(f).Trim).OrderBy(Function(t) t))
     End Sub
 
     <Fact>

@@ -18,6 +18,17 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub StopButtonShowsOnlyDuringASearchAndStopsIt()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1", "LastActivePanelName", "lvL")
+        Assert.False(frm.tsbUserStop.Visible)
+        ' Pressed as soon as it shows, it stops that search.
+        AddHandler frm.tsbUserStop.VisibleChanged, Sub() If frm.tsbUserStop.Available Then frm.tsbUserStop.PerformClick()
+        frm.mnuCmdFindRefs.PerformClick()
+        Assert.Equal("Остановлено пользователем", gDialogTexts.Single)
+        Assert.False(frm.tsbUserStop.Visible)
+    End Sub
+
+    <Fact>
     Public Sub SearchRunsRightAfterLoadWhenSet()
         Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1", "FindAfterLoad", "1")
         SelectItem(frm.lvL, "part1.m3d")

@@ -18,6 +18,8 @@ Public Module TestHelpers
         WriteDoc(sProj, "Pr1/Sub/part2.m3d", "Обозначение=АБВ.102", "Наименование=Деталь2")
         WriteDoc(sProj, "Pr1/part1.cdw", "Обозначение=АБВ.101", "Наименование=Деталь1", "Ссылка=" & sProj & "/Pr1/part1.m3d")
         If Directory.Exists(ZendeTecFolder) Then Directory.Delete(ZendeTecFolder, True)
+        ' Answers left over from an earlier test go; a test may answer its start-up question next.
+        mQueueAnswers.Clear()
         Return sProj
     End Function
 
@@ -63,7 +65,6 @@ Public Module TestHelpers
         ' A new process of the program starts with these as the module sets them.
         SyneTro.modCommon.gbAppExit = False
         SyneTro.modCommon.gbModeReadOnly = False
-        mQueueAnswers.Clear()
         gDialogTexts.Clear()
         mTimerDialogs.Start()
         Dim frm As SyneTro.frmMain = SyneTro.My.MyProject.Forms.frmMain
@@ -121,6 +122,16 @@ Public Module TestHelpers
         Dim lvi As ListViewItem = lv.Items.Cast(Of ListViewItem).First(Function(i) Path.GetFileName(i.Name.Replace("\", "/")) = sName)
         lvi.Selected = True
         lvi.Focused = True
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Scrolls a panel right to the end of its columns, as its horizontal scroll bar does (Mono's
+    ''' ListView keeps that bar in h_scroll).
+    ''' </summary>
+    Public Sub ScrollSideways(ByVal lv As ListView)
+        Dim sb As ScrollBar = CType(GetType(ListView).GetField("h_scroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lv), ScrollBar)
+        sb.Value = sb.Maximum - sb.LargeChange + 1
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
