@@ -525,6 +525,7 @@ ExitProc:
 
         Dim lv As ListView = Nothing, s As String = "", ffn As String = ""
         If Not ListViewFocused(lv, s, Nothing, ffn) Then Exit Sub
+        If lv.SelectedItems.Count = 0 Then Exit Sub
         Dim idx As Integer = lv.SelectedItems(0).Index
 
         If FileExists(ffn, False) Then

@@ -559,7 +559,7 @@ DoubleContinue:
             For Each oSubItem As ListViewItem.ListViewSubItem In .SubItems
                 oSubItem.ForeColor = .ForeColor : If .Font.Bold Then oSubItem.Font = .Font
             Next
-            If ListViewItemForeColor(arrF(F_PATH, i), arrF(1, i), arrF(6, i)) = Color.Blue Then .SubItems(6).ForeColor = Color.Blue
+            If ListViewItemForeColor(arrF(F_PATH, i), arrF(1, i), If(arrF(6, i), NS)) = Color.Blue Then .SubItems(6).ForeColor = Color.Blue
 
             .Name = arrF(F_PATH, i)
             .ToolTipText = arrF(F_PATH, i)

@@ -417,6 +417,8 @@ Module modWorkWithFiles
                             If arrFilesListLast(iKoFilePos).IndexOf(S1_AST_S1) > ZERO Then
                                 Exit For
                             End If
+                            ' The lines of a deleted file are left empty (UpdateArrayFilesListNew); they are dropped.
+                            If arrFilesListLast(iKoFilePos).Length = 0 Then Continue For
 
                             If arrFilesListLast(iKoFilePos).IndexOf(S2_PNUM_S1) = ZERO Then
                                 sbOb.Remove(ZERO, sbOb.Length)

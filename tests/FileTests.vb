@@ -122,7 +122,12 @@ Public Class FileTests
     Public Sub OnlyAFileThatNothingUsesIsDeleted()
         Dim sProj As String = NewProjectsFolder()
         WriteDoc(sProj, "Pr1/free.m3d", "Наименование=Свободная")
-        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
+        ' Right after start-up F8 in a panel with nothing selected does nothing.
+        Dim frm As SyneTro.frmMain = StartMainForm(sProj, "LastDirLeft", "/Pr1")
+        frm.lvL.Focus() : frm.lvL.SelectedItems.Clear()
+        frm.mnuFileDelete.PerformClick()
+        Assert.Equal(4, Directory.GetFiles(Path.Combine(sProj, "Pr1")).Length)
+        frm.mnuCmdFindRefs.PerformClick()
         SelectItem(frm.lvL, "part1.m3d")
         frm.mnuFileDelete.PerformClick()
         Assert.True(File.Exists(Path.Combine(sProj, "Pr1", "part1.m3d")))

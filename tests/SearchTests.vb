@@ -75,4 +75,21 @@ Public Class SearchTests
         Assert.DoesNotContain("part1.cdw", Names(frm.lvCons))
     End Sub
 
+    <Fact>
+    Public Sub SearchAfterADeleteReadsTheCacheTheDeleteWrote()
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr1/free.cdw", "Наименование=Свободный")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
+        ' In the cache the drawing's lines follow asm.a3d's block.
+        SelectItem(frm.lvL, "free.cdw")
+        Answer(DialogResult.Yes)
+        frm.mnuFileDelete.PerformClick()
+        gDialogTexts.Clear()
+        frm.mnuCmdFindRefs.PerformClick()
+        Assert.Empty(gDialogTexts)
+        SelectItem(frm.lvL, "part1.m3d")
+        Assert.Contains("asm.a3d", Names(frm.lvCons))
+        Assert.DoesNotContain("free.cdw", File.ReadAllText(SyneTro.modWorkWithFiles.FullPathListRefs))
+    End Sub
+
 End Class
