@@ -392,8 +392,9 @@ Module modWorkWithFiles
 
                 ' Stopping here leaves the Sub before the arrays are trimmed and sorted and before
                 ' the cache is written. arrCons and arrRefs keep their full size with Nothing
-                ' tails, and sSearchResult is left unchanged.
-                If UserStop() Then Exit Sub
+                ' tails, and sSearchResult is left unchanged. gArrFilesListNew ends at its last
+                ' line written, so a block is read to its end as after a whole search.
+                If UserStop() Then ReDim Preserve gArrFilesListNew(iObjNewCell) : Exit Sub
                 '********************************************************************************************* Контейнеры ***************
                 sbOb.Remove(0, sbOb.Length)
                 sbRef.Remove(0, sbRef.Length)
@@ -564,7 +565,7 @@ Module modWorkWithFiles
 
                 MainStatus("", "")
 
-                If UserStop() Then Exit Sub
+                If UserStop() Then ReDim Preserve gArrFilesListNew(iObjNewCell) : Exit Sub
             Next iKoFile
 
             ' Both lists are sorted case-insensitively only after the loop. RefToArray and the

@@ -29,6 +29,19 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub RefreshAfterAStoppedSearchListsEveryFile()
+        Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1", "LastActivePanelName", "lvL")
+        ' Stopped once part1.m3d's line is written, after the two files before it.
+        AddHandler frm.lblStatus.TextChanged, Sub() If frm.lblStatus.Text.Contains("part1.m3d") Then frm.BeginInvoke(Sub() frm.tsbUserStop.PerformClick())
+        frm.mnuCmdFindRefs.PerformClick()
+        Assert.Equal("Остановлено пользователем", gDialogTexts.Single)
+        gDialogTexts.Clear()
+        frm.mnuCmdRefresh.PerformClick()
+        Assert.Empty(gDialogTexts)
+        Assert.Equal(3, frm.lvL.Items.Cast(Of ListViewItem).Count(Function(i) File.Exists(i.Name)))
+    End Sub
+
+    <Fact>
     Public Sub SearchRunsRightAfterLoadWhenSet()
         Dim frm As SyneTro.frmMain = StartMainForm(NewProjectsFolder(), "LastDirLeft", "/Pr1", "FindAfterLoad", "1")
         SelectItem(frm.lvL, "part1.m3d")
