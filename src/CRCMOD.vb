@@ -69,12 +69,17 @@ Module CRCMOD
                 crc = crc Xor crc32Table(Index)
             Next
             IsRead = MsgStream2.Read(Buffer, 0, ToRead)
+            If Err.Number <> 0 Then Exit Do
         Loop
+
+        ' A file that could not be opened or read to its end has no checksum: Nothing is returned.
+        If Err.Number <> 0 Then MsgStream2.Close() : Exit Function
 
         ' Конвертируем полученное значение в строку
         Crc32File = Not crc
-        ' Hex drops leading zeros, so &H00ABCDEF gives "ABCDEF", not eight digits.
-        Crc32File = Hex(Crc32File)
+        ' Hex drops leading zeros, so &H00ABCDEF gives "ABCDEF", not eight digits. The text is
+        ' read back as an Integer, so a value with the high bit set keeps its eight digits.
+        Crc32File = Hex(CInt(Crc32File))
         Crc32File = UCase(Crc32File)
 
         ' Закрываем за собой файл

@@ -53,8 +53,8 @@ Partial Public Class frmMain
             Dim i As Integer = _
                 Split(msProjCopyDestPath, "\").GetUpperBound(0) - _
                 Split(gsProjectsPath, "\").GetUpperBound(0)
+            ' A deeper folder is refused like one outside the root; the folder itself stays.
             If i > 1 Then
-                Directory.Delete(msProjCopyDestPath)
                 q = True
                 msProjCopyDestPath _
                 = GetSetting(gsAppName, "Settings", PROJ_COPY_DEST_PATH, "Не задано")

@@ -172,6 +172,10 @@ Partial Public Class frmMain
         popupFileCopyPath.Enabled = False
         mnuFileCopyObNa.Enabled = False
         popupFileCopyObNa.Enabled = False
+        mnuFileFnToObNa.Enabled = False
+        popupFileFnToObNa.Enabled = False
+        mnuFileFnToNa.Enabled = False
+        popupFileFnToNa.Enabled = False
         mnuFileChangeObNa.Enabled = False
         popupFileChangeObNa.Enabled = False
         mnuFileChangeNa.Enabled = False
@@ -577,9 +581,10 @@ Partial Public Class frmMain
 
             .Text = "       " & sLabelText
             Try
-                ' Tries the panel image list first, then the containers/references list. If both
-                ' fail, the label keeps its previous image.
-                .Image = ilPanels.Images(sImageKey)
+                ' Tries the panel image list first, then the containers/references list; a key
+                ' missing from a list gives Nothing there. If neither holds it, the label shows no
+                ' image.
+                .Image = If(ilPanels.Images(sImageKey), ilConsRefs.Images(sImageKey))
             Catch ex As Exception
                 Try
                     .Image = ilConsRefs.Images(sImageKey)
@@ -594,7 +599,7 @@ Partial Public Class frmMain
 
             .Text = "       " & sLabelText
             Try
-                .Image = ilPanels.Images(sImageKey)
+                .Image = If(ilPanels.Images(sImageKey), ilConsRefs.Images(sImageKey))
             Catch ex As Exception
                 Try
                     .Image = ilConsRefs.Images(sImageKey)
@@ -694,23 +699,26 @@ Partial Public Class frmMain
         lvCons.Visible = False
         lvRefs.Visible = False
 
-        FillingListViewConsOrRefs(lvCons)
-        FillingListViewConsOrRefs(lvRefs)
+        ' A fill that fails still gives back the lists, the window and the cursor.
+        Try
+            FillingListViewConsOrRefs(lvCons)
+            FillingListViewConsOrRefs(lvRefs)
+        Finally
+            With lvCons
+                .Visible = True
+                .EndUpdate()
+            End With
+            With lvRefs
+                .Visible = True
+                .EndUpdate()
+            End With
 
-        With lvCons
-            .Visible = True
-            .EndUpdate()
-        End With
-        With lvRefs
-            .Visible = True
-            .EndUpdate()
-        End With
+            Me.Refresh()
 
-        Me.Refresh()
+            LockWindowUpdate(0)
 
-        LockWindowUpdate(0)
-
-        If bCursorWasNormal Then Me.Cursor = Cursors.Default
+            If bCursorWasNormal Then Me.Cursor = Cursors.Default
+        End Try
 
     End Sub
 
@@ -886,6 +894,8 @@ Partial Public Class frmMain
                 mbRefsReplaceable = False
             End If
 
+            ' The check saved the replaceable containers; their count is returned.
+            ReplaceCheck = iContainersChecked
             If ReplaceCheck > 0 Then FileWriteProjectsPathTXT()
             mbReplaceCheck = False
 

@@ -81,9 +81,6 @@ Partial Public Class frmMain
                     ' file's date and size. ObNaToLvToArr needs the old key to find the entry.
                     s = DateSizePath(fda, "")
                     If ObNaToProp(fda, sNewObNa, bOnlyNa) Then
-                        ' A stop request here comes after the document has been written, so its
-                        ' lists and log are not updated.
-                        If UserStop() Then GoTo ExitProc
                         ObNaToLvToArr(fda, sNewObNa, s)
                         If sNewObNa.Length = 0 Then
                             FileLogAppend("Удаление PN   " & fda)
@@ -112,10 +109,13 @@ Partial Public Class frmMain
                 End Try
             Loop
             lvItem.ImageKey = sIcon
+            ' A stop request ends the batch once the document written has its lists and log
+            ' updated.
+            If UserStop() Then Exit For
 
         Next lvItem
 
-        ' The project list file is written once after the loop, and also after Abort.
+        ' The project list file is written once after the loop, and also after Abort or a stop.
         FileWriteProjectsPathTXT()
 ExitProc:
         Cursor = Cursors.Default
@@ -294,7 +294,7 @@ ExitProc:
 
             Select Case True
                 Case bObToFn : sObNa = sObNa.Substring(0, i) & sOboz
-                Case bNaToFn : sObNa = sObNa.Substring(i + 1)
+                Case bNaToFn : sObNa = sNa
             End Select
 
         End If
@@ -309,11 +309,11 @@ ExitProc:
         Dim s As String = Path.GetExtension(ffn)
         Dim sNcOnly As String = Path.GetFileNameWithoutExtension(ffn)
         Dim sSqrBr As String = ""
-        ' A trailing bracketed suffix of the old name is kept. With no suffix, TrimStart leaves no
-        ' trailing space.
+        ' A trailing bracketed suffix of the old name is kept after a space. With no suffix,
+        ' TrimEnd leaves no trailing space.
         If sNcOnly Like "*[[]*[]]" Then _
             sSqrBr = sNcOnly.Substring(sNcOnly.LastIndexOf("["))
-        Return sFN & (" " & sSqrBr).TrimStart
+        Return sFN & (" " & sSqrBr).TrimEnd
 
     End Function
 
@@ -725,6 +725,7 @@ ExitProc:
                     sNewEntry & vbCrLf & _
                     "уже существует", _
                     MessageBoxButtons.OK)
+            bCopied = False
         Else
             '-- попробуем оставить объект в текущей панельке... ------------
             If sOldEntry.Equals(sNewEntry, StringComparison.CurrentCultureIgnoreCase) Then Return False
@@ -887,8 +888,9 @@ ExitProc:
             ElseIf bOneFold Then
                 saErrNa = Directory.GetFiles(sfn, "*.*", SearchOption.AllDirectories)
                 ub = saErrNa.GetUpperBound(0)
-                ' A folder is moved only when it and its subfolders contain no files at all.
-                If ub < 0 Then Directory.Move(sfn, dfn)
+                ' A folder is moved only when it and its subfolders contain no files at all;
+                ' otherwise nothing is moved and the move counts as failed.
+                If ub < 0 Then Directory.Move(sfn, dfn) Else bMoveRename = False
 
             End If
 

@@ -131,7 +131,7 @@ Partial Public Class frmMain
 
   ''' <summary>
   ''' Returns the number of list rows switched to the new reference. It returns -1 when only the
-  ''' specification was updated or a row has no name, and 0 when nothing was replaced or everything
+  ''' specification was updated, and 0 when nothing was replaced, a row has no name, or everything
   ''' was restored.
   ''' </summary>
   Private Function ReferencesReplace(ffnRefOld As String, ffnRefNew As String) As Integer
@@ -193,7 +193,9 @@ Partial Public Class frmMain
 
         ffn = lwi.Name
         'Путь к контейнеру ffn, который в данный момент в коде ссылается на заменяемый контейнер
-        If ffn.Length = 0 Then ReferencesReplace = -1 : Exit Function
+        ' A row without a name ends the run like a failed one: the containers changed so far are
+        ' restored and the backups deleted.
+        If ffn.Length = 0 Then ReferencesReplace = 0 : Exit For
 
         ' EqualItemsUpdate writes every bold row with the same name. A second row of a file
         ' handled already carries the new path and is skipped.

@@ -200,8 +200,9 @@ Partial Public Class frmMain
                     ' non-empty F_PATH, which the sort below relies on.
                     If Not gConRef(nColC_R, i).Length = 0 Then
                         sbFileExt.Length = 0
-                        ' Extension without the dot, e.g. "C:\p\y.a3d" gives "a3d".
-                        sExt = (System.IO.Path.GetExtension(gConRef(nColC_R, i))).Substring(1)
+                        ' Extension without the dot, e.g. "C:\p\y.a3d" gives "a3d"; a path without one
+                        ' gives "".
+                        sExt = (System.IO.Path.GetExtension(gConRef(nColC_R, i))).TrimStart("."c)
                         sbFileExt.Append(sExt)
                         ' Icon key for the refs list: extension, then "base" when the container is
                         ' an m3d, then the column 4 marker (model and STEP files only) and the

@@ -129,10 +129,10 @@ Partial Public Class frmMain
         ' When the program runs from a folder matching the mask, the data and project paths come
         ' from the program folder and the saved ProjectsPath is ignored. For example,
         ' "X:\A\РАЗРАБОТКА\_SOFT\" gives "X:\A\РАЗРАБОТКА\_DATA\" for data and "X:\A\РАЗРАБОТКА\"
-        ' for projects.
+        ' for projects. The folder names match in any letter case, as the mask does.
         If gsAppDir.ToUpper Like MASK_X_RAZRABOTKA_SOFT Then
-            gsPathDATA = gsAppDir.Replace(FOLD_SOFT, FOLD_DATA)
-            gsProjectsPath = gsAppDir.Replace("\_SOFT", "")
+            gsPathDATA = Replace(gsAppDir, FOLD_SOFT, FOLD_DATA, , , CompareMethod.Text)
+            gsProjectsPath = Replace(gsAppDir, "\_SOFT", "", , , CompareMethod.Text)
         End If
         ' A data path that does not exist becomes empty, and a projects path that does not exist
         ' falls back to the program folder, so later code always gets either an existing folder or

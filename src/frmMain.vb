@@ -303,7 +303,7 @@ Partial Public Class frmMain
     Private Const ICON_M3D_A3D As String = "m3da3d"
     Private Const ICON_M3D_M3D As String = "m3dm3d"
     Private Const ICON_A3D_NOKO As String = "a3dnoko"
-    Private Const ICON_T3D_NOKO As String = "a3dnoko"
+    Private Const ICON_T3D_NOKO As String = "t3dnoko"
     Private Const ICON_M3D_NOKO As String = "m3dnoko"
     Private Const ICON_CDW_NOKO As String = "cdwnoko"
     Private Const ICON_FRW_NOKO As String = "frwnoko"

@@ -50,7 +50,7 @@ Module modCommon
     Public Const SYM_COLON As String = ":"
     Public Const SYM_ASTERICS As String = "*"
     Public Const SYM_SEMICOLON As String = ";"
-    Public Const SYM_PLUS As String = ";"
+    Public Const SYM_PLUS As String = "+"
     Public Const QUEST As String = "?"
     Public Const SYM_LT As String = "<"
     Public Const SYM_GT As String = ">"
@@ -127,10 +127,12 @@ Module modCommon
 #Region "Структуры"
     ' Структура с информацией об элементе оболочки Windows
     Public Structure SHFILEINFO
-        Public hIcon As Integer                       ' : дескриптор пиктограммы
+        Public hIcon As IntPtr                        ' : дескриптор пиктограммы
         Public iIcon As Integer                       ' : индекс пиктограммы
         Public dwAttributes As Integer                ' : SFGAO_ flags
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)>
         Public szDisplayName As String                ' : отображаемое имя (или путь)
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=80)>
         Public szTypeName As String                   ' : тип
     End Structure
 #End Region
@@ -202,12 +204,12 @@ Module modCommon
             ffn, _
             0, _
             uInfo, _
-            Len(uInfo), _
+            Runtime.InteropServices.Marshal.SizeOf(uInfo), _
             SHGFI_ICON Or SHGFI_SMALLICON _
             )
 
         'Возвращаем дескриптов иконки
-        Return uInfo.hIcon
+        Return uInfo.hIcon.ToInt32
     End Function
 
 #End Region
@@ -295,7 +297,7 @@ Module modCommon
 
             ' Without an old reference only the entry line changes. Its reference lines stay as
             ' they are.
-            If ffnRefOld.Length = 0 Then Exit Function
+            If ffnRefOld.Length = 0 Then Return True
 
             For i As Integer = iInd + 1 To gArrFilesListNew.GetUpperBound(0)
                 If gArrFilesListNew(i).IndexOf(" * ") > MINUS_1 Then Exit For
@@ -322,6 +324,7 @@ Module modCommon
             Next
         End If
 
+        Return True
     End Function
 
     Public Sub MainStatus(ByVal sStatus As String, Optional ByVal sImageKey As String = NS)
@@ -350,8 +353,10 @@ Module modCommon
         If ffn Is Nothing Then Return ""
         ' Position 0 means the path starts with the projects folder, compared without regard to
         ' case. For "P:\Proj\A\b.cdw" under "P:\Proj" the result is "\A\b.cdw", keeping the
-        ' leading backslash. An empty projects path returns the name unchanged.
-        If ffn.IndexOf((gsProjectsPath), System.StringComparison.CurrentCultureIgnoreCase) = 0 Then
+        ' leading backslash. An empty projects path returns the name unchanged. The projects folder
+        ' must end where a separator follows, so "P:\Proj2\b.cdw" stays whole.
+        If ffn.IndexOf((gsProjectsPath), System.StringComparison.CurrentCultureIgnoreCase) = 0 AndAlso _
+           (ffn.Length = gsProjectsPath.Length OrElse "\/".IndexOf(ffn(gsProjectsPath.Length)) > -1 OrElse gsProjectsPath Like "*[\/]") Then
             Try
                 Return ffn.Substring(gsProjectsPath.Length)
             Catch ex As Exception

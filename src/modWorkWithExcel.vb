@@ -7,9 +7,11 @@ Module modWorkWithExcel
     ' был загружен до вызова процедуры.
     Function ExcelIsOpen(Optional ByVal bVisible As Boolean = False) As Boolean
         On Error Resume Next
-        ' goExcel is cleared first, so this check is always false and every call starts a new
-        ' Excel instance.
-        goExcel = Nothing
+        ' An Excel already held is kept while it answers; one closed meanwhile is dropped, and a
+        ' new instance is started only then.
+        Err.Clear()
+        Dim oWorkbooks As Object = goExcel.Workbooks
+        If Err.Number <> 0 Then goExcel = Nothing
         ExcelIsOpen = Not (goExcel Is Nothing)
         If Not ExcelIsOpen Then
             goExcel = CreateObject(EXCEL_APP)
@@ -37,6 +39,8 @@ Module modWorkWithExcel
             ' columns.
             ObFromExcel = rng.Value
         End With
+        ' The values are copied out, so the workbook is closed without saving.
+        [Object].Close(False)
     End Function
 
     ' Загружает в документ Excel наименования объектов учета

@@ -819,9 +819,10 @@ Module modWorkWithFiles
                         If DirectoryIsEmpty(sObjectForDelete) Then
                             iEmtDirsFound += 1
 
+                            ' The preview lists the first 25 names, and "..." follows the 25th.
                             If iEmtDirsFound < 25 Then
                                 .Append(RelativePath(sObjectForDelete)).Append(vbNewLine)
-                            ElseIf iEmtDirsFound = 20 Then
+                            ElseIf iEmtDirsFound = 25 Then
                                 .Append(RelativePath(sObjectForDelete)).Append(vbNewLine).Append("...")
                             End If
 
@@ -974,7 +975,7 @@ Module modWorkWithFiles
 
         frmMain.Cursor = Cursors.WaitCursor
 
-        If UserStop() Then Return 0
+        If UserStop() Then frmMain.Cursor = Cursors.Default : Return 0
 
         sFilesFound = ""
         iFilesDelete = ZERO
@@ -1224,12 +1225,13 @@ Module modWorkWithFiles
         ' the ten KOMPAS extensions one by one. A three-letter extension pattern such as "*.a3d"
         ' also matches longer extensions that start with those letters.
         If sSearchPattern.Length > ZERO Then
-            Dim arrFiles1() As String = Directory.GetFiles(sPath, sSearchPattern, searchOption)
-
+            ' A missing or unreadable folder is shown and gives Nothing.
             Try
+                Dim arrFiles1() As String = Directory.GetFiles(sPath, sSearchPattern, searchOption)
                 Return arrFiles1
             Catch ex As Exception
                 MsgExce("DirectoryGetFiles", ex)
+                Return Nothing
             End Try
         End If
 
@@ -1733,7 +1735,8 @@ Module modWorkWithFiles
 
         iSecNow = SecondsNow()
 
-        iDeltaTime = iSecNow - iStartTime
+        ' A search that passes midnight adds the day it crossed.
+        iDeltaTime = (iSecNow - iStartTime + 86400) Mod 86400
 
         ' 3725 s gives 62 min, which is 1 h with 2 min and 5 s left: "1 ч 2 мин 5 с". Exactly 0 s
         ' with no minutes is shown as " менее 1 с".

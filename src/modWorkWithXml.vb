@@ -31,8 +31,9 @@ Module modWorkWithXml
         ' Workspace entry is kept, and the first one in the file becomes the template.
         For i As Integer = ellistProjPaths.ChildNodes.Count - 1 To 0 Step -1
             With ellistProjPaths
-                ' Only the first attribute of each entry is checked for the Workspace type.
-                If .ChildNodes(i).Attributes.Count > 0 AndAlso .ChildNodes(i).Attributes(0).InnerText.Trim.Equals(WORKSPACE, StringComparison.CurrentCultureIgnoreCase) Then
+                ' Only the first attribute of each entry is checked for the Workspace type. A
+                ' comment or other node without attributes is removed like any other entry.
+                If .ChildNodes(i).Attributes IsNot Nothing AndAlso .ChildNodes(i).Attributes.Count > 0 AndAlso .ChildNodes(i).Attributes(0).InnerText.Trim.Equals(WORKSPACE, StringComparison.CurrentCultureIgnoreCase) Then
                     oNodeWorkspace = .ChildNodes(i)
                 Else
                     .RemoveChild(.ChildNodes(i))
@@ -87,7 +88,8 @@ Module modWorkWithXml
 
     Private Function DocXmlSave(oDocXml As XmlDocument, Optional bMsg As Boolean = False) As Boolean
         Try
-            oDocXml.Save(oDocXml.BaseURI.Substring(8))
+            ' The file's own path, also for a network share or a path with escaped characters.
+            oDocXml.Save(New Uri(oDocXml.BaseURI).LocalPath)
             Return True
         Catch ex As Exception
             If bMsg Then MsgExce("DocXmlSave", ex)

@@ -40,6 +40,12 @@ Public Class CommandTests
         Answer(DialogResult.Yes, DialogResult.OK)
         frm.mnuCmdBackupAllDel.PerformClick()
         Assert.False(File.Exists(Path.Combine(sProj, "Pr1", "asm.bak")))
+        ' The panel's folder gone meanwhile: the error is shown and the command ends.
+        Directory.Delete(Path.Combine(sProj, "Pr1", "Sub"), True)
+        gDialogTexts.Clear()
+        frm.mnuCmdBackupCurDel.PerformClick()
+        Assert.Contains(gDialogTexts, Function(s) s.Contains("DirectoryGetFiles"))
+        Assert.Equal(Cursors.Default, frm.Cursor)
     End Sub
 
     <Fact>

@@ -56,6 +56,11 @@ Public Class ReferenceTests
         WriteDoc(sProj, "Pr1/АБВ.200 Опора.m3d", "")
         WriteDoc(sProj, "Pr1/АБВ.400 Плита.m3d", "")
         Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
+        ' Offered for such a file, and not left on for a folder chosen next.
+        SelectItem(frm.lvL, "АБВ.200 Опора.m3d")
+        Assert.True(frm.mnuFileFnToObNa.Enabled)
+        SelectItem(frm.lvL, "Sub")
+        Assert.False(frm.mnuFileFnToObNa.Enabled Or frm.mnuFileFnToNa.Enabled)
         SelectItem(frm.lvL, "АБВ.200 Опора.m3d")
         frm.lvL.Items.Cast(Of ListViewItem).Single(Function(i) i.Name.EndsWith("АБВ.400 Плита.m3d")).Selected = True
         frm.mnuFileFnToObNa.PerformClick()
@@ -78,6 +83,7 @@ Public Class ReferenceTests
     <Fact>
     Public Sub FileNamedAfterDesignationAndNameKeepsItsContainers()
         Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr2/old (2).m3d", "Обозначение=АБВ.300", "Наименование=Вал")
         Dim frm As SyneTro.frmMain = StartAndSearch(sProj)
         SelectItem(frm.lvL, "part1.m3d")
         Answer(DialogResult.Yes, DialogResult.OK, DialogResult.OK)
@@ -88,6 +94,10 @@ Public Class ReferenceTests
         Assert.Contains("Pr1/АБВ.101 Деталь1.m3d", File.ReadAllText(Path.Combine(sProj, "Pr1", "part1.cdw")))
         ' Name and properties now agree: no mark.
         Assert.Contains(frm.lvL.Items.Cast(Of ListViewItem), Function(i) i.Name.EndsWith("АБВ.101 Деталь1.m3d") AndAlso i.SubItems(6).Text = "АБВ.101 Деталь1" AndAlso i.SubItems(6).ForeColor <> Drawing.Color.Blue)
+        ' The name alone, though the old name ends in a change in brackets.
+        SelectItem(frm.lvR, "old (2).m3d")
+        frm.mnuFileNaToFn.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sProj, "Pr2", "Вал.m3d")))
     End Sub
 
 End Class

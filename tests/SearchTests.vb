@@ -6,7 +6,9 @@ Public Class SearchTests
 
     <Fact>
     Public Sub SearchShowsContainersOfAPartAndReferencesOfAnAssembly()
-        Dim frm As SyneTro.frmMain = StartAndSearch(NewProjectsFolder(), "ShowContainersBySelFolder", "1")
+        Dim sProj As String = NewProjectsFolder()
+        WriteDoc(sProj, "Pr2/notes.a3d", "Ссылка=" & sProj & "/Pr2/notes")
+        Dim frm As SyneTro.frmMain = StartAndSearch(sProj, "ShowContainersBySelFolder", "1")
         SelectItem(frm.lvL, "part1.m3d")
         Assert.Equal({"asm.a3d", "part1.cdw"}, Names(frm.lvCons).OrderBy(Function(s) s))
         ' A selected folder shows the containers of its files.
@@ -15,6 +17,10 @@ Public Class SearchTests
         SelectItem(frm.lvL, "asm.a3d")
         Assert.Equal({"missing.m3d", "part1.m3d", "part2.m3d"}, Names(frm.lvRefs).OrderBy(Function(s) s))
         Assert.Equal({"missing.m3d"}, frm.lvRefs.Items.Cast(Of ListViewItem).Where(Function(i) i.ImageKey.Contains("miss")).Select(Function(i) Path.GetFileName(i.Name)))
+        ' A reference without an extension is listed too.
+        SelectItem(frm.lvR, "notes.a3d")
+        Assert.True(frm.lvRefs.Visible)
+        Assert.Equal({"notes"}, Names(frm.lvRefs))
     End Sub
 
     <Fact>
