@@ -20,6 +20,14 @@ Public Class CopierTests
         Assert.True(File.Exists(Path.Combine(sCopy, "Sub", "part2.m3d")))
         ' A file in the project's own folder goes to the top of the destination.
         Assert.True(File.Exists(Path.Combine(sCopy, "asm.a3d")))
+
+        ' "All to subfolders" rebuilds them too.
+        Directory.Delete(sCopy, True)
+        Directory.CreateDirectory(sCopy)
+        frm.mnuProjCopyAllToSub.PerformClick()
+        SelectItem(frm.lvL, "asm.a3d")
+        frm.mnuProjCopy.PerformClick()
+        Assert.True(File.Exists(Path.Combine(sCopy, "Sub", "part2.m3d")))
     End Sub
 
     <Fact>
