@@ -42,7 +42,7 @@ Partial Public Class frmMain
         ' Один экземпляр программы в режиме правки
         Dim sUser As String = UserWhoRunCopyApp()
         If sUser.Length > 0 Then
-            If MsgExcl(APP_RUN_BY_YSER & sUser & vbCrLf & vbCrLf & CONTINUE_READ_ONLY, MessageBoxButtons.YesNo) = DialogResult.No Then End
+            If MsgExcl(APP_ALREADY_RUN_BY_USER & sUser & vbCrLf & vbCrLf & CONTINUE_READ_ONLY, MessageBoxButtons.YesNo) = DialogResult.No Then End
             gbModeReadOnly = True
         ElseIf mbRequestToWorkingMode Then
             Select Case MsgQues(SELECT_WORKING_MODE, MessageBoxButtons.YesNoCancel)

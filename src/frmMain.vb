@@ -182,7 +182,7 @@ Partial Public Class frmMain
     Private Const ALREADY_EXIST As String = "уже существует"
     Private Const REFERENCE_NOT_REPLACED As String = "Ссылка не заменена"
     Private Const APP_RUN_BY_USER As String = "Программа запущена пользователем"
-    Private Const APP_RUN_BY_YSER As String = "Программа уже запущена пользователем "
+    Private Const APP_ALREADY_RUN_BY_USER As String = "Программа уже запущена пользователем "
     ''' <summary>
     ''' The line breaks split the text into two paragraphs. The closing question is answered with
     ''' Yes or No.
