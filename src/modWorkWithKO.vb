@@ -382,7 +382,7 @@ ExeptionF:
         '"ffnCont" - Не заносится в массив "arrRefs"
         Dim arrObjs() As String, arrPrps() As String = Nothing
         Dim sNa As String = ""
-        Dim sBaseVal As String = ""
+        Dim sOb As String = ""
         Dim s As String = ""
         Dim sFFN As String
         Dim sInfObjId As String, sInfObjKey As String, sEmbKeyVal As String
@@ -438,9 +438,9 @@ ReadProperties:
                 '          value="6777" 
                 '          property_class="1">
                 If arrPrps.GetUpperBound(0) = 1 Then
-                    sBaseVal = arrPrps(1).Substring(0, arrPrps(1).IndexOf(""""))
+                    sOb = arrPrps(1).Substring(0, arrPrps(1).IndexOf(""""))
                 End If
-                If sBaseVal.Length > 0 Then
+                If sOb.Length > 0 Then
                     ' Исполнение, если оно есть
                     arrPrps = Split(sTextDoc, PROP_ISPO_VAL, , CompareMethod.Text)
                     If arrPrps.GetUpperBound(0) = 1 Then
@@ -448,7 +448,7 @@ ReadProperties:
                         '          value="чч"/>
                         strIsp = arrPrps(1).Substring(0, arrPrps(1).IndexOf(""""))
                         If strIsp.Length > 0 Then
-                            sBaseVal = sBaseVal & "-" & arrPrps(1).Substring(0, arrPrps(1).IndexOf(""""))
+                            sOb = sOb & "-" & arrPrps(1).Substring(0, arrPrps(1).IndexOf(""""))
                         End If
                     End If
                     arrPrps = Split(sTextDoc, PROP_DOC_CODE_VAL, , CompareMethod.Text)
@@ -457,7 +457,7 @@ ReadProperties:
                         '          value="6000"/>
                         strDocCode = arrPrps(1).Substring(0, arrPrps(1).IndexOf(""""))
                         If strDocCode.Length > 0 Then
-                            sBaseVal = sBaseVal & " " & strDocCode
+                            sOb = sOb & " " & strDocCode
                         End If
                     End If
                 End If
@@ -474,9 +474,9 @@ ReadProperties:
                 End If
             End If
             If sNa.Length > 0 Then
-                sObNa = sBaseVal & " " & sNa
+                sObNa = sOb & " " & sNa
             Else
-                sObNa = sBaseVal
+                sObNa = sOb
             End If
             sObNa = sObNa.Trim
             ' Обозначение. Конец
@@ -536,11 +536,11 @@ NotDocument:
         sFFN = ""
 
         For i = 1 To arrObjs.GetUpperBound(0)
-            Dim nIndex2 As Integer
+            Dim nEndPos As Integer
             Dim strTextDoc2 As String
 
-            nIndex2 = arrObjs(i).IndexOf(END_INF_OBJET)
-            If nIndex2 > -1 Then
+            nEndPos = arrObjs(i).IndexOf(END_INF_OBJET)
+            If nEndPos > -1 Then
 
                 If arrObjs(i).IndexOf("type=""component""") > -1 Then
 
@@ -692,8 +692,8 @@ NotDocument:
         Dim arrRefsCDW As String() = Nothing
         Dim arrRefsFRW As String() = Nothing
         Dim arrRefs As String() = Nothing
-        Dim boolOpoenOrKoOpen As Boolean = False
-        Dim oKA3DoKT3D As KompasAPIObjectTypeEnum
+        Dim bDocNowOpened As Boolean = False
+        Dim oKind As KompasAPIObjectTypeEnum
         Dim nExtFilesCounter As Integer = 0
 
         ReferencesFromContainer = Nothing
@@ -707,7 +707,7 @@ NotDocument:
         sObNaCont = ""
         sDesigner = ""
 
-        Dim oKompDoc As KompasDocument = OpenedDocument(ffnKo, False, True, boolOpoenOrKoOpen)
+        Dim oKompDoc As KompasDocument = OpenedDocument(ffnKo, False, True, bDocNowOpened)
         If oKompDoc Is Nothing Then Exit Function
 
         sObNaCont = ObNaFromFile(oKompDoc, sDesigner)
@@ -718,11 +718,11 @@ NotDocument:
             boolRefsSTP, boolRefsFRW, boolRefsCDW, arrRefsFRW, arrRefsCDW, arrRefs, _
             nExtFilesCounter)
 
-        oKA3DoKT3D = oKompDoc.Type
+        oKind = oKompDoc.Type
 
         '############################################################
         ' Чтение ссылок, находящихся внутри документов
-        Select Case oKA3DoKT3D
+        Select Case oKind
             Case KompasAPIObjectTypeEnum.ksDocumentAssembly, _
                  KompasAPIObjectTypeEnum.ksDocumentPart
                 ' Массив объектов дерева
@@ -730,15 +730,15 @@ NotDocument:
                 Dim moPart7 As Part7 = oKompDoc3d.TopPart
                 oKompDoc3d = Nothing
                 Dim Features As Object = Nothing
-                Dim iart7 As IFeature7 = CType(moPart7, IFeature7)
+                Dim oTopFeature7 As IFeature7 = CType(moPart7, IFeature7)
                 moPart7 = Nothing
                 Dim moFeature7 As IFeature7, moIncPart7 As Part7, sFfnVst As String
-                Dim moFirst As Integer, nIndex As Integer
+                Dim nRefPos As Integer, nMarkPos As Integer
 
                 Dim Feat_mode As Kompas6Constants.ksTreeTypeEnum = _
                             Kompas6Constants.ksTreeTypeEnum.ksAllChildren
 
-                Select Case oKA3DoKT3D
+                Select Case oKind
                     Case KompasAPIObjectTypeEnum.ksDocumentAssembly
                         Feat_mode = Kompas6Constants.ksTreeTypeEnum.ksAllChildren
                     Case KompasAPIObjectTypeEnum.ksDocumentPart
@@ -746,7 +746,7 @@ NotDocument:
                 End Select
 
                 Try
-                    Features = iart7.SubFeatures(Feat_mode, True, False)
+                    Features = oTopFeature7.SubFeatures(Feat_mode, True, False)
                 Catch ex As Exception
                 End Try
 
@@ -774,13 +774,13 @@ NotDocument:
                                             Continue For
                                     End Select
 
-                                    moFirst = Array.IndexOf(arrRefs, sFfnVst)
-                                    nIndex = Array.IndexOf(arrRefs, "•" + sFfnVst)
+                                    nRefPos = Array.IndexOf(arrRefs, sFfnVst)
+                                    nMarkPos = Array.IndexOf(arrRefs, "•" + sFfnVst)
 
-                                    If moFirst > -1 Then
+                                    If nRefPos > -1 Then
                                         ' Существует
-                                        arrRefs(moFirst) = "•" + sFfnVst
-                                    ElseIf nIndex > -1 Then
+                                        arrRefs(nRefPos) = "•" + sFfnVst
+                                    ElseIf nMarkPos > -1 Then
                                         ' Уже отмечена
                                     Else
                                         arrRefs(nExtFilesCounter) = "•" + sFfnVst
@@ -810,13 +810,13 @@ NotDocument:
                                 Dim SourceFileName As String = _
                                                             AV.SourceFileName
                                 If SourceFileName.Length > 0 Then
-                                    Dim int1 As Integer = Array.IndexOf(arrRefs, SourceFileName)
-                                    Dim int2 As Integer = Array.IndexOf(arrRefs, "•" + SourceFileName)
-                                    If int1 > -1 Then
+                                    Dim nSrcPos As Integer = Array.IndexOf(arrRefs, SourceFileName)
+                                    Dim nSrcMarkPos As Integer = Array.IndexOf(arrRefs, "•" + SourceFileName)
+                                    If nSrcPos > -1 Then
                                         ' Существует
-                                        arrRefs(int1) = "•" + SourceFileName
+                                        arrRefs(nSrcPos) = "•" + SourceFileName
                                     Else
-                                        If int2 > -1 Then
+                                        If nSrcMarkPos > -1 Then
                                             ' Уже отмечена
                                         Else
                                             arrRefs(nExtFilesCounter) = "•" + SourceFileName
@@ -838,27 +838,27 @@ NotDocument:
                 End With
 
                 ' Поиск ссылок вставок в документе
-                Dim DocMng As IInsertionsManager
-                Dim vec_of_def As Object = Nothing
+                Dim oInsMng As IInsertionsManager
+                Dim oInsDefs As Object = Nothing
                 Dim obj As Object = Nothing
-                Dim aIm_def As InsertionDefinition = Nothing
+                Dim oInsDef As InsertionDefinition = Nothing
                 Dim s As String, nRefPos As Integer, nMarkPos As Integer
 
                 If boolRefsFRW Then
 
-                    DocMng = CType(oKompDoc, IInsertionsManager)
+                    oInsMng = CType(oKompDoc, IInsertionsManager)
 
-                    vec_of_def = DocMng.InsertionDefinitions(ksInsertionTypeEnum.ksInsertionImport)
+                    oInsDefs = oInsMng.InsertionDefinitions(ksInsertionTypeEnum.ksInsertionImport)
 
-                    If Not (vec_of_def Is Nothing) Then
+                    If Not (oInsDefs Is Nothing) Then
 
-                        vec_of_def = ArrayObjects(vec_of_def)
+                        oInsDefs = ArrayObjects(oInsDefs)
 
-                        For Each obj In vec_of_def
+                        For Each obj In oInsDefs
 
-                            aIm_def = CType(obj, InsertionDefinition)
+                            oInsDef = CType(obj, InsertionDefinition)
 
-                            s = aIm_def.FileName
+                            s = oInsDef.FileName
                             nRefPos = Array.IndexOf(arrRefs, s)
                             nMarkPos = Array.IndexOf(arrRefs, "•" + s)
                             If nRefPos > -1 Then
@@ -875,20 +875,20 @@ NotDocument:
 
                     End If
 
-                    vec_of_def = Nothing
+                    oInsDefs = Nothing
 
                     ' Сбор ссылок из других видов вставок
-                    vec_of_def = DocMng.InsertionDefinitions(ksInsertionTypeEnum.ksInsertionFRAGMENT)
+                    oInsDefs = oInsMng.InsertionDefinitions(ksInsertionTypeEnum.ksInsertionFRAGMENT)
 
-                    If Not (vec_of_def Is Nothing) Then
+                    If Not (oInsDefs Is Nothing) Then
 
-                        vec_of_def = ArrayObjects(vec_of_def)
+                        oInsDefs = ArrayObjects(oInsDefs)
 
-                        For Each obj In vec_of_def
+                        For Each obj In oInsDefs
 
-                            aIm_def = CType(obj, InsertionDefinition)
+                            oInsDef = CType(obj, InsertionDefinition)
 
-                            s = aIm_def.FileName
+                            s = oInsDef.FileName
                             nRefPos = Array.IndexOf(arrRefs, s)
                             nMarkPos = Array.IndexOf(arrRefs, "•" + s)
                             If nRefPos > -1 Then
@@ -905,13 +905,13 @@ NotDocument:
 
                     End If
 
-                    vec_of_def = Nothing
+                    oInsDefs = Nothing
 
                 End If
 
         End Select
 
-        If boolOpoenOrKoOpen Then
+        If bDocNowOpened Then
             oKompDoc.Close(DocumentCloseOptions.kdDoNotSaveChanges)
         End If
 
@@ -951,13 +951,13 @@ ExitFn:
     End Function
 
     Public Function DeleteStyle(ByVal ffnCont As String, ByVal ffnLib As String) As Boolean
-        Dim locExistInFileOpen As Boolean = False
+        Dim bDocNowOpened As Boolean = False
         Dim StyleCollec As Object
         Dim Style As Object
         Dim boolStyleFound As Boolean
 
 
-        Dim oKompDoc As KompasDocument = OpenedDocument(ffnCont, False, False, locExistInFileOpen)
+        Dim oKompDoc As KompasDocument = OpenedDocument(ffnCont, False, False, bDocNowOpened)
         If oKompDoc Is Nothing Then Exit Function
 
 
@@ -990,7 +990,7 @@ ExitFn:
         Next
 
         '#### Сохранение файла-контейнера
-        If locExistInFileOpen Then
+        If bDocNowOpened Then
             If boolStyleFound Then
 
                 moKO7.HideMessage = ksHideMessageEnum.ksHideMessageYes
@@ -1027,9 +1027,9 @@ ExitFn:
                                     ByRef arrRefsFRW() As String, _
                                     ByRef arrRefsCDW() As String, _
                                     ByRef arrExtFiles() As String, _
-                                    ByRef f As Integer _
+                                    ByRef nExtFilesCount As Integer _
                                 ) As Boolean
-        Dim oFilesNames As Object, oFileTypes As Object
+        Dim oFilesNames As Object, oExtFiles As Object
         Dim nFileNo As Integer = 0
         Dim locDesignDoc As IKompasDocument1, ffn As String
         Dim oKind As KompasAPIObjectTypeEnum
@@ -1053,19 +1053,19 @@ ExitFn:
 
         oFilesNames = ArrayObjects(oFilesNames)
 
-        oFileTypes = Nothing
-        Dim sIndexOfFFN As Object = Nothing
+        oExtFiles = Nothing
+        Dim oExtFilesTypes As Object = Nothing
 
         Dim s As String = ""
 
         ' По всем найденным
-        If locDesignDoc.GetExternalFilesNamesEx(False, oFileTypes, sIndexOfFFN) Then
+        If locDesignDoc.GetExternalFilesNamesEx(False, oExtFiles, oExtFilesTypes) Then
 
-            If oFileTypes Is Nothing Then Return False
+            If oExtFiles Is Nothing Then Return False
 
 
-            For nFileNo = 0 To sIndexOfFFN.GetUpperBound(0)
-                Select Case sIndexOfFFN(nFileNo)
+            For nFileNo = 0 To oExtFilesTypes.GetUpperBound(0)
+                Select Case oExtFilesTypes(nFileNo)
 
                     Case ksExternalFilesTypesEnum.ksExternalFontFile, _
                         ksExternalFilesTypesEnum.ksExternalSymbolsFile, _
@@ -1075,7 +1075,7 @@ ExitFn:
                         Select Case oKind
                             Case KompasAPIObjectTypeEnum.ksDocumentDrawing, _
                                  KompasAPIObjectTypeEnum.ksDocumentFragment
-                                GoTo ItWasFontFileRef
+                                GoTo AddExtFile
                             Case Else
                                 Continue For
                         End Select
@@ -1089,7 +1089,7 @@ ExitFn:
                         Select Case oKind
                             Case KompasAPIObjectTypeEnum.ksDocumentDrawing, _
                                  KompasAPIObjectTypeEnum.ksDocumentFragment
-                                GoTo ItWasFontFileRef
+                                GoTo AddExtFile
                             Case Else
                                 Continue For
                         End Select
@@ -1100,7 +1100,7 @@ ExitFn:
                         ' Ссылка на Файл растрового изображения
                     Case ksExternalFilesTypesEnum.ksExternalWebDocumentUrl
                         ' Web-документ по URL
-                        If ffn.Equals(oFileTypes(nFileNo).ToString(), StringComparison.CurrentCultureIgnoreCase) Then
+                        If ffn.Equals(oExtFiles(nFileNo).ToString(), StringComparison.CurrentCultureIgnoreCase) Then
                             Continue For
                         Else
                             s = "§"
@@ -1114,13 +1114,13 @@ ExitFn:
                         Continue For
 
                 End Select
-ItWasFontFileRef:
+AddExtFile:
                 If Array.IndexOf(arrExtFiles, _
-                         oFileTypes(nFileNo)) = -1 Then
+                         oExtFiles(nFileNo)) = -1 Then
 
-                    arrExtFiles(f) = s + oFileTypes(nFileNo)
+                    arrExtFiles(nExtFilesCount) = s + oExtFiles(nFileNo)
                     s = ""
-                    f += 1
+                    nExtFilesCount += 1
                 End If
 
             Next
@@ -1425,11 +1425,11 @@ Exceptio:
                          ByVal bObNaToNaim As Boolean) As Boolean
         ' Запись Обозначения-Наименования в документ
 
-        Dim oObjs As Object = Nothing
+        Dim vVal As Object = Nothing
         Dim moPr As KompasAPI7.IPropertyKeeper = Nothing
         Dim sOb As String
         Dim sNa As String
-        Dim sObNa2 As String
+        Dim sNaOld As String
         Dim sTypeDoc As String
         Dim nSpace As Integer
 
@@ -1470,14 +1470,14 @@ Exceptio:
 
             moPropOb.Update()
 
-            oObjs = Nothing
+            vVal = Nothing
 
-            moPr.GetPropertyValue(CType(moPropNa, _Property), oObjs, True, False)
-            If oObjs IsNot Nothing Then
-                sObNa2 = oObjs.ToString
+            moPr.GetPropertyValue(CType(moPropNa, _Property), vVal, True, False)
+            If vVal IsNot Nothing Then
+                sNaOld = vVal.ToString
                 sTypeDoc = ""
 
-                NaimWithoutTypeDoc(sObNa2, sTypeDoc)
+                NaimWithoutTypeDoc(sNaOld, sTypeDoc)
 
                 ' Сохранить код документа в Наименовании
                 sNa &= sTypeDoc
@@ -1515,14 +1515,14 @@ Exceptio:
 
         Dim arrRefs(2000) As String
         Dim arrRefsHid As String(), arrEmbObjRefs As String()
-        Dim sSources As String() = Nothing
+        Dim arrSources As String() = Nothing
         Dim nRefCount As Integer
-        Dim path As String, fil As String
+        Dim fdnKo As String, fil As String
         Dim sXmlText As String = Nothing
         Dim e As Exception
         Dim j As Integer
 
-        path = ffnKo.Substring(0, ffnKo.LastIndexOf(B_S) + 1)
+        fdnKo = ffnKo.Substring(0, ffnKo.LastIndexOf(B_S) + 1)
         fil = ffnKo.Substring(ffnKo.LastIndexOf(B_S) + 1)
 
         arrEmbObjRefs = Nothing
@@ -1537,9 +1537,9 @@ Exceptio:
 
         If sXmlText Is Nothing = False Then
 
-            sSources = Split(sXmlText, LT_PATH_GT, , CompareMethod.Text)
+            arrSources = Split(sXmlText, LT_PATH_GT, , CompareMethod.Text)
 
-            nPathsCount = sSources.GetUpperBound(0)
+            nPathsCount = arrSources.GetUpperBound(0)
 
             If nPathsCount > 0 Then
 
@@ -1547,8 +1547,8 @@ Exceptio:
 
                 For nPath = 1 To nPathsCount
 
-                    If sSources(nPath).IndexOf("<embPath/>", StringComparison.CurrentCultureIgnoreCase) > 0 Then
-                        arrEmbObjRefs(nPath - 1) = sSources(nPath).Substring(0, sSources(nPath).IndexOf(LT_SLASH))
+                    If arrSources(nPath).IndexOf("<embPath/>", StringComparison.CurrentCultureIgnoreCase) > 0 Then
+                        arrEmbObjRefs(nPath - 1) = arrSources(nPath).Substring(0, arrSources(nPath).IndexOf(LT_SLASH))
                     End If
 
                 Next
@@ -1625,7 +1625,7 @@ Exceptio:
 
                         If arrParts.GetUpperBound(0) = 0 Then
                             If FullPathLike(s, MASK_FULL_PATH) Then GoTo AddRef
-                            s = path & s
+                            s = fdnKo & s
                         Else
                             Try
                                 arrPath = ffnKo.Split("\"c)
@@ -1695,7 +1695,7 @@ AddRef:
         '-------------------------------------------------------------------------------
         Dim oKompDoc As KompasDocument = Nothing
         Dim bFileReadOnly As Boolean, bDocNowOpened As Boolean
-        Dim sExtFile As String, fil1 As String, Fil2 As String, fil As String
+        Dim sExtFile As String, sFnExt As String, sFnRefNew As String, sFnRefOld As String
         Dim nCount As Integer
         Dim locExtFiles As Object = Nothing, locExtFilesTypes As Object = Nothing
         Dim locFilesDoc As IKompasDocument1
@@ -1705,9 +1705,9 @@ AddRef:
         Dim i As Integer
 
         sExtFile = ""
-        fil1 = ""
-        fil = ""
-        Fil2 = ""
+        sFnExt = ""
+        sFnRefOld = ""
+        sFnRefNew = ""
         bDocNowOpened = False
         bFileReadOnly = False
         nReplaced = 0
@@ -1762,15 +1762,15 @@ AddRef:
 
         ' Для чертежа ссылка ищется и по имени файла
         If ffnCont Like "*.[cC][dD][wW]" Then
-            fil = System.IO.Path.GetFileName(ffnRefOld)
+            sFnRefOld = System.IO.Path.GetFileName(ffnRefOld)
         End If
 
         For i = 0 To locExtFiles.GetUpperBound(0)
 
             sExtFile = locExtFiles(i).ToString()
 
-            fil1 = System.IO.Path.GetFileName(sExtFile)
-            Fil2 = System.IO.Path.GetFileName(ffnRefNew)
+            sFnExt = System.IO.Path.GetFileName(sExtFile)
+            sFnRefNew = System.IO.Path.GetFileName(ffnRefNew)
 
             If stb.Length > 0 Then stb.Append(vbCrLf)
             stb.Append(RelativePath(sExtFile))
@@ -1795,14 +1795,14 @@ AddRef:
 
                     End If
 
-                ElseIf fil.Length > 0 Then
+                ElseIf sFnRefOld.Length > 0 Then
 
-                    If fil1.Equals(Fil2, StringComparison.CurrentCultureIgnoreCase) Then
+                    If sFnExt.Equals(sFnRefNew, StringComparison.CurrentCultureIgnoreCase) Then
                         ' Это уже новая ссылка
                         nCount += 1
                         nReplaced += 1
                     Else
-                        If fil1.Equals(fil, StringComparison.CurrentCultureIgnoreCase) Then
+                        If sFnExt.Equals(sFnRefOld, StringComparison.CurrentCultureIgnoreCase) Then
                             nCount += 1
 
                             If locFilesDoc.ReplaceExternalFilesNames( _
@@ -1847,23 +1847,23 @@ AddRef:
 
             Else
 
-                Dim oKD2 As IKompasDocument2D1, oKD3Dd As KompasDocument3D
+                Dim oKompDoc2D As IKompasDocument2D1, oKompDoc3D As KompasDocument3D
 
                 Select Case oKompDoc.DocumentType
 
                     Case DocumentTypeEnum.ksDocumentPart, _
                                 DocumentTypeEnum.ksDocumentAssembly
-                        oKD3Dd = CType(oKompDoc, KompasDocument3D)
+                        oKompDoc3D = CType(oKompDoc, KompasDocument3D)
 
                         moKO7.HideMessage = ksHideMessageEnum.ksHideMessageYes
 
-                        oKD3Dd.RebuildDocument()
+                        oKompDoc3D.RebuildDocument()
 
                         moKO7.HideMessage = ksHideMessageEnum.ksShowMessage
 
                     Case DocumentTypeEnum.ksDocumentDrawing
 
-                        oKD2 = CType(oKompDoc, IKompasDocument2D1)
+                        oKompDoc2D = CType(oKompDoc, IKompasDocument2D1)
 
                         If bRenDrawCont Then
                             If bNewFnToObNa Then
@@ -1880,7 +1880,7 @@ AddRef:
 
                         moKO7.HideMessage = ksHideMessageEnum.ksHideMessageYes
 
-                        oKD2.RebuildDocument()
+                        oKompDoc2D.RebuildDocument()
 
                         moKO7.HideMessage = ksHideMessageEnum.ksShowMessage
 
