@@ -249,7 +249,7 @@ Module modWorkWithFiles
                               ByRef sSearchResult As String,
                               Optional bFindRefsKO As Boolean = False)
         Dim arrFilesListLast() As String = Nothing
-        Dim arrConcordDRW() As String = Nothing
+        Dim arrRefsOfCont() As String = Nothing
 
         Dim bFilesListLastExists As Boolean = False
         Dim iA3D As Integer = 0
@@ -257,9 +257,9 @@ Module modWorkWithFiles
         Dim iCDW As Integer = 0
 
         Dim sbOb As System.Text.StringBuilder = New System.Text.StringBuilder
-        Dim sbRef As System.Text.StringBuilder = New System.Text.StringBuilder
-        Dim sPartNumberCur As String = ""
-        Dim sDesignation As String = ""
+        Dim sbDesi As System.Text.StringBuilder = New System.Text.StringBuilder
+        Dim sDesigner As String = ""
+        Dim sObNa As String = ""
         Dim sTime As String = ""
         Dim sRef As String = ""
 
@@ -397,7 +397,7 @@ Module modWorkWithFiles
                 If UserStop() Then ReDim Preserve gArrFilesListNew(iObjNewCell) : Exit Sub
                 '********************************************************************************************* Контейнеры ***************
                 sbOb.Remove(0, sbOb.Length)
-                sbRef.Remove(0, sbRef.Length)
+                sbDesi.Remove(0, sbDesi.Length)
 
                 If bFilesListLastExists Then
                     ' The cache is looked up by the whole "write time, size * path" line that
@@ -426,8 +426,8 @@ Module modWorkWithFiles
                                 sbOb.Append(arrFilesListLast(iKoFilePos).ToString.Substring((S2_PNUM_S1.Length())))
                             Else
                                 If arrFilesListLast(iKoFilePos).IndexOf(S2_DESI_S1) = ZERO Then
-                                    sbRef.Remove(ZERO, sbRef.Length)
-                                    sbRef.Append(arrFilesListLast(iKoFilePos).ToString.Substring((S2_DESI_S1.Length())))
+                                    sbDesi.Remove(ZERO, sbDesi.Length)
+                                    sbDesi.Append(arrFilesListLast(iKoFilePos).ToString.Substring((S2_DESI_S1.Length())))
                                 Else
                                     iConRef += 1
                                     gConRef(REF_CONT_PATH, iConRef) = arrKoFiles(iKoFile)
@@ -495,33 +495,33 @@ Module modWorkWithFiles
 
                 If Not UserStop() Then
 
-                    arrConcordDRW = ReferencesFromContainer(arrKoFiles(iKoFile), sDesignation, sPartNumberCur)
+                    arrRefsOfCont = ReferencesFromContainer(arrKoFiles(iKoFile), sObNa, sDesigner)
 
-                    arrObNa(iKoFile) = sDesignation
+                    arrObNa(iKoFile) = sObNa
 
                     iObjNewCell = FilesListNewNextIndex(iObjNewCell)
-                    ' The "  PN " line holds sDesignation and the "  DE " line holds
-                    ' sPartNumberCur. Reading from the cache puts the PN text into arrObNa, which
+                    ' The "  PN " line holds sObNa and the "  DE " line holds
+                    ' sDesigner. Reading from the cache puts the PN text into arrObNa, which
                     ' matches what a fresh scan stores at the line above.
-                    gArrFilesListNew(iObjNewCell) = S2_PNUM_S1 & sDesignation
+                    gArrFilesListNew(iObjNewCell) = S2_PNUM_S1 & sObNa
 
-                    sbRef.Remove(0, sbRef.Length)
+                    sbDesi.Remove(0, sbDesi.Length)
                     iObjNewCell = FilesListNewNextIndex(iObjNewCell)
-                    gArrFilesListNew(iObjNewCell) = S2_DESI_S1 & sPartNumberCur
+                    gArrFilesListNew(iObjNewCell) = S2_DESI_S1 & sDesigner
 
-                    If Not arrConcordDRW Is Nothing Then
+                    If Not arrRefsOfCont Is Nothing Then
                         iCons += 1
                         arrCons(iCons) = arrKoFiles(iKoFile)
 
-                        Dim iMaxvBlock As Integer = arrConcordDRW.GetUpperBound(0)
+                        Dim iRefsMax As Integer = arrRefsOfCont.GetUpperBound(0)
 
-                        For iCell1 As Integer = 0 To iMaxvBlock
+                        For iRefOfCont As Integer = 0 To iRefsMax
 
-                            If arrConcordDRW(iCell1) Is Nothing Then
+                            If arrRefsOfCont(iRefOfCont) Is Nothing Then
                                 Continue For
                             End If
 
-                            sRef = arrConcordDRW(iCell1)
+                            sRef = arrRefsOfCont(iRefOfCont)
                             ' FileInThis and FileContext take sRef ByRef and strip a leading
                             ' marker. They must run before the drive-path test and before the path
                             ' is stored; otherwise "•" or "§" would stay in front of the path.
@@ -559,7 +559,7 @@ Module modWorkWithFiles
                             End Select
                             RefToArray(arrRefs, gConRef(REF_PATH, iConRef), iRef)
 
-                        Next iCell1
+                        Next iRefOfCont
                     End If
                 End If
 
@@ -695,18 +695,18 @@ Module modWorkWithFiles
         End If
     End Sub
 
-    Private Sub RefToArray(ByRef arrRefs() As String, ByVal ffnRef As String, ByRef rf As Integer)
+    Private Sub RefToArray(ByRef arrRefs() As String, ByVal ffnRef As String, ByRef iRef As Integer)
         ' The duplicate check is a linear Array.IndexOf over the whole array, Nothing slots
         ' included. Each new reference costs time proportional to the slots already allocated.
         If Array.IndexOf(arrRefs, ffnRef) < ZERO Then
-            rf += 1
-            If rf > arrRefs.GetUpperBound(ZERO) Then
+            iRef += 1
+            If iRef > arrRefs.GetUpperBound(ZERO) Then
                 ' Same doubling as FilesListNewNextIndex. An upper bound of 0 becomes 1, then 3,
-                ' then 7. Slots after rf stay Nothing until FindReferences trims the array.
+                ' then 7. Slots after iRef stay Nothing until FindReferences trims the array.
                 ReDim Preserve arrRefs(arrRefs.GetUpperBound(ZERO) * 2 + 1)
             End If
 
-            arrRefs(rf) = ffnRef 'Нужно добавить сортировку
+            arrRefs(iRef) = ffnRef 'Нужно добавить сортировку
         End If
 
     End Sub
@@ -729,10 +729,10 @@ Module modWorkWithFiles
         Dim sFFN As String = ffn
         Dim iIndexOf As Integer
 
-        Dim sVerObj As String = ""
-        Dim vObj As Object = DateSizePath(sFFN, sVerObj)
+        Dim sDate As String = ""
+        Dim sKey As Object = DateSizePath(sFFN, sDate)
 
-        iIndexOf = Array.IndexOf(gArrFilesListNew, vObj)
+        iIndexOf = Array.IndexOf(gArrFilesListNew, sKey)
 
         If iIndexOf > -1 Then
             For iLine = iIndexOf + 1 To gArrFilesListNew.GetUpperBound(ZERO)
@@ -740,7 +740,7 @@ Module modWorkWithFiles
                     Exit For
                 End If
 
-                ' Reads the "  PN " line, which FindReferences fills with sDesignation.
+                ' Reads the "  PN " line, which FindReferences fills with sObNa.
                 If gArrFilesListNew(iLine).IndexOf(S2_PNUM_S1) = ZERO Then
                     Dim sPartNumber As String = gArrFilesListNew(iLine).Substring(S2_PNUM_S1.Length)
                     ' Runs of single quotes are collapsed until none are doubled, and then each
@@ -767,10 +767,10 @@ Module modWorkWithFiles
         Dim sFFN As String = ffn
         Dim iIndexOf As Integer
 
-        Dim sVerObj As String = ""
-        Dim vObj As Object = DateSizePath(sFFN, sVerObj)
+        Dim sDate As String = ""
+        Dim sKey As Object = DateSizePath(sFFN, sDate)
 
-        iIndexOf = Array.IndexOf(gArrFilesListNew, vObj)
+        iIndexOf = Array.IndexOf(gArrFilesListNew, sKey)
 
         If iIndexOf > -1 Then
             For iLine = iIndexOf + 1 To gArrFilesListNew.GetUpperBound(ZERO)
@@ -898,18 +898,18 @@ Module modWorkWithFiles
                                       ByVal sQuesDelete As String) As Integer
 
         Dim arrFilesToDelete() As String
-        Dim iFilesDoFou As Integer = 0
+        Dim iFilesFound As Integer = 0
         Dim iFilesDelete As Integer
         Dim sFilesFound As String = ""
 
         frmMain.Cursor = Cursors.WaitCursor
         frmMain.Refresh()
 
-        arrFilesToDelete = GetArrayFiles(sSearchPath, sSearchStatus, sSearchPattern, sMaskPath, sMessNotFound, iFilesDoFou, sFilesFound)
+        arrFilesToDelete = GetArrayFiles(sSearchPath, sSearchStatus, sSearchPattern, sMaskPath, sMessNotFound, iFilesFound, sFilesFound)
 
-        If iFilesDoFou <> ZERO Then
+        If iFilesFound <> ZERO Then
 
-            Dim sMessQues As String = sMessFound & iFilesDoFou.ToString & vbNewLine & vbNewLine &
+            Dim sMessQues As String = sMessFound & iFilesFound.ToString & vbNewLine & vbNewLine &
                                    sQuesDelete & sFilesFound
 
             Dim dlgResult As DialogResult = MsgQues(sMessQues, MessageBoxButtons.YesNo)
@@ -1203,11 +1203,11 @@ Module modWorkWithFiles
                                      ByVal sSearchPattern As String,
                                      Optional ByVal searchOption As System.IO.SearchOption = System.IO.SearchOption.AllDirectories) As String()
 
-        Dim arrFiles() As String = Nothing
+        Dim arrDirs() As String = Nothing
 
         Try
-            arrFiles = Directory.GetDirectories(sPath, sSearchPattern, searchOption)
-            Return arrFiles
+            arrDirs = Directory.GetDirectories(sPath, sSearchPattern, searchOption)
+            Return arrDirs
         Catch ex As Exception
             MsgExce("DirectoryGetDirs", ex)
         End Try
@@ -1265,29 +1265,29 @@ Module modWorkWithFiles
                                         ByRef arrFiles() As String,
                                         Optional ByVal sSearchPattern As String = "",
                                         Optional ByVal searchOption As System.IO.SearchOption = System.IO.SearchOption.AllDirectories) As String()
-        Dim arrFiles1() As String
+        Dim arrFilesNew() As String
 
         Try
 
-            arrFiles1 = Directory.GetFiles(sPath, sSearchPattern, searchOption)
+            arrFilesNew = Directory.GetFiles(sPath, sSearchPattern, searchOption)
 
-            If arrFiles1 Is Nothing Then
+            If arrFilesNew Is Nothing Then
                 Return Nothing
             End If
 
-            If arrFiles1.Length > ZERO Then
+            If arrFilesNew.Length > ZERO Then
                 If arrFiles Is Nothing Then
-                    arrFiles = arrFiles1
+                    arrFiles = arrFilesNew
                 Else
-                    Dim ilastNode As Integer = arrFiles.GetUpperBound(ZERO)
+                    Dim iLastIndex As Integer = arrFiles.GetUpperBound(ZERO)
                     ' The new upper bound is the old one plus the batch length. With bound 9 and 5
                     ' new files it becomes 14, and the copy starts at index 10.
-                    ReDim Preserve arrFiles(ilastNode + arrFiles1.Length)
-                    Array.Copy(arrFiles1, ZERO, arrFiles, ilastNode + 1, arrFiles1.Length)
+                    ReDim Preserve arrFiles(iLastIndex + arrFilesNew.Length)
+                    Array.Copy(arrFilesNew, ZERO, arrFiles, iLastIndex + 1, arrFilesNew.Length)
                 End If
             End If
 
-            Return arrFiles1
+            Return arrFilesNew
 
         Catch ex As Exception
             MsgExce("DirectoryGetFiles2", ex)
@@ -1819,7 +1819,7 @@ Module modWorkWithFiles
         Dim bCreate As Boolean
         Dim fdn As String
         Dim fn As String
-        Dim sProjectsPathLength As Integer
+        Dim iProjectsPathLength As Integer
         Dim sSubFolders As String
         Dim sDirectoryName As String
         Dim arrFld As String()
@@ -1828,13 +1828,13 @@ Module modWorkWithFiles
 
         sDirectoryName = Path.GetDirectoryName(ffn)
 
-        sProjectsPathLength = gsProjectsPath.Length
+        iProjectsPathLength = gsProjectsPath.Length
 
         ' ffn must lie below gsProjectsPath; otherwise Substring throws. The first folder under
         ' the projects path is then dropped. With gsProjectsPath "W:\DATA", ffn
         ' "W:\DATA\P1\A\B\x.m3d" and fdnDest "D:\Out", folders "D:\Out\A\B" are created and
         ' "D:\Out\A\B\x.m3d" is returned.
-        sSubFolders = sDirectoryName.Substring(sProjectsPathLength + 1)
+        sSubFolders = sDirectoryName.Substring(iProjectsPathLength + 1)
 
         ' With no further backslash, IndexOf gives -1 and +1 gives 0, so a file directly in
         ' "W:\DATA\P1" keeps "P1" as its subfolder.
