@@ -667,7 +667,7 @@ Module modWorkWithFiles
         Return bContext
     End Function
 
-    Public Function StringIsEmpty(sString As String) As Boolean
+    Public Function StringIsNotEmpty(sString As String) As Boolean
         If sString Is Nothing Then Return False
         If sString.Length = ZERO Then Return False
 
@@ -1237,16 +1237,16 @@ Module modWorkWithFiles
 
         Dim arrAllFiles() As String = Nothing
 
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.a3d", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.a3t", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.t3d", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.t3t", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.m3d", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.m3t", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.cdw", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.cdt", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.frw", searchOption)
-        DirectoryGetFiles2(sPath, arrAllFiles, "*.frt", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.a3d", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.a3t", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.t3d", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.t3t", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.m3d", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.m3t", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.cdw", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.cdt", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.frw", searchOption)
+        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.frt", searchOption)
 
         Try
             Return arrAllFiles
@@ -1261,7 +1261,7 @@ Module modWorkWithFiles
     ''' Appends this pattern's results to arrFiles in place and returns only the new batch. On an
     ''' exception arrFiles is left as it was and Nothing is returned.
     ''' </summary>
-    Private Function DirectoryGetFiles2(ByVal sPath As String,
+    Private Function DirectoryGetFilesAppend(ByVal sPath As String,
                                         ByRef arrFiles() As String,
                                         Optional ByVal sSearchPattern As String = "",
                                         Optional ByVal searchOption As System.IO.SearchOption = System.IO.SearchOption.AllDirectories) As String()
