@@ -233,8 +233,7 @@ Module modWorkWithFiles
     ''' </summary>
     Private Function SecondsNow() As Integer
         Dim oNow As Date = Date.Now
-        Dim iSecNow As Integer = oNow.Hour * 3600 + oNow.Minute * 60 + oNow.Second
-        Return iSecNow
+        Return oNow.Hour * 3600 + oNow.Minute * 60 + oNow.Second
     End Function
 
     Public Sub FindReferences(ByRef arrKoFiles() As String,
@@ -423,11 +422,11 @@ Module modWorkWithFiles
 
                             If arrFilesListLast(iKoFilePos).IndexOf(S2_PNUM_S1) = ZERO Then
                                 sbOb.Remove(ZERO, sbOb.Length)
-                                sbOb.Append(arrFilesListLast(iKoFilePos).ToString.Substring((S2_PNUM_S1.Length())))
+                                sbOb.Append(arrFilesListLast(iKoFilePos).Substring((S2_PNUM_S1.Length())))
                             Else
                                 If arrFilesListLast(iKoFilePos).IndexOf(S2_DESI_S1) = ZERO Then
                                     sbDesi.Remove(ZERO, sbDesi.Length)
-                                    sbDesi.Append(arrFilesListLast(iKoFilePos).ToString.Substring((S2_DESI_S1.Length())))
+                                    sbDesi.Append(arrFilesListLast(iKoFilePos).Substring((S2_DESI_S1.Length())))
                                 Else
                                     iConRef += 1
                                     gConRef(REF_CONT_PATH, iConRef) = arrKoFiles(iKoFile)
@@ -1179,7 +1178,7 @@ Module modWorkWithFiles
         ' The fallback "??.??.???? ??:??:??" also contains a space, so LastIndexOf never returns
         ' -1 here.
         sDate = sLastWriteTime.Substring(0, sLastWriteTime.LastIndexOf(" "))
-        Return sLastWriteTime + " " + sLen.ToString() + S1_AST_S1 + ffn
+        Return sLastWriteTime + " " + sLen + S1_AST_S1 + ffn
     End Function
 
     Public Function GetFileLen(ffn As String) As String
@@ -1227,8 +1226,7 @@ Module modWorkWithFiles
         If sSearchPattern.Length > ZERO Then
             ' A missing or unreadable folder is shown and gives Nothing.
             Try
-                Dim arrFiles1() As String = Directory.GetFiles(sPath, sSearchPattern, searchOption)
-                Return arrFiles1
+                Return Directory.GetFiles(sPath, sSearchPattern, searchOption)
             Catch ex As Exception
                 MsgExce("DirectoryGetFiles", ex)
                 Return Nothing
