@@ -20,8 +20,8 @@ Module modWorkWithXml
             Exit Function
         End If
         '-----------------------------
-        Dim ellistProjPaths As XmlNode = oDocXml.GetElementsByTagName(PROJECT_PATHS).Item(0)
-        If ellistProjPaths Is Nothing Then
+        Dim oNodeProjPaths As XmlNode = oDocXml.GetElementsByTagName(PROJECT_PATHS).Item(0)
+        If oNodeProjPaths Is Nothing Then
             If bMess Then MsgExcl(TAG_PROJECT_PATHS_NOT_FOUND + vbNewLine + vbNewLine + "Пути библиотек не обновлены.", MessageBoxButtons.OK)
             Exit Function
         End If
@@ -29,8 +29,8 @@ Module modWorkWithXml
         Dim oNodeWorkspace As XmlNode = Nothing
         ' Walk backwards so removing a child does not shift the nodes still to be visited. Every
         ' Workspace entry is kept, and the first one in the file becomes the template.
-        For i As Integer = ellistProjPaths.ChildNodes.Count - 1 To 0 Step -1
-            With ellistProjPaths
+        For i As Integer = oNodeProjPaths.ChildNodes.Count - 1 To 0 Step -1
+            With oNodeProjPaths
                 ' Only the first attribute of each entry is checked for the Workspace type. A
                 ' comment or other node without attributes is removed like any other entry.
                 If .ChildNodes(i).Attributes IsNot Nothing AndAlso .ChildNodes(i).Attributes.Count > 0 AndAlso .ChildNodes(i).Attributes(0).InnerText.Trim.Equals(WORKSPACE, StringComparison.CurrentCultureIgnoreCase) Then
@@ -77,7 +77,7 @@ Module modWorkWithXml
                 End While
                 oNodeLibr.FirstChild.InnerText = sLibrary
                 oNodeLibr.LastChild.InnerText = sPath
-                ellistProjPaths.AppendChild(oNodeLibr)
+                oNodeProjPaths.AppendChild(oNodeLibr)
             Next
         End If
         FileIpjUpdate = DocXmlSave(oDocXml)
