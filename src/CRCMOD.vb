@@ -28,11 +28,11 @@ Module CRCMOD
         On Error Resume Next
 
         ' Открываем файл на считывание в бинарном режиме
-        Dim MsgStream2 As New IO.FileStream(TheFile, IO.FileMode.Open, _
+        Dim oFileStream As New IO.FileStream(TheFile, IO.FileMode.Open, _
             IO.FileAccess.Read, IO.FileShare.Read, 8192)
 
         ' Вычисляем таблицу контрольных сумм
-        Const c As Integer = &HEDB88320
+        Const POLYNOMIAL As Integer = &HEDB88320
         Dim crc As Integer
         ReDim crc32Table(256)
         For n = 0 To 255
@@ -43,7 +43,7 @@ Module CRCMOD
                     ' Clearing the low bit, dividing by 2 and masking the sign bit act as an
                     ' unsigned right shift on a signed Integer.
                     crc = (crc And &HFFFFFFFE) / 2 And &H7FFFFFFF
-                    crc = crc Xor c
+                    crc = crc Xor POLYNOMIAL
                 Else
                     crc = (crc And &HFFFFFFFE) / 2 And &H7FFFFFFF
                 End If
@@ -59,21 +59,21 @@ Module CRCMOD
         ' The array holds BUFFER_SIZE + 1 bytes, but each pass reads only BUFFER_SIZE.
         Dim Buffer(BUFFER_SIZE) As Byte
         Dim ToRead As Integer = BUFFER_SIZE
-        Dim IsRead As Integer = MsgStream2.Read(Buffer, 0, ToRead)
-        Do Until IsRead <= 0
-            For i = 0 To IsRead - 1
+        Dim iBytesRead As Integer = oFileStream.Read(Buffer, 0, ToRead)
+        Do Until iBytesRead <= 0
+            For i = 0 To iBytesRead - 1
                 Index = (crc And 255) Xor Buffer(i)
                 ' The same trick shifts right by 8 bits, after the low byte has picked the table
                 ' entry.
                 crc = (crc And &HFFFFFF00) / 256 And &HFFFFFF
                 crc = crc Xor crc32Table(Index)
             Next
-            IsRead = MsgStream2.Read(Buffer, 0, ToRead)
+            iBytesRead = oFileStream.Read(Buffer, 0, ToRead)
             If Err.Number <> 0 Then Exit Do
         Loop
 
         ' A file that could not be opened or read to its end has no checksum: Nothing is returned.
-        If Err.Number <> 0 Then MsgStream2.Close() : Exit Function
+        If Err.Number <> 0 Then oFileStream.Close() : Exit Function
 
         ' Конвертируем полученное значение в строку
         Crc32File = Not crc
@@ -83,7 +83,7 @@ Module CRCMOD
         Crc32File = UCase(Crc32File)
 
         ' Закрываем за собой файл
-        MsgStream2.Close()
+        oFileStream.Close()
     End Function
 
 End Module
