@@ -29,41 +29,41 @@ Module modWorkWithExcel
         ' If Excel cannot start, the result stays Nothing.
         If ExcelIsOpen = False Then Exit Function
         ' The third argument opens the workbook read-only.
-        Dim [Object] As Microsoft.Office.Interop.Excel.Workbook = goExcel.Workbooks.Open(ffnEx, , True)
-        Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet = [Object].Worksheets(1)
-        Dim maxRows As Integer
+        Dim oWorkbook As Microsoft.Office.Interop.Excel.Workbook = goExcel.Workbooks.Open(ffnEx, , True)
+        Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet = oWorkbook.Worksheets(1)
+        Dim iMaxRow As Integer
         With excelSheet
-            maxRows = .UsedRange.Rows.Count
-            Dim rng As Microsoft.Office.Interop.Excel.Range = .Range(.Cells(1, 1), .Cells(maxRows, 2))
-            ' Value of a multi-cell range returns a 1-based Object(,) array of maxRows rows by 2
+            iMaxRow = .UsedRange.Rows.Count
+            Dim rng As Microsoft.Office.Interop.Excel.Range = .Range(.Cells(1, 1), .Cells(iMaxRow, 2))
+            ' Value of a multi-cell range returns a 1-based Object(,) array of iMaxRow rows by 2
             ' columns.
             ObFromExcel = rng.Value
         End With
         ' The values are copied out, so the workbook is closed without saving.
-        [Object].Close(False)
+        oWorkbook.Close(False)
     End Function
 
     ' Загружает в документ Excel наименования объектов учета
     Public Sub ObNaToExcel(ByVal sArrObNa() As String)
         Dim arrExcel(,) As String = Nothing
         If ExcelIsOpen() = False Then Exit Sub
-        Dim [Object] As Microsoft.Office.Interop.Excel.Workbook = goExcel.Workbooks.Add()
-        Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet = [Object].Worksheets(1)
-        ' This is the upper bound, not the length: three items give maxRows = 2, rows 0..2, and
+        Dim oWorkbook As Microsoft.Office.Interop.Excel.Workbook = goExcel.Workbooks.Add()
+        Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet = oWorkbook.Worksheets(1)
+        ' This is the upper bound, not the length: three items give iMaxRow = 2, rows 0..2, and
         ' Excel rows 1..3.
-        Dim maxRows As Integer = sArrObNa.GetUpperBound(0)
-        ReDim arrExcel(maxRows, 2)
-        For i As Integer = 0 To maxRows
+        Dim iMaxRow As Integer = sArrObNa.GetUpperBound(0)
+        ReDim arrExcel(iMaxRow, 2)
+        For i As Integer = 0 To iMaxRow
             ' Each item must contain a space; "A12 Pump unit" becomes "A12", an empty column B,
             ' then "Pump unit" in column C.
-            Dim iPos2 As Integer = sArrObNa(i).IndexOf(" ")
-            arrExcel(i, 0) = sArrObNa(i).Substring(0, iPos2)
+            Dim iPosSpace As Integer = sArrObNa(i).IndexOf(" ")
+            arrExcel(i, 0) = sArrObNa(i).Substring(0, iPosSpace)
             arrExcel(i, 1) = ""
-            arrExcel(i, 2) = sArrObNa(i).Substring(iPos2 + 1)
+            arrExcel(i, 2) = sArrObNa(i).Substring(iPosSpace + 1)
         Next
 
         With excelSheet
-            Dim rng As Microsoft.Office.Interop.Excel.Range = .Range(.Cells(1, 1), .Cells(maxRows + 1, 3))
+            Dim rng As Microsoft.Office.Interop.Excel.Range = .Range(.Cells(1, 1), .Cells(iMaxRow + 1, 3))
             rng.Value = arrExcel
             rng = Nothing
             .Columns.AutoFit()
