@@ -44,23 +44,23 @@ Partial Public Class frmMain
 
                 msProjCopyDestPath = .SelectedPath
             End With
-            ' q is True when the projects root text does not occur in the chosen path. The check
+            ' bDestRefused is True when the projects root text does not occur in the chosen path. The check
             ' ignores case and matches the root anywhere in the path, not only at its start.
-            Dim q As Boolean = msProjCopyDestPath.IndexOf(gsProjectsPath _
+            Dim bDestRefused As Boolean = msProjCopyDestPath.IndexOf(gsProjectsPath _
             , StringComparison.CurrentCultureIgnoreCase) = -1
             ' Depth below the projects root counted in backslashes. For example, root C:\P (bound
             ' 1) and C:\P\Proj\Sub (bound 3) give 2.
-            Dim i As Integer = _
+            Dim iDepth As Integer = _
                 Split(msProjCopyDestPath, "\").GetUpperBound(0) - _
                 Split(gsProjectsPath, "\").GetUpperBound(0)
             ' A deeper folder is refused like one outside the root; the folder itself stays.
-            If i > 1 Then
-                q = True
+            If iDepth > 1 Then
+                bDestRefused = True
                 msProjCopyDestPath _
                 = GetSetting(gsAppName, "Settings", PROJ_COPY_DEST_PATH, "Не задано")
             End If
             ' Only a folder inside the projects root gets past this point and is saved.
-            If q = False Then Exit While
+            If bDestRefused = False Then Exit While
 
             ' A refused folder gives way to the saved one, so Cancel leaves no refused destination.
             msProjCopyDestPath = GetSetting(gsAppName, "Settings", PROJ_COPY_DEST_PATH, "Не задано")
@@ -83,13 +83,13 @@ Partial Public Class frmMain
             ReDim Preserve mArrProjectPaths(i + 1)
             mArrProjectPaths(i + 1) = msProjCopyDestPath
 
-            Dim ns As String
-            ns = Path.GetFileName(msProjCopyDestPath)
+            Dim sProjName As String
+            sProjName = Path.GetFileName(msProjCopyDestPath)
 
             cbPjR.BeginUpdate()
             cbPjL.BeginUpdate()
-            cbPjL.Items.Add(ns)
-            cbPjR.Items.Add(ns)
+            cbPjL.Items.Add(sProjName)
+            cbPjR.Items.Add(sProjName)
             cbPjR.EndUpdate()
             cbPjL.EndUpdate()
         End If
@@ -255,9 +255,9 @@ Partial Public Class frmMain
         Dim fdnProj As String
         fdnProj = ProjectFdnFromFfn(ffnTopAsse)
 
-        Dim arrFfnTopAsse() As String
+        Dim arrFfnAsseParts() As String
 
-        Dim arrFfnThisPart() As String
+        Dim arrFfnPartDraws() As String
 
         Dim i As Integer
         Dim j As Integer
@@ -272,91 +272,91 @@ Partial Public Class frmMain
         Dim cnt2 As Integer = 0
 
 
-        ' CurToOne sets both bOnlyCur and bCur, CurToSub sets bCurToSub and AllToSub sets bSub. In
+        ' CurToOne sets both bCurToOne and bCur, CurToSub sets bCurToSub and AllToSub sets bAllToSub. In
         ' the "Cur" modes only files under the assembly's own project folder are taken; in the "Sub"
         ' modes subfolders are rebuilt.
-        Dim bOnlyCur As Boolean = mbProjCopyCurToOne
+        Dim bCurToOne As Boolean = mbProjCopyCurToOne
 
         Dim bCurToSub As Boolean = mbProjCopyCurToSub
         Dim bCur As Boolean = mbProjCopyCurToOne
-        Dim bSub As Boolean = mbProjCopyAllToSub
+        Dim bAllToSub As Boolean = mbProjCopyAllToSub
 
         Cursor = Cursors.WaitCursor
         Refresh()
 
-        arrFfnTopAsse = ArrayThisTopAsseParts(ffnTopAsse)
+        arrFfnAsseParts = ArrayThisTopAsseParts(ffnTopAsse)
         n = 0
 
-        Dim k As Integer = arrFfnTopAsse.GetUpperBound(0)
+        Dim k As Integer = arrFfnAsseParts.GetUpperBound(0)
         ' One column per assembly file. Column n is the next free slot for a source/destination
         ' pair.
-        ReDim arrFfnSrcDest(1, arrFfnTopAsse.GetUpperBound(0))
+        ReDim arrFfnSrcDest(1, arrFfnAsseParts.GetUpperBound(0))
 
         For i = 0 To k
 
             ' Empty slots in the part list are skipped.
-            If arrFfnTopAsse(i) Is Nothing Then Continue For
+            If arrFfnAsseParts(i) Is Nothing Then Continue For
 
             ' In the "All" modes every file passes. In the "Cur" modes a path passes only if it
             ' contains fdnProj, and this match is case-sensitive.
-            If Not (bOnlyCur Or bCurToSub) _
-            OrElse (arrFfnTopAsse(i).IndexOf(fdnProj) <> -1) Then
+            If Not (bCurToOne Or bCurToSub) _
+            OrElse (arrFfnAsseParts(i).IndexOf(fdnProj) <> -1) Then
 
-                If bSub Or bCurToSub Then
-                    sFfnDest = MakeSubFolders(fdnDest, arrFfnTopAsse(i))
+                If bAllToSub Or bCurToSub Then
+                    sFfnDest = MakeSubFolders(fdnDest, arrFfnAsseParts(i))
                 Else
-                    sFfnDest = fdnDest & Path.DirectorySeparatorChar & Path.GetFileName(arrFfnTopAsse(i))
+                    sFfnDest = fdnDest & Path.DirectorySeparatorChar & Path.GetFileName(arrFfnAsseParts(i))
                 End If
 
                 ' The first copy that fails stops the whole run. Files copied before it stay in
                 ' place.
-                If FileHasBeenCopied(arrFfnTopAsse(i), sFfnDest) = False Then
+                If FileHasBeenCopied(arrFfnAsseParts(i), sFfnDest) = False Then
                     GoTo EndOfSub
                 End If
 
-                arrFfnSrcDest(0, n) = arrFfnTopAsse(i)
+                arrFfnSrcDest(0, n) = arrFfnAsseParts(i)
                 arrFfnSrcDest(1, n) = sFfnDest
                 n += 1
                 cnt += 1
 
-                arrFfnThisPart = ArrayThisPartDrawings(arrFfnTopAsse(i))
+                arrFfnPartDraws = ArrayThisPartDrawings(arrFfnAsseParts(i))
 
-                If arrFfnThisPart IsNot Nothing Then
+                If arrFfnPartDraws IsNot Nothing Then
 
-                    Dim y As Integer = arrFfnThisPart.GetUpperBound(0)
+                    Dim iDrawUb As Integer = arrFfnPartDraws.GetUpperBound(0)
                     ' The pair table grows by the part's drawing count. For example, 5 parts give
-                    ' bound (1,4), and a part with 3 drawings (y = 2) raises it to (1,7).
-                    ReDim Preserve arrFfnSrcDest(1, arrFfnSrcDest.GetUpperBound(1) + y + 1)
+                    ' bound (1,4), and a part with 3 drawings (iDrawUb = 2) raises it to (1,7).
+                    ReDim Preserve arrFfnSrcDest(1, arrFfnSrcDest.GetUpperBound(1) + iDrawUb + 1)
 
-                    For j = 0 To y
-                        If bOnlyCur Or bCurToSub Then
-                            If arrFfnThisPart(j).IndexOf(fdnProj) = -1 Then
+                    For j = 0 To iDrawUb
+                        If bCurToOne Or bCurToSub Then
+                            If arrFfnPartDraws(j).IndexOf(fdnProj) = -1 Then
                                 Continue For
                             End If
                         End If
 
                         ' Null drawing entries are skipped.
-                        If arrFfnThisPart(j) IsNot Nothing Then
-                            If bOnlyCur Or bCurToSub Then
-                                If arrFfnThisPart(j).IndexOf(fdnProj) = -1 Then
+                        If arrFfnPartDraws(j) IsNot Nothing Then
+                            If bCurToOne Or bCurToSub Then
+                                If arrFfnPartDraws(j).IndexOf(fdnProj) = -1 Then
                                     Continue For
                                 End If
                             End If
 
 
-                            If bSub Or bCurToSub Then
+                            If bAllToSub Or bCurToSub Then
                                 sFfnDest _
-                                    = MakeSubFolders(fdnDest, arrFfnThisPart(j))
+                                    = MakeSubFolders(fdnDest, arrFfnPartDraws(j))
                             Else
                                 sFfnDest _
-                                    = fdnDest & Path.DirectorySeparatorChar & Path.GetFileName(arrFfnThisPart(j))
+                                    = fdnDest & Path.DirectorySeparatorChar & Path.GetFileName(arrFfnPartDraws(j))
                             End If
 
-                            If FileHasBeenCopied(arrFfnThisPart(j), sFfnDest) = False Then
+                            If FileHasBeenCopied(arrFfnPartDraws(j), sFfnDest) = False Then
                                 GoTo EndOfSub
                             End If
 
-                            arrFfnSrcDest(0, n) = arrFfnThisPart(j)
+                            arrFfnSrcDest(0, n) = arrFfnPartDraws(j)
                             arrFfnSrcDest(1, n) = sFfnDest
                             n += 1
                             cnt2 += 1
@@ -391,28 +391,28 @@ Partial Public Class frmMain
         End If
 
         Dim CurPanel As ListView = Nothing
-        Dim CurComb As ComboBox = Nothing
+        Dim cbPj As ComboBox = Nothing
         ' The first panel whose HideSelection is True is the one whose combo gets switched to the
         ' destination project.
         Select Case True
             Case lvL.HideSelection
-                CurComb = cbPjL
+                cbPj = cbPjL
                 CurPanel = lvL
             Case lvR.HideSelection
-                CurComb = cbPjR
+                cbPj = cbPjR
                 CurPanel = lvR
         End Select
 
-        Dim item As String = Path.GetFileName(fdnDest)
-        For i = 0 To CurComb.Items.Count - 1
+        Dim sProjName As String = Path.GetFileName(fdnDest)
+        For i = 0 To cbPj.Items.Count - 1
             ' Setting SelectedIndex to the index already selected raises no SelectedIndexChanged
             ' event, so the handler is called directly to refresh the panel.
-            If item.CompareTo(CurComb.Items(i)) = 0 Then
-                If CurComb.SelectedIndex = i Then
-                    cbPj_SelectedIndexChanged(CurComb, Nothing)
+            If sProjName.CompareTo(cbPj.Items(i)) = 0 Then
+                If cbPj.SelectedIndex = i Then
+                    cbPj_SelectedIndexChanged(cbPj, Nothing)
                     Exit For
                 Else
-                    CurComb.SelectedIndex = i
+                    cbPj.SelectedIndex = i
                     Exit For
                 End If
             End If
@@ -491,23 +491,23 @@ EndOfSub:
 
         Dim cnt As Integer = 0
         ' Room for 101 names; a 102nd match raises IndexOutOfRangeException.
-        Dim af(100) As String : af(0) = Nothing
+        Dim arrFfn(100) As String : arrFfn(0) = Nothing
 
         For i As Integer = 0 To gConRef.GetUpperBound(1)
             If gConRef(0, i) Like "*.[cC][dD][wW]" _
             AndAlso gConRef(2, i).Equals("in_this") _
             AndAlso gConRef(1, i).Equals(ffnModel, StringComparison.CurrentCultureIgnoreCase) Then
-                af(cnt) = gConRef(0, i)
+                arrFfn(cnt) = gConRef(0, i)
                 cnt += 1
             End If
         Next
 
         ' Returns Nothing rather than an empty array when there are no matches.
-        If af(0) Is Nothing Then Return Nothing
+        If arrFfn(0) Is Nothing Then Return Nothing
 
-        ReDim Preserve af(cnt - 1)
+        ReDim Preserve arrFfn(cnt - 1)
 
-        Return af
+        Return arrFfn
     End Function
 
     ''' <summary>
@@ -517,39 +517,39 @@ EndOfSub:
     Private Function ArrayThisTopAsseParts(ByVal ffnTopAsse As String) As String()
 
         Dim cnt As Integer = 0
-        Dim af(100) As String
+        Dim arrFfn(100) As String
 
-        ToArrayFFN(ffnTopAsse, af, cnt)
+        ToArrayFFN(ffnTopAsse, arrFfn, cnt)
 
         For i As Integer = 0 To gConRef.GetUpperBound(1)
             If gConRef(0, i).Equals(ffnTopAsse, StringComparison.CurrentCultureIgnoreCase) _
             AndAlso (gConRef(1, i) Like "*.[mM]3[dD]" Or gConRef(1, i) Like "*.[aA]3[dD]") _
             AndAlso gConRef(3, i).Equals("in_this") Then
-                ToArrayFFN(gConRef(1, i), af, cnt)
-                ArrayRefsPaths(gConRef(1, i), af, cnt)
+                ToArrayFFN(gConRef(1, i), arrFfn, cnt)
+                ArrayRefsPaths(gConRef(1, i), arrFfn, cnt)
             End If
         Next
 
-        ' Returns Nothing when af(0) was never filled.
-        If af(0) Is Nothing Then Return Nothing
+        ' Returns Nothing when arrFfn(0) was never filled.
+        If arrFfn(0) Is Nothing Then Return Nothing
 
-        ReDim Preserve af(cnt - 1)
+        ReDim Preserve arrFfn(cnt - 1)
 
-        Return af
+        Return arrFfn
     End Function
 
     ''' <summary>
     ''' Recursive step of ArrayThisTopAsseParts. The depth follows the nesting of the assemblies in
     ''' gConRef.
     ''' </summary>
-    Private Sub ArrayRefsPaths(ByVal ffnCont As String, ByRef arrFfn() As String, ByRef i As Integer)
+    Private Sub ArrayRefsPaths(ByVal ffnCont As String, ByRef arrFfn() As String, ByRef nCount As Integer)
 
         For j As Integer = 0 To gConRef.GetUpperBound(1)
             If gConRef(0, j).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
             AndAlso (gConRef(1, j) Like "*.[mM]3[dD]" Or gConRef(1, j) Like "*.[aA]3[dD]") _
             AndAlso gConRef(3, j).Equals("in_this") Then
-                ToArrayFFN(gConRef(1, j), arrFfn, i)
-                ArrayRefsPaths(gConRef(1, j), arrFfn, i)
+                ToArrayFFN(gConRef(1, j), arrFfn, nCount)
+                ArrayRefsPaths(gConRef(1, j), arrFfn, nCount)
             End If
         Next
 
