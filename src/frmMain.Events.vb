@@ -106,14 +106,14 @@ Partial Public Class frmMain
 
     Private Sub mnuHelpManual_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpManual.Click
 
-        Dim sAppNameAndVer As New StringBuilder("Брагин Коммандер 3")
-        sAppNameAndVer.Append(" ").Append(gsAppVer)
+        Dim sbAppNameAndVer As New StringBuilder("Брагин Коммандер 3")
+        sbAppNameAndVer.Append(" ").Append(gsAppVer)
 
         ' The manual is looked for in gsAppDir as .doc, then .docx, then .pdf, and the first one
         ' found is opened.
-        Dim sDocFileName As String = Path.Combine(gsAppDir, sAppNameAndVer.ToString & ".doc")
-        Dim sDocxFileName As String = Path.Combine(gsAppDir, sAppNameAndVer.ToString & ".docx")
-        Dim sPdfFileName As String = Path.Combine(gsAppDir, sAppNameAndVer.ToString & ".pdf")
+        Dim sDocFileName As String = Path.Combine(gsAppDir, sbAppNameAndVer.ToString & ".doc")
+        Dim sDocxFileName As String = Path.Combine(gsAppDir, sbAppNameAndVer.ToString & ".docx")
+        Dim sPdfFileName As String = Path.Combine(gsAppDir, sbAppNameAndVer.ToString & ".pdf")
 
         Try
             If FileExists(sDocFileName, False) Then
@@ -165,7 +165,7 @@ Partial Public Class frmMain
         Application.DoEvents()
 
         ' Сохраняем то, что может быть очищено поисковиком. Например, если стоит галочка использовать маску
-        Dim sArrFiles As String() = mArrKoFiles
+        Dim sArrKoFiles As String() = mArrKoFiles
         ' Only array references are kept, so restoring them brings back the earlier data only as
         ' long as the search assigns new arrays rather than writing into these ones.
         Dim sArrObNa As String() = mArrObNa
@@ -180,7 +180,7 @@ Partial Public Class frmMain
             MsgExcl(STOPED_BY_USER, MessageBoxButtons.OK)
             ConsRefsClear(STOPED_BY_USER, STOPED_BY_USER)
             ' Восстановление очищенных данных
-            mArrKoFiles = sArrFiles
+            mArrKoFiles = sArrKoFiles
             mArrObNa = sArrObNa
             mArrKoCons = sArrKoCons
             mArrKoRefs = sArrKoRefs
@@ -661,11 +661,11 @@ Partial Public Class frmMain
         ' Drops the first seven characters of the control name to get the image key, e.g.
         ' "chkShowA3d" gives "a3d" and "chkShowM3dNoKO" gives "m3dnoko"; the unchecked image is
         ' stored under NO_ plus that key.
-        Dim sItemName As String = chk.Name.Substring(7).ToLower()
+        Dim sImageKey As String = chk.Name.Substring(7).ToLower()
         If chk.Checked Then
-            chk.Image = ilConsRefs.Images(sItemName)
+            chk.Image = ilConsRefs.Images(sImageKey)
         Else
-            chk.Image = ilConsRefs.Images(NO_ & sItemName)
+            chk.Image = ilConsRefs.Images(NO_ & sImageKey)
         End If
         ' The image swap above runs during load too, so restored check states show the right
         ' picture, but the list is refilled only after loading.
