@@ -313,7 +313,7 @@ Partial Public Class frmMain
         bPreviewInCornerChecked = False
     End Sub
 
-    Private Sub tsbShoeCollumns_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbType.Click, tsbSize.Click, tsbDate.Click, tsbAttr.Click, tsbOpen.Click, tsbObNa.Click, tsbDesi.Click
+    Private Sub tsbShowColumns_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbType.Click, tsbSize.Click, tsbDate.Click, tsbAttr.Click, tsbOpen.Click, tsbObNa.Click, tsbDesi.Click
         If MyBaseLoad() Then Return
 
         Dim tsbBtn As ToolStripButton = DirectCast(sender, ToolStripButton)

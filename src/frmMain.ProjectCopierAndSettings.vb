@@ -210,7 +210,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub mnuProjCopyRepPef_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyRepRef.CheckedChanged
+    Private Sub mnuProjCopyRepRef_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyRepRef.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbProjCopyRepRef = CBool(mnuProjCopyRepRef.Checked)
@@ -226,7 +226,7 @@ Partial Public Class frmMain
     ''' Copies the selected .a3d assembly, its parts and sub-assemblies, and their drawings into
     ''' msProjCopyDestPath.
     ''' </summary>
-    Private Sub mnuProjCopy_Click_1(sender As Object, e As EventArgs) Handles mnuProjCopy.Click
+    Private Sub mnuProjCopy_Click(sender As Object, e As EventArgs) Handles mnuProjCopy.Click
         ' The copier works from the search's results.
         If Not mbFindWasExec Then MsgExcl(REFS_NOT_SEARCHING) : Exit Sub
 
@@ -727,7 +727,7 @@ EndOfSub:
         MenuShowDropDown(mnuSetts, mnuSettsNewFnToObNa)
     End Sub
 
-    Private Sub mnuSettsWithounSqrBrakets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsWithoutSqrBrakets.CheckedChanged
+    Private Sub mnuSettsWithoutSqrBrakets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsWithoutSqrBrakets.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbWithoutSqrBrakets = CType(mnuSettsWithoutSqrBrakets.Checked, Boolean)
@@ -760,7 +760,7 @@ EndOfSub:
         MenuShowDropDown(mnuSetts, mnuSettsUncheckReadOnly)
     End Sub
 
-    Private Sub mnuSettsCheckBeforeReplce_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsCheckBeforeReplace.CheckedChanged
+    Private Sub mnuSettsCheckBeforeReplace_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsCheckBeforeReplace.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
         mbCheckBeforeReplace = CType(mnuSettsCheckBeforeReplace.Checked, Boolean)
@@ -788,7 +788,7 @@ EndOfSub:
     ''' <summary>
     ''' This handler has no MyBaseLoad() check, so the value is saved whenever Checked changes.
     ''' </summary>
-    Private Sub mnuSendToRecycleBin_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsSendToRecycleBin.CheckedChanged
+    Private Sub mnuSettsSendToRecycleBin_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsSendToRecycleBin.CheckedChanged
         gbSendToRecycleBin = CType(mnuSettsSendToRecycleBin.Checked, Boolean)
 
         SaveSetting(gsAppName, "Settings", SEND_TO_RECYCLEBIN _
