@@ -70,10 +70,10 @@ Partial Public Class frmMain
 
     Private Sub MenuShowDropDown(ByVal mnuMenu As ToolStripMenuItem, ByVal mnuMenuItem As ToolStripMenuItem)
         If Cursor = Cursors.AppStarting Then Return
-        ' mbShowImageChecked and bPreviewInCornerChecked are set only while a toolbar button
+        ' mbShowImageChecked and mbPreviewInCornerChecked are set only while a toolbar button
         ' copies its state to the matching menu item, so the Settings menu does not pop open for
         ' that programmatic change.
-        If mbShowImageChecked Or bPreviewInCornerChecked Then Return
+        If mbShowImageChecked Or mbPreviewInCornerChecked Then Return
         mnuMenu.ShowDropDown()
         mnuMenuItem.Select()
     End Sub
@@ -308,9 +308,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub tsbPreviewInCorner_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tsbPreviewInCorner.CheckedChanged
-        bPreviewInCornerChecked = True
+        mbPreviewInCornerChecked = True
         mnuSettsShowImageInCorner.Checked = tsbPreviewInCorner.Checked
-        bPreviewInCornerChecked = False
+        mbPreviewInCornerChecked = False
     End Sub
 
     Private Sub tsbShowColumns_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbType.Click, tsbSize.Click, tsbDate.Click, tsbAttr.Click, tsbOpen.Click, tsbObNa.Click, tsbDesi.Click

@@ -449,7 +449,7 @@ Partial Public Class frmMain
     Private msProjCopyDestPath As String
 #End Region
 
-    Private bPreviewInCornerChecked As Boolean
+    Private mbPreviewInCornerChecked As Boolean
 
 #End Region
 
