@@ -108,7 +108,7 @@ Partial Public Class frmMain
 
         ' The flag is set before the other items are unchecked. Their handlers then see this mode
         ' already on and do not re-check themselves.
-        mbProjCopyCurToOne = CBool(mnuProjCopyCurToOne.Checked)
+        mbProjCopyCurToOne = mnuProjCopyCurToOne.Checked
 
         If mbProjCopyCurToOne Then
             mnuProjCopyCurToSub.Checked = False
@@ -134,7 +134,7 @@ Partial Public Class frmMain
     Private Sub mnuProjCopyCurToSub_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyCurToSub.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbProjCopyCurToSub = CBool(mnuProjCopyCurToSub.Checked)
+        mbProjCopyCurToSub = mnuProjCopyCurToSub.Checked
 
         If mbProjCopyCurToSub Then
             mnuProjCopyCurToOne.Checked = False
@@ -160,7 +160,7 @@ Partial Public Class frmMain
     Private Sub mnuProjCopyAllToOne_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyAllToOne.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbProjCopyAllToOne = CBool(mnuProjCopyAllToOne.Checked)
+        mbProjCopyAllToOne = mnuProjCopyAllToOne.Checked
 
         If mbProjCopyAllToOne Then
             mnuProjCopyCurToOne.Checked = False
@@ -186,7 +186,7 @@ Partial Public Class frmMain
     Private Sub mnuProjCopyAllToSub_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyAllToSub.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbProjCopyAllToSub = CBool(mnuProjCopyAllToSub.Checked)
+        mbProjCopyAllToSub = mnuProjCopyAllToSub.Checked
 
         If mbProjCopyAllToSub Then
             mnuProjCopyCurToOne.Checked = False
@@ -213,7 +213,7 @@ Partial Public Class frmMain
     Private Sub mnuProjCopyRepRef_CheckedChanged(sender As Object, e As EventArgs) Handles mnuProjCopyRepRef.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbProjCopyRepRef = CBool(mnuProjCopyRepRef.Checked)
+        mbProjCopyRepRef = mnuProjCopyRepRef.Checked
 
         SaveSetting(gsAppName, "Settings", PROJ_COPY_REP_REF _
         , IIf(mbProjCopyRepRef, "1", "0"))
@@ -654,7 +654,7 @@ EndOfSub:
     Private Sub mnuSettsStartInCenter_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsStartInCenter.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbStartInCenter = CType(mnuSettsStartInCenter.Checked, Boolean)
+        mbStartInCenter = mnuSettsStartInCenter.Checked
 
         SaveSetting(gsAppName, "Settings", START_IN_CENTER _
         , CStr(IIf(mbStartInCenter, "1", "0")))
@@ -665,7 +665,7 @@ EndOfSub:
     Private Sub mnuSettsStartWithLastDirs_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsStartWithLastDirs.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbStartWithLastDirs = CType(mnuSettsStartWithLastDirs.Checked, Boolean)
+        mbStartWithLastDirs = mnuSettsStartWithLastDirs.Checked
 
         SaveSetting(gsAppName, "Settings", START_WITH_LAST_DIRS _
         , CStr(IIf(mbStartWithLastDirs, "1", "0")))
@@ -676,7 +676,7 @@ EndOfSub:
     Private Sub mnuSettsRequestToWorkingMode_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsRequestToWorkingMode.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbRequestToWorkingMode = CType(mnuSettsRequestToWorkingMode.Checked, Boolean)
+        mbRequestToWorkingMode = mnuSettsRequestToWorkingMode.Checked
 
         SaveSetting(gsAppName, "Settings", REQUEST_TO_WORKING_MODE _
         , CStr(IIf(mbRequestToWorkingMode, "1", "0")))
@@ -687,7 +687,7 @@ EndOfSub:
     Private Sub mnuSettsFindAfterLoad_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsFindAfterLoad.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbFindAfterLoad = CType(mnuSettsFindAfterLoad.Checked, Boolean)
+        mbFindAfterLoad = mnuSettsFindAfterLoad.Checked
 
         SaveSetting(gsAppName, "Settings", FIND_AFTER_LOAD _
         , CStr(IIf(mbFindAfterLoad, "1", "0")))
@@ -698,7 +698,7 @@ EndOfSub:
     Private Sub mnuSettsFindAfterProjsPathChange_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsFindAfterProjsPathChange.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbFindAfterProjsPathChange = CType(mnuSettsFindAfterProjsPathChange.Checked, Boolean)
+        mbFindAfterProjsPathChange = mnuSettsFindAfterProjsPathChange.Checked
 
         SaveSetting(gsAppName, "Settings", FIND_AFTER_PROJS_PATH_CHANGE _
         , CStr(IIf(mbFindAfterProjsPathChange, "1", "0")))
@@ -719,7 +719,7 @@ EndOfSub:
     Private Sub mnuSettsNewFnToObNa_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsNewFnToObNa.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbNewFnToObNa = CType(mnuSettsNewFnToObNa.Checked, Boolean)
+        mbNewFnToObNa = mnuSettsNewFnToObNa.Checked
 
         SaveSetting(gsAppName, "Settings", NEW_FN_TO_OBNA _
         , CStr(IIf(mbNewFnToObNa, "1", "0")))
@@ -730,7 +730,7 @@ EndOfSub:
     Private Sub mnuSettsWithoutSqrBrakets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsWithoutSqrBrakets.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbWithoutSqrBrakets = CType(mnuSettsWithoutSqrBrakets.Checked, Boolean)
+        mbWithoutSqrBrakets = mnuSettsWithoutSqrBrakets.Checked
 
         SaveSetting(gsAppName, "Settings", WITHOUT_SQR_BRAKETS _
         , CStr(IIf(mbWithoutSqrBrakets, "1", "0")))
@@ -741,7 +741,7 @@ EndOfSub:
     Private Sub mnuSettsRenDrawContainer_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsRenDrawContainer.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbRenDrawContainer = CType(mnuSettsRenDrawContainer.Checked, Boolean)
+        mbRenDrawContainer = mnuSettsRenDrawContainer.Checked
 
         SaveSetting(gsAppName, "Settings", REN_DRAW_CONTAINER _
         , CStr(IIf(mbRenDrawContainer, "1", "0")))
@@ -752,7 +752,7 @@ EndOfSub:
     Private Sub mnuSettsUncheckReadOnly_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsUncheckReadOnly.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbUncheckReadOnly = CType(mnuSettsUncheckReadOnly.Checked, Boolean)
+        mbUncheckReadOnly = mnuSettsUncheckReadOnly.Checked
 
         SaveSetting(gsAppName, "Settings", UNCHECK_READ_ONLY _
         , CStr(IIf(mbUncheckReadOnly, "1", "0")))
@@ -763,7 +763,7 @@ EndOfSub:
     Private Sub mnuSettsCheckBeforeReplace_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsCheckBeforeReplace.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbCheckBeforeReplace = CType(mnuSettsCheckBeforeReplace.Checked, Boolean)
+        mbCheckBeforeReplace = mnuSettsCheckBeforeReplace.Checked
 
         SaveSetting(gsAppName, "Settings", CHECK_BEFORE_REPLACE _
         , CStr(IIf(mbCheckBeforeReplace, "1", "0")))
@@ -774,7 +774,7 @@ EndOfSub:
     Private Sub mnuSettsSplitFiftyFifty_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsSplitFiftyFifty.CheckedChanged
         If MyBaseLoad() Then Exit Sub
 
-        mbSplitFiftyFifty = CType(mnuSettsSplitFiftyFifty.Checked, Boolean)
+        mbSplitFiftyFifty = mnuSettsSplitFiftyFifty.Checked
 
         SaveSetting(gsAppName, "Settings", SPLIT_50_50 _
         , CStr(IIf(mbSplitFiftyFifty, "1", "0")))
@@ -789,7 +789,7 @@ EndOfSub:
     ''' This handler has no MyBaseLoad() check, so the value is saved whenever Checked changes.
     ''' </summary>
     Private Sub mnuSettsSendToRecycleBin_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsSendToRecycleBin.CheckedChanged
-        gbSendToRecycleBin = CType(mnuSettsSendToRecycleBin.Checked, Boolean)
+        gbSendToRecycleBin = mnuSettsSendToRecycleBin.Checked
 
         SaveSetting(gsAppName, "Settings", SEND_TO_RECYCLEBIN _
         , CStr(IIf(gbSendToRecycleBin, "1", "0")))
@@ -798,7 +798,7 @@ EndOfSub:
     End Sub
 
     Private Sub mnuSettsRequestToDelete_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsRequestToDelete.CheckedChanged
-        gbRequestToDelete = CType(mnuSettsRequestToDelete.Checked, Boolean)
+        gbRequestToDelete = mnuSettsRequestToDelete.Checked
 
         SaveSetting(gsAppName, "Settings", REQUEST_TO_DELETE _
         , CStr(IIf(gbRequestToDelete, "1", "0")))
@@ -807,7 +807,7 @@ EndOfSub:
     End Sub
 
     Private Sub mnuSettsShowImage_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsShowImage.CheckedChanged
-        mbShowImage = CType(mnuSettsShowImage.Checked, Boolean)
+        mbShowImage = mnuSettsShowImage.Checked
 
         ' Keeps the toolbar button in step with the menu item.
         tsbShowImage.Checked = mnuSettsShowImage.Checked
@@ -828,7 +828,7 @@ EndOfSub:
     End Sub
 
     Private Sub mnuSettsShowImageInCorner_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettsShowImageInCorner.CheckedChanged
-        gbShowImageInCorner = CType(mnuSettsShowImageInCorner.Checked, Boolean)
+        gbShowImageInCorner = mnuSettsShowImageInCorner.Checked
 
         tsbPreviewInCorner.Checked = mnuSettsShowImageInCorner.Checked
 
