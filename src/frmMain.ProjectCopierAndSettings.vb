@@ -623,8 +623,7 @@ EndOfSub:
     Private Sub tstbProjectsPath_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tstbProjectsPath.TextChanged
         If MyBaseLoad() Then Exit Sub
 
-        Dim s As String = tstbProjectsPath.Text
-        If Directory.Exists(s) Then
+        If Directory.Exists(tstbProjectsPath.Text) Then
             tstbProjectsPath.ForeColor = Color.FromName(CONTROL_TEXT)
         Else
             tstbProjectsPath.ForeColor = Color.Red
