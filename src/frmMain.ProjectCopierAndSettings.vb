@@ -381,10 +381,10 @@ Partial Public Class frmMain
         If mbProjCopyRepRef Then
             For i = 0 To n - 1
                 For j = 0 To gConRef.GetUpperBound(1)
-                    If Not gConRef(0, j).Equals(arrFfnSrcDest(0, i), StringComparison.CurrentCultureIgnoreCase) Then Continue For
+                    If Not gConRef(REF_CONT_PATH, j).Equals(arrFfnSrcDest(0, i), StringComparison.CurrentCultureIgnoreCase) Then Continue For
                     For k = 0 To n - 1
                         ffnSrc = arrFfnSrcDest(0, k) : ffnDest = arrFfnSrcDest(1, k)
-                        If gConRef(1, j).Equals(ffnSrc, StringComparison.CurrentCultureIgnoreCase) Then ReferencesReplaced(arrFfnSrcDest(1, i), ffnSrc, ffnDest, False, mbUncheckReadOnly)
+                        If gConRef(REF_PATH, j).Equals(ffnSrc, StringComparison.CurrentCultureIgnoreCase) Then ReferencesReplaced(arrFfnSrcDest(1, i), ffnSrc, ffnDest, False, mbUncheckReadOnly)
                     Next
                 Next
             Next
@@ -494,10 +494,10 @@ EndOfSub:
         Dim arrFfn(100) As String : arrFfn(0) = Nothing
 
         For i As Integer = 0 To gConRef.GetUpperBound(1)
-            If gConRef(0, i) Like "*.[cC][dD][wW]" _
-            AndAlso gConRef(2, i).Equals("in_this") _
-            AndAlso gConRef(1, i).Equals(ffnModel, StringComparison.CurrentCultureIgnoreCase) Then
-                arrFfn(cnt) = gConRef(0, i)
+            If gConRef(REF_CONT_PATH, i) Like "*.[cC][dD][wW]" _
+            AndAlso gConRef(REF_CONT_IN_THIS, i).Equals("in_this") _
+            AndAlso gConRef(REF_PATH, i).Equals(ffnModel, StringComparison.CurrentCultureIgnoreCase) Then
+                arrFfn(cnt) = gConRef(REF_CONT_PATH, i)
                 cnt += 1
             End If
         Next
@@ -522,11 +522,11 @@ EndOfSub:
         ToArrayFFN(ffnTopAsse, arrFfn, cnt)
 
         For i As Integer = 0 To gConRef.GetUpperBound(1)
-            If gConRef(0, i).Equals(ffnTopAsse, StringComparison.CurrentCultureIgnoreCase) _
-            AndAlso (gConRef(1, i) Like "*.[mM]3[dD]" Or gConRef(1, i) Like "*.[aA]3[dD]") _
-            AndAlso gConRef(3, i).Equals("in_this") Then
-                ToArrayFFN(gConRef(1, i), arrFfn, cnt)
-                ArrayRefsPaths(gConRef(1, i), arrFfn, cnt)
+            If gConRef(REF_CONT_PATH, i).Equals(ffnTopAsse, StringComparison.CurrentCultureIgnoreCase) _
+            AndAlso (gConRef(REF_PATH, i) Like "*.[mM]3[dD]" Or gConRef(REF_PATH, i) Like "*.[aA]3[dD]") _
+            AndAlso gConRef(REF_IN_THIS, i).Equals("in_this") Then
+                ToArrayFFN(gConRef(REF_PATH, i), arrFfn, cnt)
+                ArrayRefsPaths(gConRef(REF_PATH, i), arrFfn, cnt)
             End If
         Next
 
@@ -545,11 +545,11 @@ EndOfSub:
     Private Sub ArrayRefsPaths(ByVal ffnCont As String, ByRef arrFfn() As String, ByRef nCount As Integer)
 
         For j As Integer = 0 To gConRef.GetUpperBound(1)
-            If gConRef(0, j).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
-            AndAlso (gConRef(1, j) Like "*.[mM]3[dD]" Or gConRef(1, j) Like "*.[aA]3[dD]") _
-            AndAlso gConRef(3, j).Equals("in_this") Then
-                ToArrayFFN(gConRef(1, j), arrFfn, nCount)
-                ArrayRefsPaths(gConRef(1, j), arrFfn, nCount)
+            If gConRef(REF_CONT_PATH, j).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
+            AndAlso (gConRef(REF_PATH, j) Like "*.[mM]3[dD]" Or gConRef(REF_PATH, j) Like "*.[aA]3[dD]") _
+            AndAlso gConRef(REF_IN_THIS, j).Equals("in_this") Then
+                ToArrayFFN(gConRef(REF_PATH, j), arrFfn, nCount)
+                ArrayRefsPaths(gConRef(REF_PATH, j), arrFfn, nCount)
             End If
         Next
 
