@@ -90,13 +90,13 @@ Partial Public Class frmMain
                 ' Column 9 holds the designer, so each item needs at least ten subitems. IIf
                 ' evaluates both branches, so GetDesignerFromFilesList runs for every item even
                 ' when the column is being cleared.
-                .SubItems(9).Text = CStr(IIf(mbShowDesi, GetDesignerFromFilesList(.Name), ""))
+                .SubItems(SUB_DESI).Text = CStr(IIf(mbShowDesi, GetDesignerFromFilesList(.Name), ""))
             End With
         Next
 
         For Each lvi As ListViewItem In lvR.Items
             With lvi
-                .SubItems(9).Text = CStr(IIf(mbShowDesi, GetDesignerFromFilesList(.Name), ""))
+                .SubItems(SUB_DESI).Text = CStr(IIf(mbShowDesi, GetDesignerFromFilesList(.Name), ""))
             End With
         Next
 
