@@ -239,9 +239,9 @@ Partial Public Class frmMain
         ' Return Nothing in a Boolean function yields False; all menus stay as just reset.
         If lv Is Nothing Then Return Nothing
 
-        Dim iSelf As Integer = lv.SelectedItems.Count
+        Dim iSelCount As Integer = lv.SelectedItems.Count
 
-        If iSelf = 0 Then Return Nothing
+        If iSelCount = 0 Then Return Nothing
 
         If lv.SelectedItems(0).SubItems.Count < 2 Then Return Nothing
 
@@ -273,12 +273,12 @@ Partial Public Class frmMain
         ' Items reaching here are expected to have at least eight subitems; column 6 holds the
         ' object name with bullet marks, column 7 a folder path or a status marker.
         Dim sObName As String = oSelectedItem.SubItems(6).Text.Replace("•", "").Trim
-        Dim sSubItem_Folder As String = oSelectedItem.SubItems(7).Text
+        Dim sRelPathOther As String = oSelectedItem.SubItems(7).Text
         ' A column 7 value without a colon is taken as relative to gsProjectsPath.
-        Dim oRefsFFN As String = IIf( _
-                sSubItem_Folder.IndexOf(":") < 0, _
-                gsProjectsPath & sSubItem_Folder, _
-                sSubItem_Folder)
+        Dim ffnOther As String = IIf( _
+                sRelPathOther.IndexOf(":") < 0, _
+                gsProjectsPath & sRelPathOther, _
+                sRelPathOther)
 
         Dim sRef_NOF As String = oSelectedItem.SubItems(7).Text
         ' The same column 7 doubles as a reference state: a dash or empty text means no reference,
@@ -298,7 +298,7 @@ Partial Public Class frmMain
         Dim b4FileExists As Boolean = FileExists(sFFN, False)
         Dim b4DirExists As Boolean = DirectoryExists(sFFN, False)
 
-        Dim b4RefExists As Boolean = FileExists(oRefsFFN, False)
+        Dim b4RefExists As Boolean = FileExists(ffnOther, False)
         ' Index 0 is the panel's own folder, so it is never offered for deletion even when empty.
         Dim b4EmptyFold As Boolean = DirectoryIsEmpty(sFFN) And oSelectedItem.Index > 0
 
@@ -307,7 +307,7 @@ Partial Public Class frmMain
 
         Dim b4WithDraws As Boolean = b4M3D And b4ContainerHasDraws
 
-        Dim b4ContCWD As Boolean = ( _
+        Dim b4Rename As Boolean = ( _
                 ( _
                     b4LVLR Or _
                     ( _
@@ -321,30 +321,30 @@ Partial Public Class frmMain
                 ) And _
                 mbFindWasExec And _
                 Not gbModeReadOnly And _
-                iSelf = 1 And _
+                iSelCount = 1 And _
                 b4ContainersWithoutReadOnly _
             )
-        Dim b4CopyMove As Boolean = ( _
+        Dim b4Copy As Boolean = ( _
                 b4LVLR And _
                 b4WorkWithFiles And _
                 mbFindWasExec And _
                 Not gbModeReadOnly And _
-                iSelf = 1 _
+                iSelCount = 1 _
             )
 
-        Dim b4MoveWithDraws As Boolean = ( _
+        Dim b4Move As Boolean = ( _
                 b4LVLR And _
                 b4WorkWithFiles And _
                 mbFindWasExec And _
                 Not gbModeReadOnly And _
-                iSelf = 1 And _
+                iSelCount = 1 And _
                 b4ContainersWithoutReadOnly _
             )
 
         Dim b4MakeDir As Boolean = b4LVLR
 
         ' An empty folder can be deleted regardless of read-only mode or whether a search ran.
-        Dim b4DISK As Boolean = ( _
+        Dim b4Delete As Boolean = ( _
                 b4EmptyFold Or _
                 ( _
                     b4LVLR And _
@@ -352,7 +352,7 @@ Partial Public Class frmMain
                     b4RefsEnabledFalse And _
                     mbFindWasExec And _
                     Not gbModeReadOnly And _
-                    iSelf = 1 _
+                    iSelCount = 1 _
                 ) _
             )
 
@@ -361,7 +361,7 @@ Partial Public Class frmMain
         If Not b4FileExists And b4DirExists Then sFFN = ""
 
         ' Reference actions get an empty tag when the reference file does not exist.
-        If Not b4RefExists Then oRefsFFN = ""
+        If Not b4RefExists Then ffnOther = ""
 
         mnuFileOpen.Enabled = b4FileExists
         popupFileOpen.Enabled = b4FileExists
@@ -373,49 +373,49 @@ Partial Public Class frmMain
         popupFileOpenFold.Tag = oSelectedItem.Name
         mnuFileOpenUsing.Enabled = b4RefExists
         popupFileOpenUsing.Enabled = b4RefExists
-        mnuFileOpenUsing.Tag = oRefsFFN
-        popupFileOpenUsing.Tag = oRefsFFN
+        mnuFileOpenUsing.Tag = ffnOther
+        popupFileOpenUsing.Tag = ffnOther
         mnuFileOpenRefer.Enabled = b4RefExists
         popupFileOpenRefer.Enabled = b4RefExists
-        mnuFileOpenRefer.Tag = oRefsFFN
-        popupFileOpenRefer.Tag = oRefsFFN
+        mnuFileOpenRefer.Tag = ffnOther
+        popupFileOpenRefer.Tag = ffnOther
         mnuFileShow.Enabled = b4FileExists
         popupFileShow.Enabled = b4FileExists
         mnuFileShow.Tag = sFFN
         popupFileShow.Tag = sFFN
         mnuFileShowUsing.Enabled = b4RefExists
         popupFileShowUsing.Enabled = b4RefExists
-        mnuFileShowUsing.Tag = oRefsFFN
-        popupFileShowUsing.Tag = oRefsFFN
+        mnuFileShowUsing.Tag = ffnOther
+        popupFileShowUsing.Tag = ffnOther
         mnuFileShowRefer.Enabled = b4RefExists
         popupFileShowRefer.Enabled = b4RefExists
-        mnuFileShowRefer.Tag = oRefsFFN
-        popupFileShowRefer.Tag = oRefsFFN
+        mnuFileShowRefer.Tag = ffnOther
+        popupFileShowRefer.Tag = ffnOther
 
-        mnuFileRename.Enabled = b4ContCWD
-        popupFileRename.Enabled = b4ContCWD
-        lblFileRename.Enabled = b4ContCWD
-        mnuFileRenameWithDraw.Visible = b4ContCWD And b4WithDraws
-        popupFileRenameWithDraw.Visible = b4ContCWD And b4WithDraws
+        mnuFileRename.Enabled = b4Rename
+        popupFileRename.Enabled = b4Rename
+        lblFileRename.Enabled = b4Rename
+        mnuFileRenameWithDraw.Visible = b4Rename And b4WithDraws
+        popupFileRenameWithDraw.Visible = b4Rename And b4WithDraws
 
-        mnuFileCopy.Enabled = b4CopyMove
-        popupFileCopy.Enabled = b4CopyMove
-        lblFileCopy.Enabled = b4CopyMove
-        mnuFileCopyWithDraw.Visible = b4CopyMove And b4WithDraws
-        popupFileCopyWithDraw.Visible = b4CopyMove And b4WithDraws
-        mnuFileMove.Enabled = b4MoveWithDraws
-        popupFileMove.Enabled = b4MoveWithDraws
-        lblFileMove.Enabled = b4MoveWithDraws
-        mnuFileMoveWithDraw.Visible = b4MoveWithDraws And b4WithDraws
-        popupFileMoveWithDraw.Visible = b4MoveWithDraws And b4WithDraws
+        mnuFileCopy.Enabled = b4Copy
+        popupFileCopy.Enabled = b4Copy
+        lblFileCopy.Enabled = b4Copy
+        mnuFileCopyWithDraw.Visible = b4Copy And b4WithDraws
+        popupFileCopyWithDraw.Visible = b4Copy And b4WithDraws
+        mnuFileMove.Enabled = b4Move
+        popupFileMove.Enabled = b4Move
+        lblFileMove.Enabled = b4Move
+        mnuFileMoveWithDraw.Visible = b4Move And b4WithDraws
+        popupFileMoveWithDraw.Visible = b4Move And b4WithDraws
 
         mnuFileMakeDir.Enabled = b4MakeDir
         popupFileMakeDir.Enabled = b4MakeDir
         lblFileMakeDir.Enabled = b4MakeDir
 
-        mnuFileDelete.Enabled = b4DISK
-        popupFileDelete.Enabled = b4DISK
-        lblFileDelete.Enabled = b4DISK
+        mnuFileDelete.Enabled = b4Delete
+        popupFileDelete.Enabled = b4Delete
+        lblFileDelete.Enabled = b4Delete
 
         ' The replace check saves each container, so it needs a KOMPAS file in use (or one of its
         ' containers, where the check leaves the focus) after a search.
@@ -437,19 +437,19 @@ Partial Public Class frmMain
         mnuFileCopyObNa.Tag = sObName_
         popupFileCopyObNa.Tag = sObName_
 
-        Dim sPanelObName As String = ""
+        Dim sPanelSelDir As String = ""
         Dim bPanelSelectedItemRO As Boolean
-        Me.GetSelectedPanelItem(sPanelObName, bPanelSelectedItemRO)
+        Me.GetSelectedPanelItem(sPanelSelDir, bPanelSelectedItemRO)
 
         If b4KOD Then
-            Dim sOBNAREFS As String = ObNaFromFFN(sFFN)
+            Dim sObNaFromFn As String = ObNaFromFFN(sFFN)
 
             ' True when the object name stored in the item differs from the one derived from the
             ' file name.
-            Dim bFromFNToOB As Boolean = Not sObName.Equals(sOBNAREFS)
-            Dim bFromNOToFO As Boolean = Not gbModeReadOnly And Not bPanelSelectedItemRO
+            Dim bObNaDiffers As Boolean = Not sObName.Equals(sObNaFromFn)
+            Dim bWritable As Boolean = Not gbModeReadOnly And Not bPanelSelectedItemRO
 
-            Dim bFnToObNa As Boolean = b4FileExists And bFromFNToOB And mbFindWasExec And bFromNOToFO
+            Dim bFnToObNa As Boolean = b4FileExists And bObNaDiffers And mbFindWasExec And bWritable
 
             mnuFileFnToObNa.Enabled = bFnToObNa
             popupFileFnToObNa.Enabled = bFnToObNa
@@ -457,25 +457,25 @@ Partial Public Class frmMain
             mnuFileFnToNa.Enabled = bFnToObNa
             popupFileFnToNa.Enabled = bFnToObNa
 
-            mnuFileChangeObNa.Enabled = bFromNOToFO
-            popupFileChangeObNa.Enabled = bFromNOToFO
+            mnuFileChangeObNa.Enabled = bWritable
+            popupFileChangeObNa.Enabled = bWritable
 
-            mnuFileChangeNa.Enabled = bFromNOToFO
-            popupFileChangeNa.Enabled = bFromNOToFO
+            mnuFileChangeNa.Enabled = bWritable
+            popupFileChangeNa.Enabled = bWritable
 
-            Dim bFromNewToFil As Boolean = ( _
-                    sOBNAREFS.Length > 0 And b4FileExists And b4LVLR And _
-                    bFromFNToOB And mbFindWasExec And Not gbModeReadOnly _
+            Dim bObNaToFn As Boolean = ( _
+                    sObNaFromFn.Length > 0 And b4FileExists And b4LVLR And _
+                    bObNaDiffers And mbFindWasExec And Not gbModeReadOnly _
                 )
 
-            mnuFileObNaToFn.Enabled = bFromNewToFil
-            popupFileObNaToFn.Enabled = bFromNewToFil
+            mnuFileObNaToFn.Enabled = bObNaToFn
+            popupFileObNaToFn.Enabled = bObNaToFn
 
-            mnuFileNaToFn.Enabled = bFromNewToFil
-            popupFileNaToFn.Enabled = bFromNewToFil
+            mnuFileNaToFn.Enabled = bObNaToFn
+            popupFileNaToFn.Enabled = bObNaToFn
 
-            mnuFileObToFn.Enabled = bFromNewToFil
-            popupFileObToFn.Enabled = bFromNewToFil
+            mnuFileObToFn.Enabled = bObNaToFn
+            popupFileObToFn.Enabled = bObNaToFn
         End If
 
         mnuFileSepaRef.Visible = b4Refs
