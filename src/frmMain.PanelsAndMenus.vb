@@ -788,9 +788,9 @@ Partial Public Class frmMain
                 .Columns(0).ImageKey = ICON_USING
                 .Refresh()
             End With
-            Dim ListViewItem As ListViewItem
-            For Each ListViewItem In lvCons.Items
-                With ListViewItem
+            Dim lvItem As ListViewItem
+            For Each lvItem In lvCons.Items
+                With lvItem
                     ' The first three characters of an image key are the base state; anything
                     ' after them is a check-result mark. Cutting to three characters clears the
                     ' mark, so every key must be at least three characters long.
@@ -803,10 +803,10 @@ Partial Public Class frmMain
             Dim iContainersWithRefsQuantity As Integer = ContainersWithRefsCount()
 
             Dim i As Integer = 0
-            For Each ListViewItem In lvCons.Items
+            For Each lvItem In lvCons.Items
 
                 ' исключается найденный контейнер
-                If ListViewItem.ForeColor <> Drawing.Color.FromKnownColor(Drawing.KnownColor.GrayText) Then
+                If lvItem.ForeColor <> Drawing.Color.FromKnownColor(Drawing.KnownColor.GrayText) Then
 
                     i += 1
 
@@ -821,20 +821,20 @@ Partial Public Class frmMain
                     End With
 
                     If Not mbReplaceCheckCancel Then
-                        Dim sLVICText As String = ListViewItem.Name
-                        If sLVICText.Length > 0 Then
+                        Dim ffnCont As String = lvItem.Name
+                        If ffnCont.Length > 0 Then
 
                             Dim bToCheck As Boolean = False
-                            With ListViewItem
+                            With lvItem
                                 If .ImageKey IsNot Nothing Then
                                     bToCheck = Not .ImageKey Like MASK_REP AndAlso Not .ImageKey Like MASK_NOREP
                                 End If
                             End With
 
                             If bToCheck Then
-                                Dim sStateOfListViewItem As String = ListViewItem.ImageKey.Substring(0, 3)
+                                Dim sStateOfListViewItem As String = lvItem.ImageKey.Substring(0, 3)
 
-                                With ListViewItem
+                                With lvItem
                                     .ForeColor = Drawing.Color.Green
                                     .ImageKey = ICON_SCAN
                                     .Focused = True
@@ -847,16 +847,16 @@ Partial Public Class frmMain
                                 Me.Refresh()
 
                                 ' The container must still hold the selected file and take a save.
-                                If ReferencesReplaced(sLVICText, "", SelectedItemPath(), True) > 0 Then
-                                    ListViewItem.ImageKey = sStateOfListViewItem & SUFF_REP
+                                If ReferencesReplaced(ffnCont, "", SelectedItemPath(), True) > 0 Then
+                                    lvItem.ImageKey = sStateOfListViewItem & SUFF_REP
                                     iContainersChecked += 1
                                 Else
-                                    ListViewItem.ImageKey = sStateOfListViewItem & SUFF_NOREP
+                                    lvItem.ImageKey = sStateOfListViewItem & SUFF_NOREP
                                     iContainersNoReplaceableQuantity += 1
                                 End If
 
                                 ' Здесь очищается Green
-                                ListViewItem.ForeColor = lvCons.ForeColor
+                                lvItem.ForeColor = lvCons.ForeColor
                             End If
 
                         End If
@@ -868,7 +868,7 @@ Partial Public Class frmMain
                 If mbReplaceCheckCancel Then
                     ' On cancel, marks are stripped only up to and including the current row, and
                     ' the cancel flag is consumed so the next check can run.
-                    ReplaceUncheck(ListViewItem)
+                    ReplaceUncheck(lvItem)
                     mbReplaceCheckCancel = False
                     Exit For
                 End If
