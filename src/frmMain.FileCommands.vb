@@ -641,15 +641,15 @@ ExitProc:
         Dim bOneFile As Boolean = False
         Dim bOneFolder As Boolean = False
         Dim bCons As Boolean = (lv Is lvCons)
-        Dim bP3Other As Boolean = (Not lvOther Is Nothing)
-        Dim bP3Active As Boolean = Not bP3Other
+        Dim bMove As Boolean = (Not lvOther Is Nothing)
+        Dim bRename As Boolean = Not bMove
         Dim bMoveRename As Boolean = False
         Dim bAbortProgr As Boolean = False
         Dim bCopied As Boolean = True
         Dim sTopItem As String, sOldName As String, sOldEntry As String, sNewEntry As String, sNewPath As String
         Dim sOldPath As String, sOldExtension As String
         Dim lvItem As ListViewItem
-        Dim idx As Integer, eh As Integer
+        Dim idx As Integer, iTopIndex As Integer
 
         If Not IsKOOpen(0, True, True, Nothing, "", False) Then Return False
 
@@ -672,16 +672,16 @@ ExitProc:
             sOldPath = lv.Items(0).Name
         End If
         Select Case True
-            Case bP3Other : sNewPath = lvOther.Items(0).Name
-            Case bP3Active : sNewPath = sOldPath
+            Case bMove : sNewPath = lvOther.Items(0).Name
+            Case bRename : sNewPath = sOldPath
         End Select
 
         ' The top item is remembered so the scroll position can be restored after refilling.
-        ' Mono gives none while the list is scrolled sideways: eh = idx then restores no top row.
+        ' Mono gives none while the list is scrolled sideways: iTopIndex = idx then restores no top row.
         If lv.TopItem Is Nothing Then
-            eh = idx
+            iTopIndex = idx
         Else
-            eh = lv.TopItem.Index
+            iTopIndex = lv.TopItem.Index
             sTopItem = lv.TopItem.Name
         End If
 
@@ -700,8 +700,8 @@ ExitProc:
 
         '-- оставляем приведенное к прежнему виду имя файла или папки
         Select Case True
-            Case bP3Other
-            Case bP3Active
+            Case bMove
+            Case bRename
                 ' The comparison ignores case, so a rename that only changes case is refused.
                 If String.Compare(sNewName, sOldName, True) = 0 Then
                     MsgExcl("Исходное имя файла" & vbCrLf & _
@@ -734,7 +734,7 @@ ExitProc:
             If UserStop() Then Return False
 
             '-- собственно работа
-            MainStatus(IIf(bP3Active, RENAMING_P3, MOVING_P3), "")
+            MainStatus(IIf(bRename, RENAMING_P3, MOVING_P3), "")
             mbMoveRename = True
             bCopied = MoveRenameEntry(sOldEntry, sNewEntry, bOneFile, bOneFolder)
 
@@ -763,8 +763,8 @@ ExitProc:
 
                 lvItem = Nothing
                 Select Case True
-                    Case (bP3Other) : lvItem = lvOther.Items.Item(sNewEntry)
-                    Case (bP3Active)
+                    Case (bMove) : lvItem = lvOther.Items.Item(sNewEntry)
+                    Case (bRename)
                         lvItem = lv.Items.Item(sNewEntry)
                         If lvItem Is Nothing Then
                             lvItem = lv.Items.Item(sOldEntry)
@@ -779,14 +779,14 @@ ExitProc:
             End If
 
             If Not lvItem Is Nothing Then
-                If bP3Other Then
+                If bMove Then
                     For Each lvi As ListViewItem In lvOther.SelectedItems
                         lvi.Selected = False
                     Next
                 End If
                 ' Scrolling to the end first makes EnsureVisible bring the old top item back to
                 ' the top. Try covers a top item that has been moved away.
-                If bP3Active AndAlso eh < idx AndAlso lv.Items.Count > 0 Then
+                If bRename AndAlso iTopIndex < idx AndAlso lv.Items.Count > 0 Then
                     lv.Items(lv.Items.Count - 1).EnsureVisible()
                     Try
                         lv.Items(sTopItem).EnsureVisible()
