@@ -824,8 +824,8 @@ ExitProc:
 
         Dim bMoveRename As Boolean = True
         Dim sDateSizePath As String
-        Dim rci As Integer
-        Dim saErrNa() As String
+        Dim iReplaced As Integer
+        Dim arrFolderFiles() As String
         Dim ub As Integer
 
 
@@ -843,8 +843,8 @@ ExitProc:
                 ' A file other than a drawing is moved only if ReferencesReplace reports at least
                 ' one replacement. Otherwise the copy is removed and the move counts as failed.
                 If Not dfn Like "*.[cC][dD][wW]" Then
-                    rci = ReferencesReplace(sfn, dfn)
-                    If rci = 0 Then '-- Замещения не проходили
+                    iReplaced = ReferencesReplace(sfn, dfn)
+                    If iReplaced = 0 Then '-- Замещения не проходили
                         '-- раз всё же не было замещений, то удалим «лишнюю» копию...
                         MainStatus(DELETING_FILE_P3, "")
                         FileDelete(dfn, False, False)
@@ -886,8 +886,8 @@ ExitProc:
                 End If
 
             ElseIf bOneFold Then
-                saErrNa = Directory.GetFiles(sfn, "*.*", SearchOption.AllDirectories)
-                ub = saErrNa.GetUpperBound(0)
+                arrFolderFiles = Directory.GetFiles(sfn, "*.*", SearchOption.AllDirectories)
+                ub = arrFolderFiles.GetUpperBound(0)
                 ' A folder is moved only when it and its subfolders contain no files at all;
                 ' otherwise nothing is moved and the move counts as failed.
                 If ub < 0 Then Directory.Move(sfn, dfn) Else bMoveRename = False
