@@ -269,23 +269,23 @@ ExitProc:
 
     ''' <summary>
     ''' Builds a file name from the focused item's designation and title. Text before the first
-    ''' space is the designation, with sOboz appended, and the rest is the title.
+    ''' space is the designation, with sIzmRnd appended, and the rest is the title.
     ''' </summary>
     Private Function FnFromObNa(ByVal lv As ListView, _
                                 Optional ByVal bObToFn As Boolean = False, _
                                 Optional ByVal bNaToFn As Boolean = False) As String
 
         Dim sObNa As String = lv.FocusedItem.SubItems(6).Text.Replace("•", "").Trim
-        Dim sOb As String = "", sNa As String = "", sOboz As String = "", sFN As String = ""
+        Dim sOb As String = "", sNa As String = "", sIzmRnd As String = "", sFN As String = ""
         Dim ffn As String = lv.FocusedItem.Name, i As Integer
 
-        ObozFromFullFileName(ffn, sOboz)
+        ObozFromFullFileName(ffn, sIzmRnd)
 
         i = sObNa.IndexOf(" ")
         If i > -1 Then
             sOb = sObNa.Substring(0, i).Trim
             sNa = sObNa.Substring(i).Trim
-            sObNa = sOb & sOboz & " " & sNa
+            sObNa = sOb & sIzmRnd & " " & sNa
         End If
 
         If bObToFn And bNaToFn Then
@@ -293,7 +293,7 @@ ExitProc:
 
 
             Select Case True
-                Case bObToFn : sObNa = sObNa.Substring(0, i) & sOboz
+                Case bObToFn : sObNa = sObNa.Substring(0, i) & sIzmRnd
                 Case bNaToFn : sObNa = sNa
             End Select
 
