@@ -34,8 +34,8 @@ Partial Public Class frmMain
 
         ' In lvCons, bold marking rather than selection decides which items are processed.
         Dim bCons As Boolean = (oListView Is lvCons)
-        Dim fda As String, fdo As String, sObNaGiven As String = sNewObNa
-        Dim lvItem As ListViewItem, sIcon As String, s As String
+        Dim ffn As String, sObNaFromFn As String, sObNaGiven As String = sNewObNa
+        Dim lvItem As ListViewItem, sIcon As String, sDateSizePath As String
         Cursor = Cursors.WaitCursor
 
         For Each lvItem In oListView.Items
@@ -47,27 +47,27 @@ Partial Public Class frmMain
                 End If
             End With
 
-            fda = lvItem.Name '-- old Full File Name
+            ffn = lvItem.Name '-- old Full File Name
             ' Only a full path with a drive letter and a three-letter extension from these
             ' character sets passes, for example "C:\a\x.cdw" or "C:\a\x.m3d". Folders and other
             ' files are skipped.
-            If Not FullPathLike(fda, "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then Continue For
+            If Not FullPathLike(ffn, "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then Continue For
 
             If bOnlyDraw Then
-                If Not fda Like "*.[cC][dD][wW]" Then Continue For
+                If Not ffn Like "*.[cC][dD][wW]" Then Continue For
             End If
 
-            fdo = ObNaFromFFN(fda)
+            sObNaFromFn = ObNaFromFFN(ffn)
 
             If bOnlyChange Then
                 sNewObNa = InputEntryName( _
-                   IIf(bOnlyNa, INPUT_NA, INPUT_OBNA), fdo)
+                   IIf(bOnlyNa, INPUT_NA, INPUT_OBNA), sObNaFromFn)
                 ' Cancelling or entering nothing stops the whole batch, not just this file.
                 If sNewObNa Is Nothing Then GoTo ExitProc
                 If sNewObNa.Length = 0 Then GoTo ExitProc
             Else
                 ' Each file takes the value from its own name, unless the caller gave one.
-                sNewObNa = IIf(sObNaGiven.Length = 0, fdo, sObNaGiven)
+                sNewObNa = IIf(sObNaGiven.Length = 0, sObNaFromFn, sObNaGiven)
             End If
 
             Do
@@ -79,13 +79,13 @@ Partial Public Class frmMain
                     Refresh()
                     ' The date-size-path key is taken before writing, because writing changes the
                     ' file's date and size. ObNaToLvToArr needs the old key to find the entry.
-                    s = DateSizePath(fda, "")
-                    If ObNaToProp(fda, sNewObNa, bOnlyNa) Then
-                        ObNaToLvToArr(fda, sNewObNa, s)
+                    sDateSizePath = DateSizePath(ffn, "")
+                    If ObNaToProp(ffn, sNewObNa, bOnlyNa) Then
+                        ObNaToLvToArr(ffn, sNewObNa, sDateSizePath)
                         If sNewObNa.Length = 0 Then
-                            FileLogAppend("Удаление PN   " & fda)
+                            FileLogAppend("Удаление PN   " & ffn)
                         Else
-                            FileLogAppend("Изменение Обозначения Наименования  " & sNewObNa & "  в файле  " & fda)
+                            FileLogAppend("Изменение Обозначения Наименования  " & sNewObNa & "  в файле  " & ffn)
                         End If
                     End If
                     Exit Do
