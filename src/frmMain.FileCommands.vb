@@ -307,12 +307,12 @@ ExitProc:
                     .Replace("?", "_").Replace("<", "_").Replace(">", "_").Replace("|", "_")
 
         Dim s As String = Path.GetExtension(ffn)
-        Dim sNcOnly As String = Path.GetFileNameWithoutExtension(ffn)
+        Dim sFnOnly As String = Path.GetFileNameWithoutExtension(ffn)
         Dim sSqrBr As String = ""
         ' A trailing bracketed suffix of the old name is kept after a space. With no suffix,
         ' TrimEnd leaves no trailing space.
-        If sNcOnly Like "*[[]*[]]" Then _
-            sSqrBr = sNcOnly.Substring(sNcOnly.LastIndexOf("["))
+        If sFnOnly Like "*[[]*[]]" Then _
+            sSqrBr = sFnOnly.Substring(sFnOnly.LastIndexOf("["))
         Return sFN & (" " & sSqrBr).TrimEnd
 
     End Function
