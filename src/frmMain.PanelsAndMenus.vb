@@ -272,15 +272,15 @@ Partial Public Class frmMain
 
         ' Items reaching here are expected to have at least eight subitems; column 6 holds the
         ' object name with bullet marks, column 7 a folder path or a status marker.
-        Dim sObName As String = oSelectedItem.SubItems(6).Text.Replace("•", "").Trim
-        Dim sRelPathOther As String = oSelectedItem.SubItems(7).Text
+        Dim sObName As String = oSelectedItem.SubItems(SUB_PNUM).Text.Replace("•", "").Trim
+        Dim sRelPathOther As String = oSelectedItem.SubItems(SUB_PATH_OTHER).Text
         ' A column 7 value without a colon is taken as relative to gsProjectsPath.
         Dim ffnOther As String = IIf( _
                 sRelPathOther.IndexOf(":") < 0, _
                 gsProjectsPath & sRelPathOther, _
                 sRelPathOther)
 
-        Dim sRef_NOF As String = oSelectedItem.SubItems(7).Text
+        Dim sRef_NOF As String = oSelectedItem.SubItems(SUB_USED).Text
         ' The same column 7 doubles as a reference state: a dash or empty text means no reference,
         ' IS_USED means the file is in use.
         Dim b4RefsEnabledFalse As Boolean = _
@@ -431,7 +431,7 @@ Partial Public Class frmMain
         popupFileCopyPath.Enabled = True
         mnuFileCopyPath.Tag = oSelectedItem.Name
         popupFileCopyPath.Tag = oSelectedItem.Name
-        Dim sObName_ As String = oSelectedItem.SubItems(6).Text.Replace("•", "").Trim()
+        Dim sObName_ As String = oSelectedItem.SubItems(SUB_PNUM).Text.Replace("•", "").Trim()
         mnuFileCopyObNa.Enabled = sObName_.Length > 0
         popupFileCopyObNa.Enabled = sObName_.Length > 0
         mnuFileCopyObNa.Tag = sObName_
@@ -505,7 +505,7 @@ Partial Public Class frmMain
                 If .SubItems.Count < 5 Then Continue For
                 ' Any container whose column 4 shows the read-only text blocks the result. Rows
                 ' with fewer than five subitems are skipped, and an empty list gives True.
-                If Not .SubItems(4).Text.Equals("Только чтение") Then Continue For
+                If Not .SubItems(SUB_ATTR).Text.Equals("Только чтение") Then Continue For
                 Return False
             End With
         Next
@@ -558,7 +558,7 @@ Partial Public Class frmMain
                 End If
 
                 ' Column 4 holds the read-only status text of the item.
-                bSelectedItemRO = oListItem.SubItems(4).Text.Equals("Только чтение")
+                bSelectedItemRO = oListItem.SubItems(SUB_ATTR).Text.Equals("Только чтение")
 
                 Return oListItem
             End If
@@ -757,7 +757,7 @@ Partial Public Class frmMain
         ' As in FoldsFilesCount, an empty extension column marks a folder; ".." is left out too.
         mbSelectFiles = True
         For Each lvi As ListViewItem In lv.Items
-            lvi.Selected = lvi.SubItems(1).Text.Length > 0 AndAlso Not lvi.Text.Equals(DIR_UP) AndAlso lvi.Name Like sMask
+            lvi.Selected = lvi.SubItems(SUB_TYPE).Text.Length > 0 AndAlso Not lvi.Text.Equals(DIR_UP) AndAlso lvi.Name Like sMask
         Next
         mbSelectFiles = False
 
