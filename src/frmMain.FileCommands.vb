@@ -226,10 +226,10 @@ ExitProc:
                 ' Every item whose full path matches, ignoring case, is updated. SubItems(6) holds
                 ' the designation and title, and SubItems(1).Tag holds the extension.
                 If .Name.Equals(ffn, System.StringComparison.CurrentCultureIgnoreCase) Then
-                    .SubItems(6).Text = ObozNaimForListView(ffn, CStr(.SubItems(1).Tag), sNewObNa)
-                    .SubItems(6).ForeColor = IIf(ListViewItemForeColor(ffn, CStr(.SubItems(1).Tag), sNewObNa) = Color.Blue, Color.Blue, .ForeColor)
-                    .SubItems(2).Text = sSize
-                    .SubItems(3).Text = sDate
+                    .SubItems(SUB_PNUM).Text = ObozNaimForListView(ffn, CStr(.SubItems(SUB_TYPE).Tag), sNewObNa)
+                    .SubItems(SUB_PNUM).ForeColor = IIf(ListViewItemForeColor(ffn, CStr(.SubItems(SUB_TYPE).Tag), sNewObNa) = Color.Blue, Color.Blue, .ForeColor)
+                    .SubItems(SUB_SIZE).Text = sSize
+                    .SubItems(SUB_DATE).Text = sDate
                 End If
             End With
         Next lvItem
@@ -275,7 +275,7 @@ ExitProc:
                                 Optional ByVal bObToFn As Boolean = False, _
                                 Optional ByVal bNaToFn As Boolean = False) As String
 
-        Dim sObNa As String = lv.FocusedItem.SubItems(6).Text.Replace("•", "").Trim
+        Dim sObNa As String = lv.FocusedItem.SubItems(SUB_PNUM).Text.Replace("•", "").Trim
         Dim sOb As String = "", sNa As String = "", sIzmRnd As String = "", sFN As String = ""
         Dim ffn As String = lv.FocusedItem.Name, i As Integer
 
@@ -692,7 +692,7 @@ ExitProc:
                 sOldExtension = IO.Path.GetExtension(sOldEntry)
             Else
                 sOldName = .Text.Trim
-                sOldExtension = CStr(.SubItems(1).Tag)
+                sOldExtension = CStr(.SubItems(SUB_TYPE).Tag)
                 ' The Tag stores the extension without its dot.
                 If sOldExtension.Length > 0 Then sOldExtension = "." & sOldExtension
             End If
