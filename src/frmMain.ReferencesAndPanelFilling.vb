@@ -148,27 +148,27 @@ Partial Public Class frmMain
     'Если в списке контейнеров нет колонки ссылок, то меняем ссылку только в спецификации и выходим
     If lvCons.Items(0).SubItems.Count < 7 Then RelativePathUpdate(lvRefs, sRelOldRef, sRelNewRef) : ReferencesReplace = -1 : Exit Function
 
-    Dim ffnBackup As String, sBackup As String, sDirTmp As String 'Бекап и его папка
+    Dim fdnBackup As String, fdnBackupRoot As String, sDirTmp As String 'Бекап и его папка
 
     sDirTmp = FileIO.SpecialDirectories.Temp
-    sBackup = PathCombine(sDirTmp, "ZendeTec")
+    fdnBackupRoot = PathCombine(sDirTmp, "ZendeTec")
     ' A failed folder creation returns 0 before the flag is set and before any file is touched.
-    If Not DirectoryCreate(sBackup, True) Then Exit Function
-    ffnBackup = PathCombine(sBackup, "Backup")
-    If Not DirectoryCreate(ffnBackup, True) Then Exit Function
+    If Not DirectoryCreate(fdnBackupRoot, True) Then Exit Function
+    fdnBackup = PathCombine(fdnBackupRoot, "Backup")
+    If Not DirectoryCreate(fdnBackup, True) Then Exit Function
 
     mbReplacesReference = True
 
-    Dim iItems As Integer, iReplace As Integer
-    Dim lwi As ListViewItem, lwi1 As ListViewItem, ffn As String, ffnReserv As String, sKey As String
-    Dim sKeyOld As String, sKeyRemOld As String
-    Dim cList As Integer 'Количество контейнеров со ссылками
+    Dim iRefsReplaced As Integer, iReplace As Integer
+    Dim lwi As ListViewItem, lwi1 As ListViewItem, ffn As String, sImageKeyOld As String, sKey As String
+    Dim ffnBackupCopy As String, sBackupName As String
+    Dim iConsToReplace As Integer 'Количество контейнеров со ссылками
     Dim bReplace As Boolean 'Признак успешности замены всех ссылок в контейнерах
 
     'Находим контейнеры, которые в коде ссылаются на ffnRefOld, и заменяем в них ссылку на ffnRefNew.
     'Перед заменой контейнер копируется в папку Backup; если замена прошла не во всех контейнерах,
     'контейнеры восстанавливаются из копий. Папка с копиями в любом случае удаляется.
-    cList = ContainersWithRefsCount()
+    iConsToReplace = ContainersWithRefsCount()
     iReplace = 0
     ' Suffixes left from an earlier run are stripped, so the mask checks below see only marks set
     ' during this run.
@@ -187,7 +187,7 @@ Partial Public Class frmMain
         iReplace = iReplace + 1
         With lvCons.Columns(0)
           .Text = "Контейнеры (" & iReplace.ToString & "/"
-          If chkConsWithFileName.Checked Then .Text += cList.ToString & "/"
+          If chkConsWithFileName.Checked Then .Text += iConsToReplace.ToString & "/"
           .Text += lvCons.Items.Count.ToString & ")"
         End With
 
@@ -202,13 +202,13 @@ Partial Public Class frmMain
         If lwi.SubItems(7).Text.Equals(sRelNewRef) Then Continue For 'Уже заменена
 
         ' ImageKey must have at least three characters for Substring.
-        ffnReserv = lwi.ImageKey : sKey = ffnReserv.Substring(0, 3)
+        sImageKeyOld = lwi.ImageKey : sKey = sImageKeyOld.Substring(0, 3)
         lwi.Focused = True : lwi.EnsureVisible()
 
-        If ffnReserv Like MASK_NOREP Then
+        If sImageKeyOld Like MASK_NOREP Then
           'Без замены
           Exit For
-        ElseIf ffnReserv Like MASK_REP Then
+        ElseIf sImageKeyOld Like MASK_REP Then
           'We have already requested
         Else
           If mbCheckBeforeReplace Then
@@ -219,49 +219,49 @@ Partial Public Class frmMain
         EqualItemsUpdate(lvCons, ffn, ICON_REPLACE, Color.DarkMagenta, sRelOldRef)
 
         'Копируем файл в backup
-        sKeyRemOld = FileNameWithIndex(ffn, lwi.Index)
+        sBackupName = FileNameWithIndex(ffn, lwi.Index)
         ' The Backup folder is flat, so the list index is added to the name. Two containers named
         ' A.cdw at rows 3 and 12 become A3.cdw and A12.cdw. The restore below rebuilds the same
         ' name from lwi.Index, so the rows must not be reordered in between.
-        sKeyOld = PathCombine(ffnBackup, sKeyRemOld)
+        ffnBackupCopy = PathCombine(fdnBackup, sBackupName)
         ' Date, size and path are saved before the change, for the list update after success or
         ' after restore.
         lwi.Tag = DateSizePath(ffn, "")
 
         MainStatus(BACKUPING_CONTAINER_P3, "")
-        ' A copy failure ends the loop and leaves the total short of cList, so the restore runs.
-        If Not FileCopy(ffn, sKeyOld, True) Then
+        ' A copy failure ends the loop and leaves the total short of iConsToReplace, so the restore runs.
+        If Not FileCopy(ffn, ffnBackupCopy, True) Then
           'Если не получилось скопировать файл, то прекращаем замену
-          EqualItemsUpdate(lvCons, ffn, ffnReserv, Color.FromKnownColor(KnownColor.WindowText), sRelOldRef) : Exit For
+          EqualItemsUpdate(lvCons, ffn, sImageKeyOld, Color.FromKnownColor(KnownColor.WindowText), sRelOldRef) : Exit For
         End If
 
         'Заменяем ссылки в контейнере ffn
-        iItems = ReferencesReplaced(ffn, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly, mbRenDrawContainer, mbNewFnToObNa, False)
+        iRefsReplaced = ReferencesReplaced(ffn, ffnRefOld, ffnRefNew, False, mbUncheckReadOnly, mbRenDrawContainer, mbNewFnToObNa, False)
         ' On a stop, both the table update and the restore are skipped. Only the backups are
         ' deleted, and the header and flag are reset below.
         If UserStop() Then GoTo Exit_
         ' A positive count marks the rows replaced and goes on to the next container. Zero marks
         ' the container as not replaced, and a negative count restores its old icon. Both of those
         ' end the run.
-        If iItems > 0 Then
+        If iRefsReplaced > 0 Then
           'Иконка контейнера меняется на РЕПЛЕЙСАБЛ, его ссылки, которые указывают на заменяемые контейнеры,
           'изменяем на ссылку, на которую меняют, контейнер идёт на перерисовку
           ReferencesReplace += EqualItemsUpdate(lvCons, ffn, sKey + SUFF_REP, Color.FromKnownColor(KnownColor.WindowText), sRelNewRef)
           Continue For
-        ElseIf iItems = 0 Then
+        ElseIf iRefsReplaced = 0 Then
           EqualItemsUpdate(lvCons, ffn, sKey + SUFF_NOREP, Color.FromKnownColor(KnownColor.WindowText), sRelOldRef)
         Else
-          EqualItemsUpdate(lvCons, ffn, ffnReserv, Color.FromKnownColor(KnownColor.WindowText), sRelOldRef)
+          EqualItemsUpdate(lvCons, ffn, sImageKeyOld, Color.FromKnownColor(KnownColor.WindowText), sRelOldRef)
         End If
         ReferencesReplace = 0 : Exit For
       End If
 
     Next lwi
 
-    ' Success needs the rows counted by EqualItemsUpdate to add up to cList, the bold WindowText
+    ' Success needs the rows counted by EqualItemsUpdate to add up to iConsToReplace, the bold WindowText
     ' rows counted before the loop. Every break leaves the total short, and most break paths set
     ' it to 0 first, so the restore branch runs.
-    bReplace = ReferencesReplace = cList
+    bReplace = ReferencesReplace = iConsToReplace
     If bReplace Then
       ' Сервис только при успешной замене
       For Each lwi1 In lvCons.Items
@@ -282,9 +282,9 @@ Partial Public Class frmMain
         ' Backup.
         If lwi.SubItems(7).Text.Equals(sRelNewRef) Then
           ffn = lwi.Name
-          sKeyRemOld = FileNameWithIndex(ffn, lwi.Index)
-          sKeyOld = PathCombine(ffnBackup, sKeyRemOld)
-          FileMove(sKeyOld, ffn, False)
+          sBackupName = FileNameWithIndex(ffn, lwi.Index)
+          ffnBackupCopy = PathCombine(fdnBackup, sBackupName)
+          FileMove(ffnBackupCopy, ffn, False)
           UpdateArrayFilesListNew(lwi.Tag, ffn, "", "", "")
           EqualItemsUpdate(lvCons, ffn, "", lwi.ForeColor, sRelOldRef)
         End If
@@ -299,7 +299,7 @@ Exit_:
 
     MainStatus(DELETING_BACKUP_COPYES_P3, "")
     ' Removes the parent folder together with Backup.
-    DirectoryDelete(sBackup, True, False, False)
+    DirectoryDelete(fdnBackupRoot, True, False, False)
     MainStatus("", "")
 
     With lvCons
@@ -309,7 +309,7 @@ Exit_:
         ' or stopped run therefore blocks further replacements until the icon is changed.
         .ImageKey = IIf(bReplace, ICON_REFS_REPLACEABLE, ICON_REFS_NOREPLACEABLE)
         .Text = "Контейнеры ("
-        If chkConsWithFileName.Checked Then .Text += cList.ToString & "/"
+        If chkConsWithFileName.Checked Then .Text += iConsToReplace.ToString & "/"
         .Text += lvCons.Items.Count.ToString & ")"
       End With
       .Items(0).EnsureVisible()
@@ -427,11 +427,11 @@ Exit_:
   End Sub
 
   Private Function EqualItemsUpdate _
-  (ByVal lvCons As ListView, ffn As String, sImageKey As String, oForecolor As Color, sRelRef As String) As Integer
+  (ByVal lv As ListView, ffn As String, sImageKey As String, oForecolor As Color, sRelRef As String) As Integer
     'Пробегаем по Листу и обновляем все выделенные жирным строки с именем ffn
     EqualItemsUpdate = 0
     Dim lwi As ListViewItem
-    For Each lwi In lvCons.Items.Find(ffn, False)
+    For Each lwi In lv.Items.Find(ffn, False)
       If lwi.Font.Bold Then
         ' A single-line If covers every statement after Then, so ForeColor changes only together
         ' with a non-empty key. An empty key, as in the restore, leaves icon and colour as they
@@ -461,7 +461,7 @@ Exit_:
 
   Private Sub FillingPanelsLR _
   (sDir As String, lv As ListView, Optional sDirOther As String = "", Optional lvOther As ListView = Nothing)
-    Dim ArrP As String(,) = Nothing, ArrP1 As String(,) = Nothing
+    Dim arr As String(,) = Nothing, arrOther As String(,) = Nothing
     Dim bCursorDefault As Boolean, bCalcUsed As Boolean = False
 
     ' An empty sDir takes the folder from the first row, which needs a non-empty list.
@@ -477,15 +477,15 @@ Exit_:
 
     'Заполнение панелей происходит в два этапа
     'Этап 1 - Заполняем строковые массивы
-    FillingArrays(sDir, ArrP, sDirOther, ArrP1)
+    FillingArrays(sDir, arr, sDirOther, arrOther)
 
     'Этап 2 - Очищаем лист-вью, заполняем изображки (АддИкон заполняем в ЗАПОЛНЕНИЕ СТРОКОВЫХ МАССИВОВ)
-    If ArrP IsNot Nothing Then
+    If arr IsNot Nothing Then
       lv.BeginUpdate()
-      FillingPanelLR(sDir, lv, ArrP)
-      If ArrP1 IsNot Nothing AndAlso sDirOther.Length > 0 And lvOther IsNot Nothing Then
+      FillingPanelLR(sDir, lv, arr)
+      If arrOther IsNot Nothing AndAlso sDirOther.Length > 0 And lvOther IsNot Nothing Then
         lvOther.BeginUpdate()
-        FillingPanelLR(sDirOther, lvOther, ArrP1)
+        FillingPanelLR(sDirOther, lvOther, arrOther)
         lvOther.EndUpdate()
       End If
       lv.EndUpdate()
@@ -638,13 +638,13 @@ Exit_:
   End Function
 
   Private Function PartNumberFromKOFiles(ffn As String) As String
-    Dim e As Integer
+    Dim iIndx As Integer
     Try
       ' BinarySearch needs mArrKoFiles sorted with this same case-insensitive comparer, and
       ' mArrObNa must be parallel to it. A miss returns a negative index, the lookup throws, and
       ' the result is "".
-      e = Array.BinarySearch(mArrKoFiles, ffn, System.Collections.CaseInsensitiveComparer.Default)
-      Return mArrObNa(e)
+      iIndx = Array.BinarySearch(mArrKoFiles, ffn, System.Collections.CaseInsensitiveComparer.Default)
+      Return mArrObNa(iIndx)
     Catch ex As Exception
       Return ""
     End Try
@@ -657,40 +657,40 @@ Exit_:
   ''' </summary>
   Private Sub FillingPanelLR(sDir As String, lvPanel As ListView, ByRef arr As String(,))
     Dim cntLvi As Integer = arr.GetUpperBound(1), lstLvi(cntLvi) As ListViewItem, lvi As ListViewItem = Nothing
-    Dim ff As String, tt As String, sKey As String
-    Dim iStartIndex As Integer
+    Dim sFocusedName As String, sTopName As String, sLabelText As String
+    Dim iItem As Integer
 
     'Запоминаем фокусную и верхнюю строки
-    ff = "" : tt = ""
+    sFocusedName = "" : sTopName = ""
     If Not lvPanel.HideSelection AndAlso lvPanel.Items.Count > 0 Then
-      If lvPanel.FocusedItem IsNot Nothing Then ff = lvPanel.FocusedItem.Name Else If lvPanel.SelectedItems.Count > 0 Then ff = lvPanel.SelectedItems(0).Name
+      If lvPanel.FocusedItem IsNot Nothing Then sFocusedName = lvPanel.FocusedItem.Name Else If lvPanel.SelectedItems.Count > 0 Then sFocusedName = lvPanel.SelectedItems(0).Name
       ' Mono gives no top item while the list is scrolled sideways: then there is no top row to keep.
-      If lvPanel.TopItem IsNot Nothing Then tt = lvPanel.TopItem.Name
+      If lvPanel.TopItem IsNot Nothing Then sTopName = lvPanel.TopItem.Name
     End If
 
     SelectProject(sDir, lvPanel)
 
-    For iStartIndex = 0 To cntLvi
-      lstLvi(iStartIndex) = New ListViewItem
-      ListViewItemAdd(lstLvi(iStartIndex), ilPanels, arr, iStartIndex)
+    For iItem = 0 To cntLvi
+      lstLvi(iItem) = New ListViewItem
+      ListViewItemAdd(lstLvi(iItem), ilPanels, arr, iItem)
     Next
     With lvPanel.Items
       .Clear()
       .AddRange(lstLvi)
-      If .ContainsKey(ff) Then
+      If .ContainsKey(sFocusedName) Then
         ' Scrolling to the last row first makes the next EnsureVisible scroll upward, so the
         ' former top row comes back at the top.
         .Item(.Count - 1).EnsureVisible()
-        If .ContainsKey(tt) Then .Item(tt).EnsureVisible()
-        lvi = .Item(ff) : lvi.Selected = True : lvi.EnsureVisible()
+        If .ContainsKey(sTopName) Then .Item(sTopName).EnsureVisible()
+        lvi = .Item(sFocusedName) : lvi.Selected = True : lvi.EnsureVisible()
       End If
     End With
 
     'Обновляем имя проекта в буквенной кнопке
-    sKey = sDir.Substring(gsProjectsPath.Length).Replace("\\", "\") & "\*.*"
+    sLabelText = sDir.Substring(gsProjectsPath.Length).Replace("\\", "\") & "\*.*"
     Select Case lvPanel.Name
-      Case LV_L : lblL.Text = sKey : lblL.Refresh()
-      Case LV_R : lblR.Text = sKey : lblR.Refresh()
+      Case LV_L : lblL.Text = sLabelText : lblL.Refresh()
+      Case LV_R : lblR.Text = sLabelText : lblR.Refresh()
     End Select
 
     'Обновляем счётчик строк в Листах - библиотеках
@@ -703,7 +703,7 @@ Exit_:
   End Sub
 
   Private Sub SelectProject(sDir As String, lvPanel As ListView)
-    Dim iFPjPaths As Integer, sTemp As String = "", cbPjPano As ComboBox = Nothing
+    Dim iFPjPaths As Integer, sProjName As String = "", cbPjPano As ComboBox = Nothing
 
     If mbLoad Then Exit Sub
     'Если папка sDir лежит в одном из проектов, то выбираем этот проект
@@ -714,8 +714,8 @@ Exit_:
       ' Searched from the last project path down, and the first prefix match wins.
       For iFPjPaths = mArrProjectPaths.GetUpperBound(0) To 0 Step -1
         If mArrProjectPaths(iFPjPaths).Length > 0 AndAlso sDir.IndexOf(mArrProjectPaths(iFPjPaths), StringComparison.CurrentCultureIgnoreCase) = 0 Then
-          'sTemp - имя нового проекта
-          sTemp = Path.GetFileName(mArrProjectPaths(iFPjPaths))
+          'sProjName - имя нового проекта
+          sProjName = Path.GetFileName(mArrProjectPaths(iFPjPaths))
           Exit For
         End If
       Next
@@ -729,9 +729,9 @@ Exit_:
     mbSelectProject = True
 
     'Если проект найден и у панели есть список проектов, то выбираем в нём найденный проект
-    If sTemp.Length <> 0 AndAlso cbPjPano IsNot Nothing Then
+    If sProjName.Length <> 0 AndAlso cbPjPano IsNot Nothing Then
       For iFPjPaths = 0 To cbPjPano.Items.Count - 1
-        If sTemp.CompareTo(cbPjPano.Items(iFPjPaths)) = 0 Then cbPjPano.SelectedIndex = iFPjPaths : Exit For
+        If sProjName.CompareTo(cbPjPano.Items(iFPjPaths)) = 0 Then cbPjPano.SelectedIndex = iFPjPaths : Exit For
       Next
     End If
 
