@@ -100,15 +100,15 @@ Partial Public Class frmMain
             End If
         End If
         '
-        Dim nColC_R As Integer = 1
-        Dim nColST As Integer = 0
+        Dim nColShown As Integer = 1
+        Dim nColSearch As Integer = 0
         ' At most every gConRef row passes the filters, so the buffer is sized to all rows and
         ' trimmed after the loop.
         Dim nRows As Integer = gConRef.GetUpperBound(1)
         Dim arrFilesFiltered(14, nRows) As String
-        Dim sFileLC_R As String = ""
+        Dim sHeader As String = ""
         Dim sIconName As String = ""
-        Dim sIconNameFilesNotFound As String = ""
+        Dim sTextNotFound As String = ""
         Dim bOnlyInThis As Boolean = False
         Dim bOnlyInThisIsEmpty As Boolean = True
         '
@@ -123,21 +123,21 @@ Partial Public Class frmMain
         Dim bShowFrwNoKO As Boolean = chkShowFrwNoKO.Checked
         '
         If lv Is lvCons Then
-            ' nColC_R is the column shown in the list and nColST the column searched; the two
+            ' nColShown is the column shown in the list and nColSearch the column searched; the two
             ' lists swap them.
-            nColC_R = 0
-            nColST = 1
-            sFileLC_R = CONS_S1
+            nColShown = 0
+            nColSearch = 1
+            sHeader = CONS_S1
             sIconName = ICON_USING
-            sIconNameFilesNotFound = IIf(mbFindWasExec, CONS_NOT_FOUND, CONS_NOT_SEARCHING)
+            sTextNotFound = IIf(mbFindWasExec, CONS_NOT_FOUND, CONS_NOT_SEARCHING)
             bOnlyInThis = chkOnlyInThis.Checked
             bOnlyInThisIsEmpty = Not chkAllCons.Checked
         ElseIf lv Is lvRefs Then
-            nColC_R = 1
-            nColST = 0
-            sFileLC_R = REFS_S1
+            nColShown = 1
+            nColSearch = 0
+            sHeader = REFS_S1
             sIconName = ICON_REFER
-            sIconNameFilesNotFound = IIf(mbFindWasExec, REFS_NOT_FOUND, REFS_NOT_SEARCHING)
+            sTextNotFound = IIf(mbFindWasExec, REFS_NOT_FOUND, REFS_NOT_SEARCHING)
             bOnlyInThisIsEmpty = Not chkAllRefs.Checked
             sWildkardForCons = ""
         End If
@@ -147,15 +147,15 @@ Partial Public Class frmMain
         '
         Dim nCountLibs As Integer = 0
         Dim nCountOther As Integer = 0
-        Dim nCountU1T2 As Integer = 0
-        Dim nCountU2 As Integer = 0
+        Dim nCountRefsAll As Integer = 0
+        Dim nCountRefsExisting As Integer = 0
         Dim nCountFromTop As Integer = 0
         Dim nCountFromSub As Integer = 0
-        Dim nCountU1T2far As Integer = 0
+        Dim nCountRefsMissing As Integer = 0
         Dim bConFoundBeforeSearch As Boolean = False
-        Dim bConFoundAfterSearch As Boolean = False
+        Dim bRefInThis As Boolean = False
         '
-        If gConRef.Length > 0 AndAlso gConRef(nColST, 0) IsNot Nothing Then
+        If gConRef.Length > 0 AndAlso gConRef(nColSearch, 0) IsNot Nothing Then
             Dim arrUniqueCons_Refs(nRows) As String
             Dim nRowInArrUCR As Integer = -1
             For i As Integer = 0 To nRows
@@ -164,14 +164,14 @@ Partial Public Class frmMain
                 Try
                     ' A row whose column is Nothing throws here; nIndx stays -1 and the row goes
                     ' on to the file name test.
-                    nIndx = gConRef(nColST, i).ToString.IndexOf(sFFN, StringComparison.CurrentCultureIgnoreCase)
+                    nIndx = gConRef(nColSearch, i).ToString.IndexOf(sFFN, StringComparison.CurrentCultureIgnoreCase)
                 Catch ex As Exception
 
                 End Try
                 ' Gray for name-only matches and when the selected path lies outside
                 ' gsProjectsPath; normal text otherwise.
                 If nIndx = -1 Then
-                    If sWildkardForCons.Length > 0 AndAlso gConRef(nColST, i) Like sWildkardForCons Then
+                    If sWildkardForCons.Length > 0 AndAlso gConRef(nColSearch, i) Like sWildkardForCons Then
                         clrFore = System.Drawing.Color.FromKnownColor(Drawing.KnownColor.GrayText)
                     Else
                         ' если она не содержит то, что мы ищем, она нас не интересует
@@ -186,29 +186,29 @@ Partial Public Class frmMain
                 ' empty are never added. This test runs before the duplicate check, so such rows
                 ' are not recorded as seen.
                 If (bOnlyInThis AndAlso gConRef(3, i).Length = 0) Then
-                ElseIf (bOnlyInThisIsEmpty AndAlso Array.IndexOf(arrUniqueCons_Refs, gConRef(nColC_R, i)) > -1) Then
+                ElseIf (bOnlyInThisIsEmpty AndAlso Array.IndexOf(arrUniqueCons_Refs, gConRef(nColShown, i)) > -1) Then
                     ' уже есть в массиве уникальных
                     Continue For
                 Else
                     ' The markers are compared case-sensitively, and Equals needs non-null strings
                     ' in columns 2 to 5.
                     bConFoundBeforeSearch = gConRef(2, i).Equals("in_this")
-                    bConFoundAfterSearch = gConRef(3, i).Equals("in_this")
-                    Dim bConNotFound_nowImport As Boolean = gConRef(4, i).Equals("context")
-                    Dim bConNotFound_nowMissing As Boolean = gConRef(5, i).Equals("miss")
+                    bRefInThis = gConRef(3, i).Equals("in_this")
+                    Dim bRefContext As Boolean = gConRef(4, i).Equals("context")
+                    Dim bRefMissing As Boolean = gConRef(5, i).Equals("miss")
                     ' Rows with an empty shown path are never added, so every kept row has a
                     ' non-empty F_PATH, which the sort below relies on.
-                    If Not gConRef(nColC_R, i).Length = 0 Then
+                    If Not gConRef(nColShown, i).Length = 0 Then
                         sbFileExt.Length = 0
                         ' Extension without the dot, e.g. "C:\p\y.a3d" gives "a3d"; a path without one
                         ' gives "".
-                        sExt = (System.IO.Path.GetExtension(gConRef(nColC_R, i))).TrimStart("."c)
+                        sExt = (System.IO.Path.GetExtension(gConRef(nColShown, i))).TrimStart("."c)
                         sbFileExt.Append(sExt)
                         ' Icon key for the refs list: extension, then "base" when the container is
                         ' an m3d, then the column 4 marker (model and STEP files only) and the
                         ' column 5 marker. Example: container "x.m3d", reference "y.a3d", markers
                         ' "context" and "miss" give "a3dbasecontextmiss".
-                        If nColC_R = 1 Then
+                        If nColShown = 1 Then
                             ' ищем включения...
                             If ((gConRef(1, i) Like "*.[aAmMtT]3[dD]") _
                                 Or (gConRef(1, i) Like "*.[sS][tT][pP]") _
@@ -217,7 +217,7 @@ Partial Public Class frmMain
                                 sbFileExt.Append(sVariant).Append(gConRef(4, i))
                             End If
                             sbFileExt.Append(gConRef(5, i))
-                        ElseIf nColC_R = 0 Then
+                        ElseIf nColShown = 0 Then
                             ' Containers list: a container "x.m3d" holding "y.a3d" gives "m3da3d".
                             ' A searched file outside the accepted drive path pattern adds "noko",
                             ' e.g. "cdwnoko".
@@ -292,31 +292,31 @@ Partial Public Class frmMain
 ' For the containers list, rows marked missing or as context import are always skipped.
 DoubleContinue:
                         '================================
-                        If nColC_R = 0 Then
+                        If nColShown = 0 Then
                             'ссылки
-                            If bConNotFound_nowMissing Then
+                            If bRefMissing Then
                                 Continue For
-                            ElseIf bConNotFound_nowImport Then
+                            ElseIf bRefContext Then
                                 Continue For
                             End If
-                        ElseIf nColC_R = 1 Then
+                        ElseIf nColShown = 1 Then
                             '
-                            nCountU1T2 += 1
+                            nCountRefsAll += 1
                             ' These counters run before the category and state filters, so the box
-                            ' captions show totals however the boxes are set. nCountU1T2 also
+                            ' captions show totals however the boxes are set. nCountRefsAll also
                             ' decides the placeholder text later.
-                            If bConNotFound_nowMissing Then
-                                nCountU1T2far += 1
+                            If bRefMissing Then
+                                nCountRefsMissing += 1
                             Else
-                                nCountU2 += 1
+                                nCountRefsExisting += 1
                             End If
                             '
-                            Dim bIsModelFromTop As Boolean = FullPathLike(gConRef(nColC_R, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
+                            Dim bIsModelFromTop As Boolean = FullPathLike(gConRef(nColShown, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
                                                              And gConRef(3, i).Length > 0
                             ' Top and sub models differ only in whether column 3 is filled.
-                            Dim bIsModelFromSub As Boolean = FullPathLike(gConRef(nColC_R, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
+                            Dim bIsModelFromSub As Boolean = FullPathLike(gConRef(nColShown, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
                                                              And gConRef(3, i).Length = 0
-                            Dim bIsLib As Boolean = FullPathLike(gConRef(nColC_R, i), "[aA-zZ]:\*?*.[lL][cChHtTyY][tTsS]")
+                            Dim bIsLib As Boolean = FullPathLike(gConRef(nColShown, i), "[aA-zZ]:\*?*.[lL][cChHtTyY][tTsS]")
                             If bIsModelFromTop Then nCountFromTop += 1
                             If bIsModelFromSub Then nCountFromSub += 1
                             If bIsLib Then nCountLibs += 1
@@ -324,12 +324,12 @@ DoubleContinue:
                             Dim bShowFromSub As Boolean = chkFilesModelsFromSub.Checked And bIsModelFromSub
                             Dim bShowLib As Boolean = chkFilesLibs.Checked And bIsLib
                             Dim bShowOther As Boolean = chkFilesOther.Checked And Not (bIsModelFromTop Or bIsModelFromSub Or bIsLib)
-                            Dim bIsExistingRef As Boolean = chkExistingRefs.Checked And Not bConNotFound_nowMissing
+                            Dim bIsExistingRef As Boolean = chkExistingRefs.Checked And Not bRefMissing
                             Dim bIsExistingContext As Boolean = chkExistingContext.Checked _
-                                    And bConNotFound_nowImport And Not bConNotFound_nowMissing
-                            Dim bIsMissingRefToRender As Boolean = chkMissingRefs.Checked And bConNotFound_nowMissing
+                                    And bRefContext And Not bRefMissing
+                            Dim bIsMissingRefToRender As Boolean = chkMissingRefs.Checked And bRefMissing
                             Dim bIsMissingContextToRender As Boolean = chkMissingContext.Checked _
-                                    And bConNotFound_nowImport And bConNotFound_nowMissing
+                                    And bRefContext And bRefMissing
                             ' Each row must fall into at least one checked category: top models,
                             ' sub models, libraries or other.
                             If Not (bShowFromTop Or bShowFromSub Or bShowLib Or bShowOther) Then
@@ -348,26 +348,26 @@ DoubleContinue:
                         End If
                         '
                         nLastInCons_R += 1
-                        arrFilesFiltered(0, nLastInCons_R) = modCommon.RelativePath(gConRef(nColC_R, i))
+                        arrFilesFiltered(0, nLastInCons_R) = modCommon.RelativePath(gConRef(nColShown, i))
                         arrFilesFiltered(1, nLastInCons_R) = sExt
                         arrFilesFiltered(2, nLastInCons_R) = ""
                         arrFilesFiltered(3, nLastInCons_R) = ""
-                        arrFilesFiltered(4, nLastInCons_R) = ReadOnlyFile(gConRef(nColC_R, i))
-                        arrFilesFiltered(5, nLastInCons_R) = WhoOpenedFile(gConRef(nColC_R, i))
-                        arrFilesFiltered(6, nLastInCons_R) = PartNumberFromKOFiles(gConRef(nColC_R, i))
+                        arrFilesFiltered(4, nLastInCons_R) = ReadOnlyFile(gConRef(nColShown, i))
+                        arrFilesFiltered(5, nLastInCons_R) = WhoOpenedFile(gConRef(nColShown, i))
+                        arrFilesFiltered(6, nLastInCons_R) = PartNumberFromKOFiles(gConRef(nColShown, i))
                         arrFilesFiltered(7, nLastInCons_R) = ""
                         arrFilesFiltered(8, nLastInCons_R) = sbFileExt.ToString
                         ' Stored as Color.ToString text. ListViewItemAdd compares it with
                         ' COLOR_GRAY_TEXT, so both must keep the same form.
                         arrFilesFiltered(9, nLastInCons_R) = clrFore.ToString
-                        arrFilesFiltered(F_THIS, nLastInCons_R) = IIf(bConFoundAfterSearch, "in_this", "")
-                        arrFilesFiltered(F_PATH, nLastInCons_R) = gConRef(nColC_R, i)
-                        arrFilesFiltered(F_PATH_OTHER, nLastInCons_R) = modCommon.RelativePath(gConRef(nColST, i))
+                        arrFilesFiltered(F_THIS, nLastInCons_R) = IIf(bRefInThis, "in_this", "")
+                        arrFilesFiltered(F_PATH, nLastInCons_R) = gConRef(nColShown, i)
+                        arrFilesFiltered(F_PATH_OTHER, nLastInCons_R) = modCommon.RelativePath(gConRef(nColSearch, i))
 
                         ' Seen paths are tracked only while duplicates are suppressed.
                         If bOnlyInThisIsEmpty Then
                             nRowInArrUCR += 1
-                            arrUniqueCons_Refs(nRowInArrUCR) = gConRef(nColC_R, i)
+                            arrUniqueCons_Refs(nRowInArrUCR) = gConRef(nColShown, i)
                         End If
                     End If
                 End If
@@ -385,10 +385,10 @@ DoubleContinue:
                 .Text = .Tag + " " + "("c & nCountLibs & ")"c
             End With
             With chkExistingRefs
-                .Text = .Tag + " " + "("c & nCountU2 & ")"c
+                .Text = .Tag + " " + "("c & nCountRefsExisting & ")"c
             End With
             With chkMissingRefs
-                .Text = .Tag + " " + "("c & nCountU1T2far & ")"c
+                .Text = .Tag + " " + "("c & nCountRefsMissing & ")"c
             End With
         End If
 
@@ -432,8 +432,8 @@ DoubleContinue:
             ' The notice shows only when no reference rows were counted. If rows existed but were
             ' all filtered out, the item stays blank. In the containers list this counter stays
             ' zero, so the notice always shows.
-            If nCountU1T2 = 0 Then
-                item(0).Text = sIconNameFilesNotFound
+            If nCountRefsAll = 0 Then
+                item(0).Text = sTextNotFound
             End If
         Else
             For j As Integer = 0 To nLastInCons_R
@@ -449,7 +449,7 @@ DoubleContinue:
             lvic = Nothing
             With .Columns(0)
                 .ImageKey = sIconName
-                .Text = sFileLC_R & "("
+                .Text = sHeader & "("
                 If lv Is lvCons AndAlso chkConsWithFileName.Checked Then
                     ' Containers header reads "(found/shown)".
                     .Text &= ContainersWithRefsCount().ToString & "/"
