@@ -377,7 +377,7 @@ Partial Public Class frmMain
     Private Sub tstbProjectsPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub mnuSettsFindByLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub mnuSettsFindAfterLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles mnuSettsFindAfterLoad.Click
     End Sub
 
