@@ -537,7 +537,7 @@ Exit_:
       Return 0
     End Try
 
-    ReDim arr(14, 0) '15 столбцов: 0 имя Врем, 1 расширение Врем, 2 Фс, 3 ФЗ, 4 Э-только для чтения,
+    ReDim arr(F_MAX, 0) '15 столбцов: 0 имя Врем, 1 расширение Врем, 2 Фс, 3 ФЗ, 4 Э-только для чтения,
     '5 Из-под чей УЗ открыт, 6 С-серийный номер, 7 Об-Обозначение детали из объекта,
     '8 R-расширение (в списки это не добавлять!!!), 9 - путь, 10 - используется, 11 - комплект
     mArrFiles = Directory.GetFiles(sDir)
@@ -553,34 +553,34 @@ Exit_:
       Case fi >= 0 : tf = fi
     End Select
     tf += 1
-    ReDim arr(14, tf)
+    ReDim arr(F_MAX, tf)
 
-    arr(0, 0) = DIR_UP       '0 имя Врем,
-    arr(1, 0) = ""           '1 расширение Врем
-    arr(2, 0) = FOLDER  '2 ФС Дата изменения
-    arr(3, 0) = Directory.GetLastWriteTime(sDir).ToString '3 ФЗ размер
-    arr(5, 0) = "" '4 Ко-только для чтения и Размер, Владелец, Куратор - 5,6,7
-    arr(4, 0) = "" '5 У-Из-под чей УЗ открыт
-    arr(6, 0) = "" '6 С-серийный номер
-    arr(7, 0) = "" '7 Об-Обозначение детали из объекта
-    arr(8, 0) = ICON_FLD_EXP 'Иконки
+    arr(F_NAME, 0) = DIR_UP       '0 имя Врем,
+    arr(F_TYPE, 0) = ""           '1 расширение Врем
+    arr(F_SIZE, 0) = FOLDER  '2 ФС Дата изменения
+    arr(F_TIME, 0) = Directory.GetLastWriteTime(sDir).ToString '3 ФЗ размер
+    arr(F_OPEN, 0) = "" '4 Ко-только для чтения и Размер, Владелец, Куратор - 5,6,7
+    arr(F_ATTR, 0) = "" '5 У-Из-под чей УЗ открыт
+    arr(F_OBNA, 0) = "" '6 С-серийный номер
+    arr(F_DESI, 0) = "" '7 Об-Обозначение детали из объекта
+    arr(F_ICON, 0) = ICON_FLD_EXP 'Иконки
     arr(F_PATH, 0) = sDir        '9 Path
     arr(F_USED, 0) = "" '10 используется, 11 - комплект
-    arr(14, 0) = "" '11!!! Только для sbe
+    arr(F_REFS, 0) = "" '11!!! Только для sbe
 
     Try
       If fo >= 0 Then
         For i = 0 To fo
           a = a + 1
-          arr(0, a) = Path.GetFileName(mArrFolds(i))
-          arr(1, a) = "" '1 расширение Врем.
-          arr(2, a) = FOLDER '2 ФС Дата изменения
-          arr(3, a) = Directory.GetLastWriteTime(mArrFolds(i)).ToString '3 ФЗ размер
-          arr(4, a) = "" : arr(5, a) = "" : arr(6, a) = "" : arr(7, a) = ""
-          arr(8, a) = ICON_FLD_COLL 'Иконки
+          arr(F_NAME, a) = Path.GetFileName(mArrFolds(i))
+          arr(F_TYPE, a) = "" '1 расширение Врем.
+          arr(F_SIZE, a) = FOLDER '2 ФС Дата изменения
+          arr(F_TIME, a) = Directory.GetLastWriteTime(mArrFolds(i)).ToString '3 ФЗ размер
+          arr(F_ATTR, a) = "" : arr(F_OPEN, a) = "" : arr(F_OBNA, a) = "" : arr(F_DESI, a) = ""
+          arr(F_ICON, a) = ICON_FLD_COLL 'Иконки
           arr(F_PATH, a) = mArrFolds(i)      '9 Path
           arr(F_USED, a) = "" '10 используется, 11 - комплект
-          arr(14, a) = ""
+          arr(F_REFS, a) = ""
         Next
       End If
     Catch ex As Exception
@@ -596,20 +596,20 @@ Exit_:
           If Not mbShowHiddenFiles AndAlso FullPathLike(mArrFiles(j), "[aA-zZ]:*\~$*.[aAcCmM][3dD]~") Then Continue For
 
           a = a + 1
-          arr(0, a) = Path.GetFileNameWithoutExtension(mArrFiles(j))
+          arr(F_NAME, a) = Path.GetFileNameWithoutExtension(mArrFiles(j))
           sRazsh = Path.GetExtension(mArrFiles(j))
           If sRazsh.Length > 0 Then sRazsh = sRazsh.Substring(1)
-          arr(1, a) = sRazsh '1 расширение Врем.
-          arr(2, a) = FileSize(mArrFiles(j)) '2 ФС
-          arr(3, a) = Directory.GetLastWriteTime(mArrFiles(j)).ToString '3 ФЗ размер
-          arr(4, a) = ReadOnlyFile(mArrFiles(j)) '4 Ко-только для чтения и Размер, Владелец, Куратор - 5,6,7
-          arr(5, a) = WhoOpenedFile(mArrFiles(j)) '5 У-Из-под чей УЗ открыт
-          arr(6, a) = PartNumberFromKOFiles(mArrFiles(j)) '6 С-серийный номер
-          arr(7, a) = If(mbShowDesi, GetDesignerFromFilesList(mArrFiles(j)), "") '7 Об-Обозначение детали из объекта
+          arr(F_TYPE, a) = sRazsh '1 расширение Врем.
+          arr(F_SIZE, a) = FileSize(mArrFiles(j)) '2 ФС
+          arr(F_TIME, a) = Directory.GetLastWriteTime(mArrFiles(j)).ToString '3 ФЗ размер
+          arr(F_ATTR, a) = ReadOnlyFile(mArrFiles(j)) '4 Ко-только для чтения и Размер, Владелец, Куратор - 5,6,7
+          arr(F_OPEN, a) = WhoOpenedFile(mArrFiles(j)) '5 У-Из-под чей УЗ открыт
+          arr(F_OBNA, a) = PartNumberFromKOFiles(mArrFiles(j)) '6 С-серийный номер
+          arr(F_DESI, a) = If(mbShowDesi, GetDesignerFromFilesList(mArrFiles(j)), "") '7 Об-Обозначение детали из объекта
           arr(F_PATH, a) = mArrFiles(j) '9 Path
-          arr(8, a) = sRazsh 'Иконки ICON_FILES
+          arr(F_ICON, a) = sRazsh 'Иконки ICON_FILES
           arr(F_USED, a) = UsedOrUnused(arr(F_PATH, a))  '10 используется, 11!!! - Только для sbe
-          arr(14, a) = ReferOrNotRefer(arr(F_PATH, a))
+          arr(F_REFS, a) = ReferOrNotRefer(arr(F_PATH, a))
           AddIcon(arr(F_PATH, a), ilPanels)
         Next
       End If
@@ -619,7 +619,7 @@ Exit_:
 
     ' Skipped files leave unused columns at the end, so the array is cut to the rows actually
     ' filled. A row abandoned by an exception stays in.
-    ReDim Preserve arr(14, a)
+    ReDim Preserve arr(F_MAX, a)
   End Function
 
   ''' <summary>
