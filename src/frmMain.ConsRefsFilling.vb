@@ -105,7 +105,7 @@ Partial Public Class frmMain
         ' At most every gConRef row passes the filters, so the buffer is sized to all rows and
         ' trimmed after the loop.
         Dim nRows As Integer = gConRef.GetUpperBound(1)
-        Dim arrFilesFiltered(14, nRows) As String
+        Dim arrFilesFiltered(F_MAX, nRows) As String
         Dim sHeader As String = ""
         Dim sIconName As String = ""
         Dim sTextNotFound As String = ""
@@ -348,18 +348,18 @@ DoubleContinue:
                         End If
                         '
                         nLastInCons_R += 1
-                        arrFilesFiltered(0, nLastInCons_R) = modCommon.RelativePath(gConRef(nColShown, i))
-                        arrFilesFiltered(1, nLastInCons_R) = sExt
-                        arrFilesFiltered(2, nLastInCons_R) = ""
-                        arrFilesFiltered(3, nLastInCons_R) = ""
-                        arrFilesFiltered(4, nLastInCons_R) = ReadOnlyFile(gConRef(nColShown, i))
-                        arrFilesFiltered(5, nLastInCons_R) = WhoOpenedFile(gConRef(nColShown, i))
-                        arrFilesFiltered(6, nLastInCons_R) = PartNumberFromKOFiles(gConRef(nColShown, i))
-                        arrFilesFiltered(7, nLastInCons_R) = ""
-                        arrFilesFiltered(8, nLastInCons_R) = sbFileExt.ToString
+                        arrFilesFiltered(F_NAME, nLastInCons_R) = modCommon.RelativePath(gConRef(nColShown, i))
+                        arrFilesFiltered(F_TYPE, nLastInCons_R) = sExt
+                        arrFilesFiltered(F_SIZE, nLastInCons_R) = ""
+                        arrFilesFiltered(F_TIME, nLastInCons_R) = ""
+                        arrFilesFiltered(F_ATTR, nLastInCons_R) = ReadOnlyFile(gConRef(nColShown, i))
+                        arrFilesFiltered(F_OPEN, nLastInCons_R) = WhoOpenedFile(gConRef(nColShown, i))
+                        arrFilesFiltered(F_OBNA, nLastInCons_R) = PartNumberFromKOFiles(gConRef(nColShown, i))
+                        arrFilesFiltered(F_DESI, nLastInCons_R) = ""
+                        arrFilesFiltered(F_ICON, nLastInCons_R) = sbFileExt.ToString
                         ' Stored as Color.ToString text. ListViewItemAdd compares it with
                         ' COLOR_GRAY_TEXT, so both must keep the same form.
-                        arrFilesFiltered(9, nLastInCons_R) = clrFore.ToString
+                        arrFilesFiltered(F_COLR, nLastInCons_R) = clrFore.ToString
                         arrFilesFiltered(F_THIS, nLastInCons_R) = IIf(bRefInThis, "in_this", "")
                         arrFilesFiltered(F_PATH, nLastInCons_R) = gConRef(nColShown, i)
                         arrFilesFiltered(F_PATH_OTHER, nLastInCons_R) = modCommon.RelativePath(gConRef(nColSearch, i))
@@ -394,14 +394,14 @@ DoubleContinue:
 
         '
         If nLastInCons_R > -1 Then
-            ReDim Preserve arrFilesFiltered(14, nLastInCons_R)
-            Dim arrFilesSorted(14, nLastInCons_R) As String
+            ReDim Preserve arrFilesFiltered(F_MAX, nLastInCons_R)
+            Dim arrFilesSorted(F_MAX, nLastInCons_R) As String
             Dim nIndx0 As Integer = 0
             For i As Integer = 0 To nLastInCons_R
                 ' Two stable passes put rows marked "in_this" first, then the rest, each group
                 ' keeping its found order. Moved rows are blanked so the second pass skips them.
                 If arrFilesFiltered(F_THIS, i).Length > 0 Then
-                    For j As Integer = 0 To 14
+                    For j As Integer = 0 To F_MAX
                         arrFilesSorted(j, nIndx0) = arrFilesFiltered(j, i)
                         arrFilesFiltered(j, i) = ""
                     Next
@@ -410,7 +410,7 @@ DoubleContinue:
             Next
             For i As Integer = 0 To nLastInCons_R
                 If arrFilesFiltered(F_PATH, i).Length > 0 Then
-                    For j As Integer = 0 To 14
+                    For j As Integer = 0 To F_MAX
                         arrFilesSorted(j, nIndx0) = arrFilesFiltered(j, i)
                         arrFilesFiltered(j, i) = ""
                     Next
@@ -422,7 +422,7 @@ DoubleContinue:
             ' With no rows, a one-row empty array keeps index 0 valid; its F_PATH is Nothing,
             ' which selects the placeholder below.
             nLastInCons_R = 0
-            ReDim arrFilesFiltered(14, 0)
+            ReDim arrFilesFiltered(F_MAX, 0)
         End If
         ' Создадим необходимое количество Items таблицы
         Dim item(nLastInCons_R) As ListViewItem
@@ -508,29 +508,29 @@ DoubleContinue:
     End Function
 
     Private Sub ListViewItemAdd(ByRef lvItem As ListViewItem, ByVal ilIcons As ImageList, ByRef arrF(,) As String, ByVal i As Integer)
-        Dim sIconName As String = arrF(8, i)
+        Dim sIconName As String = arrF(F_ICON, i)
         ' Добавить элементы к ListViewItem.
         With lvItem
             ' Filled columns 2 or 3 select the file panel layout. Containers and references rows
             ' leave them empty and take the second layout.
-            If arrF(2, i).Length > 0 Or arrF(3, i).Length > 0 Then
+            If arrF(F_SIZE, i).Length > 0 Or arrF(F_TIME, i).Length > 0 Then
                 ' Subitem indexes up to 9 below assume mColPanel adds enough subitems.
                 .SubItems.AddRange(mColPanel)
-                .SubItems(1).Text = arrF(1, i)
-                .SubItems(4).Text = arrF(4, i)
-                .SubItems(5).Text = arrF(5, i)
-                If Not arrF(5, i) Is Nothing AndAlso arrF(5, i).Length > 0 Then
+                .SubItems(1).Text = arrF(F_TYPE, i)
+                .SubItems(4).Text = arrF(F_ATTR, i)
+                .SubItems(5).Text = arrF(F_OPEN, i)
+                If Not arrF(F_OPEN, i) Is Nothing AndAlso arrF(F_OPEN, i).Length > 0 Then
                     ' The owner match is case-insensitive: the current user's files show dark
                     ' magenta, files opened by others orange.
-                    If String.Compare(gsUser, arrF(5, i), True) = 0 Then
+                    If String.Compare(gsUser, arrF(F_OPEN, i), True) = 0 Then
                         .ForeColor = System.Drawing.Color.FromKnownColor(Drawing.KnownColor.DarkMagenta)
                     Else
                         .ForeColor = System.Drawing.Color.FromKnownColor(Drawing.KnownColor.Orange)
                     End If
                 End If
                 .SubItems(7).Text = arrF(F_USED, i)
-                .SubItems(8).Text = arrF(14, i)
-                .SubItems(9).Text = arrF(7, i)
+                .SubItems(8).Text = arrF(F_REFS, i)
+                .SubItems(9).Text = arrF(F_DESI, i)
             Else
                 lvItem.SubItems.AddRange(mColConsRefs)
 
@@ -538,7 +538,7 @@ DoubleContinue:
                     ' A new bold Font is built for each marked item.
                     .Font = New System.Drawing.Font(.Font, System.Drawing.FontStyle.Bold)
                 End If
-                If arrF(9, i).Equals(COLOR_GRAY_TEXT, StringComparison.CurrentCultureIgnoreCase) Then
+                If arrF(F_COLR, i).Equals(COLOR_GRAY_TEXT, StringComparison.CurrentCultureIgnoreCase) Then
                     .ForeColor = System.Drawing.Color.FromKnownColor(Drawing.KnownColor.GrayText) 'gray
                 Else
                     ' "miss" comes from the column 5 marker in the icon key, so missing links show
@@ -547,20 +547,20 @@ DoubleContinue:
                 End If
                 .SubItems(7).Text = arrF(F_PATH_OTHER, i)
             End If
-            .SubItems(0).Text = arrF(0, i)
-            .SubItems(1).Tag = arrF(1, i)
-            .SubItems(2).Text = arrF(2, i)
-            .SubItems(3).Text = arrF(3, i)
-            .SubItems(4).Text = arrF(4, i)
-            .SubItems(5).Text = arrF(5, i)
-            .SubItems(6).Text = ObozNaimForListView(arrF(F_PATH, i), arrF(1, i), arrF(6, i))
+            .SubItems(0).Text = arrF(F_NAME, i)
+            .SubItems(1).Tag = arrF(F_TYPE, i)
+            .SubItems(2).Text = arrF(F_SIZE, i)
+            .SubItems(3).Text = arrF(F_TIME, i)
+            .SubItems(4).Text = arrF(F_ATTR, i)
+            .SubItems(5).Text = arrF(F_OPEN, i)
+            .SubItems(6).Text = ObozNaimForListView(arrF(F_PATH, i), arrF(F_TYPE, i), arrF(F_OBNA, i))
             ' The columns keep the row's colour and font, but a designation and name that differ
             ' from the file name show blue.
             .UseItemStyleForSubItems = False
             For Each oSubItem As ListViewItem.ListViewSubItem In .SubItems
                 oSubItem.ForeColor = .ForeColor : If .Font.Bold Then oSubItem.Font = .Font
             Next
-            If ListViewItemForeColor(arrF(F_PATH, i), arrF(1, i), If(arrF(6, i), NS)) = Color.Blue Then .SubItems(6).ForeColor = Color.Blue
+            If ListViewItemForeColor(arrF(F_PATH, i), arrF(F_TYPE, i), If(arrF(F_OBNA, i), NS)) = Color.Blue Then .SubItems(6).ForeColor = Color.Blue
 
             .Name = arrF(F_PATH, i)
             .ToolTipText = arrF(F_PATH, i)
