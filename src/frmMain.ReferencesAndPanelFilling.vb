@@ -25,16 +25,16 @@ Partial Public Class frmMain
       'Сервис при замене ссылок
       iRefs = gConRef.GetUpperBound(1)
       For iRef = 0 To gConRef.GetUpperBound(1)
-        If gConRef(0, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
+        If gConRef(REF_CONT_PATH, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
         AndAlso _
-           gConRef(1, iRef).Equals(ffnRefOld, StringComparison.CurrentCultureIgnoreCase) Then
+           gConRef(REF_PATH, iRef).Equals(ffnRefOld, StringComparison.CurrentCultureIgnoreCase) Then
           'Контейнер, ссылка
           If ffnRefNew.Length = 0 Then
-            gConRef(1, iRef) = ""  'и ссылка удалена
-            gConRef(5, iRef) = ""
+            gConRef(REF_PATH, iRef) = ""  'и ссылка удалена
+            gConRef(REF_MISS, iRef) = ""
           Else
-            gConRef(1, iRef) = ffnRefNew  'ссылка заменена
-            gConRef(5, iRef) = "" 'не известно, есть ли у новой ссылки реф.элементы
+            gConRef(REF_PATH, iRef) = ffnRefNew  'ссылка заменена
+            gConRef(REF_MISS, iRef) = "" 'не известно, есть ли у новой ссылки реф.элементы
           End If
           ' Only the first entry matching both container and old reference is changed.
           Exit For
@@ -54,19 +54,19 @@ Partial Public Class frmMain
         'При создании копии контейнера добавляем в массив строки нового контейнера
         'с теми же ссылками, что и у исходного
         For iRef = 0 To gConRef.GetUpperBound(1)
-          If gConRef(0, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+          If gConRef(REF_CONT_PATH, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
             'Создаём ещё одну строку в массиве и заполняем
             iRefs = gConRef.GetUpperBound(1) + 1
             ' ReDim Preserve can only grow the last dimension, which is why entries are columns.
             ' The For limit above was read once at entry, so columns appended here are not scanned
             ' again and each source entry is copied only once.
-            ReDim Preserve gConRef(5, iRefs)
-            gConRef(0, iRefs) = ffnContNew
-            gConRef(1, iRefs) = gConRef(1, iRef)
-            gConRef(2, iRefs) = gConRef(2, iRef)
-            gConRef(3, iRefs) = gConRef(3, iRef)
-            gConRef(4, iRefs) = gConRef(4, iRef)
-            gConRef(5, iRefs) = gConRef(5, iRef)
+            ReDim Preserve gConRef(REF_MAX, iRefs)
+            gConRef(REF_CONT_PATH, iRefs) = ffnContNew
+            gConRef(REF_PATH, iRefs) = gConRef(REF_PATH, iRef)
+            gConRef(REF_CONT_IN_THIS, iRefs) = gConRef(REF_CONT_IN_THIS, iRef)
+            gConRef(REF_IN_THIS, iRefs) = gConRef(REF_IN_THIS, iRef)
+            gConRef(REF_CONTEXT, iRefs) = gConRef(REF_CONTEXT, iRef)
+            gConRef(REF_MISS, iRefs) = gConRef(REF_MISS, iRef)
             'Заполняем массив структур
             ConToArray(mArrKoCons, ffnContNew)
           End If
@@ -75,8 +75,8 @@ Partial Public Class frmMain
         'При переименовании меняем старое имя на новое в массиве
         'и заполняем массив структур
         For iRef = 0 To gConRef.GetUpperBound(1)
-          If gConRef(0, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
-            gConRef(0, iRef) = ffnContNew
+          If gConRef(REF_CONT_PATH, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+            gConRef(REF_CONT_PATH, iRef) = ffnContNew
           End If
         Next
         UpdateArrayKoCons(ffnCont, ffnContNew, "")
@@ -85,26 +85,26 @@ Partial Public Class frmMain
     Else
       'Полная очистка передаваемого контейнера из массива ссылочных файлов
       For iRef = 0 To gConRef.GetUpperBound(1)
-        If gConRef(0, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+        If gConRef(REF_CONT_PATH, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
           'Убираем информацию из массивов по контейнеру и ссылке
-          gConRef(0, iRef) = "" : ffnRefKo = gConRef(1, iRef) : gConRef(1, iRef) = "" : iRefKo = 0
+          gConRef(REF_CONT_PATH, iRef) = "" : ffnRefKo = gConRef(REF_PATH, iRef) : gConRef(REF_PATH, iRef) = "" : iRefKo = 0
           'Если на ссылку больше никто не ссылается, её можно зачищать из базы
           For iRefKo = 0 To gConRef.GetUpperBound(1)
-            If gConRef(1, iRefKo).Equals(ffnRefKo, StringComparison.CurrentCultureIgnoreCase) Then Exit For
+            If gConRef(REF_PATH, iRefKo).Equals(ffnRefKo, StringComparison.CurrentCultureIgnoreCase) Then Exit For
           Next
           ' If no other entry still names this reference, the For ran to its end and left iRefKo
           ' one past the upper bound. The entry's own reference was blanked just before, so it
           ' never counts as a use.
           If iRefKo > gConRef.GetUpperBound(1) Then UpdateArrayKoRefs(ffnRefKo, "")
-          gConRef(2, iRef) = "" 'partNumber
-          gConRef(3, iRef) = "" 'Amend
-          gConRef(4, iRef) = "" 'Добавочный код в примечании объекта
-          gConRef(5, iRef) = "" 'Забиваем признак наличия ссылочных объектов
-        ElseIf gConRef(1, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+          gConRef(REF_CONT_IN_THIS, iRef) = "" 'partNumber
+          gConRef(REF_IN_THIS, iRef) = "" 'Amend
+          gConRef(REF_CONTEXT, iRef) = "" 'Добавочный код в примечании объекта
+          gConRef(REF_MISS, iRef) = "" 'Забиваем признак наличия ссылочных объектов
+        ElseIf gConRef(REF_PATH, iRef).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
           ' Entries where the removed container is itself the reference are wiped entirely.
-          gConRef(0, iRef) = ""
-          gConRef(1, iRef) = "" : gConRef(2, iRef) = ""
-          gConRef(3, iRef) = "" : gConRef(4, iRef) = "" : gConRef(5, iRef) = ""
+          gConRef(REF_CONT_PATH, iRef) = ""
+          gConRef(REF_PATH, iRef) = "" : gConRef(REF_CONT_IN_THIS, iRef) = ""
+          gConRef(REF_IN_THIS, iRef) = "" : gConRef(REF_CONTEXT, iRef) = "" : gConRef(REF_MISS, iRef) = ""
         End If
       Next
       'Заполняем массивы по структурам и ссылкам после удаления контейнера
