@@ -185,17 +185,17 @@ Partial Public Class frmMain
                 ' The empty branch drops the row: with "only in this" on, rows whose column 3 is
                 ' empty are never added. This test runs before the duplicate check, so such rows
                 ' are not recorded as seen.
-                If (bOnlyInThis AndAlso gConRef(3, i).Length = 0) Then
+                If (bOnlyInThis AndAlso gConRef(REF_IN_THIS, i).Length = 0) Then
                 ElseIf (bOnlyInThisIsEmpty AndAlso Array.IndexOf(arrUniqueCons_Refs, gConRef(nColShown, i)) > -1) Then
                     ' уже есть в массиве уникальных
                     Continue For
                 Else
                     ' The markers are compared case-sensitively, and Equals needs non-null strings
                     ' in columns 2 to 5.
-                    bConFoundBeforeSearch = gConRef(2, i).Equals("in_this")
-                    bRefInThis = gConRef(3, i).Equals("in_this")
-                    Dim bRefContext As Boolean = gConRef(4, i).Equals("context")
-                    Dim bRefMissing As Boolean = gConRef(5, i).Equals("miss")
+                    bConFoundBeforeSearch = gConRef(REF_CONT_IN_THIS, i).Equals("in_this")
+                    bRefInThis = gConRef(REF_IN_THIS, i).Equals("in_this")
+                    Dim bRefContext As Boolean = gConRef(REF_CONTEXT, i).Equals("context")
+                    Dim bRefMissing As Boolean = gConRef(REF_MISS, i).Equals("miss")
                     ' Rows with an empty shown path are never added, so every kept row has a
                     ' non-empty F_PATH, which the sort below relies on.
                     If Not gConRef(nColShown, i).Length = 0 Then
@@ -210,24 +210,24 @@ Partial Public Class frmMain
                         ' "context" and "miss" give "a3dbasecontextmiss".
                         If nColShown = 1 Then
                             ' ищем включения...
-                            If ((gConRef(1, i) Like "*.[aAmMtT]3[dD]") _
-                                Or (gConRef(1, i) Like "*.[sS][tT][pP]") _
-                                Or (gConRef(1, i) Like "*.[sS][tT][eE][pP]")) Then
-                                Dim sVariant As String = IIf(gConRef(0, i) Like "*.[mM]3[dD]", "base", "")
-                                sbFileExt.Append(sVariant).Append(gConRef(4, i))
+                            If ((gConRef(REF_PATH, i) Like "*.[aAmMtT]3[dD]") _
+                                Or (gConRef(REF_PATH, i) Like "*.[sS][tT][pP]") _
+                                Or (gConRef(REF_PATH, i) Like "*.[sS][tT][eE][pP]")) Then
+                                Dim sVariant As String = IIf(gConRef(REF_CONT_PATH, i) Like "*.[mM]3[dD]", "base", "")
+                                sbFileExt.Append(sVariant).Append(gConRef(REF_CONTEXT, i))
                             End If
-                            sbFileExt.Append(gConRef(5, i))
+                            sbFileExt.Append(gConRef(REF_MISS, i))
                         ElseIf nColShown = 0 Then
                             ' Containers list: a container "x.m3d" holding "y.a3d" gives "m3da3d".
                             ' A searched file outside the accepted drive path pattern adds "noko",
                             ' e.g. "cdwnoko".
-                            If gConRef(1, i) Like "*.[aAmMtT]3[dD]" Then
-                                If gConRef(0, i) Like "*.[mM]3[dD]" Then
+                            If gConRef(REF_PATH, i) Like "*.[aAmMtT]3[dD]" Then
+                                If gConRef(REF_CONT_PATH, i) Like "*.[mM]3[dD]" Then
                                     ' проектная сборка
-                                    sbFileExt.Append(System.IO.Path.GetExtension(gConRef(1, i)).Substring(1))
+                                    sbFileExt.Append(System.IO.Path.GetExtension(gConRef(REF_PATH, i)).Substring(1))
                                 End If
                             Else
-                                If Not FullPathLike(gConRef(1, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then
+                                If Not FullPathLike(gConRef(REF_PATH, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") Then
                                     sbFileExt.Append("noko")
                                 End If
                             End If
@@ -312,10 +312,10 @@ DoubleContinue:
                             End If
                             '
                             Dim bIsModelFromTop As Boolean = FullPathLike(gConRef(nColShown, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
-                                                             And gConRef(3, i).Length > 0
+                                                             And gConRef(REF_IN_THIS, i).Length > 0
                             ' Top and sub models differ only in whether column 3 is filled.
                             Dim bIsModelFromSub As Boolean = FullPathLike(gConRef(nColShown, i), "[aA-zZ]:\*?*.[aAcCfFmMtT][3dDrR][dDwW]") _
-                                                             And gConRef(3, i).Length = 0
+                                                             And gConRef(REF_IN_THIS, i).Length = 0
                             Dim bIsLib As Boolean = FullPathLike(gConRef(nColShown, i), "[aA-zZ]:\*?*.[lL][cChHtTyY][tTsS]")
                             If bIsModelFromTop Then nCountFromTop += 1
                             If bIsModelFromSub Then nCountFromSub += 1
