@@ -199,7 +199,7 @@ Partial Public Class frmMain
 
         ' EqualItemsUpdate writes every bold row with the same name. A second row of a file
         ' handled already carries the new path and is skipped.
-        If lwi.SubItems(7).Text.Equals(sRelNewRef) Then Continue For 'Уже заменена
+        If lwi.SubItems(SUB_PATH_OTHER).Text.Equals(sRelNewRef) Then Continue For 'Уже заменена
 
         ' ImageKey must have at least three characters for Substring.
         sImageKeyOld = lwi.ImageKey : sKey = sImageKeyOld.Substring(0, 3)
@@ -265,7 +265,7 @@ Partial Public Class frmMain
     If bReplace Then
       ' Сервис только при успешной замене
       For Each lwi1 In lvCons.Items
-        If lwi1.SubItems(7).Text.Equals(sRelNewRef) Then
+        If lwi1.SubItems(SUB_PATH_OTHER).Text.Equals(sRelNewRef) Then
           ffn = lwi1.Name
           'Обновляем Лист
           UpdateArraysConsRefs(ffn, , ffnRefOld, ffnRefNew)
@@ -280,7 +280,7 @@ Partial Public Class frmMain
       For Each lwi In lvCons.Items
         ' Only rows already carrying the new path were changed, so only they are moved back from
         ' Backup.
-        If lwi.SubItems(7).Text.Equals(sRelNewRef) Then
+        If lwi.SubItems(SUB_PATH_OTHER).Text.Equals(sRelNewRef) Then
           ffn = lwi.Name
           sBackupName = FileNameWithIndex(ffn, lwi.Index)
           ffnBackupCopy = PathCombine(fdnBackup, sBackupName)
@@ -420,7 +420,7 @@ Exit_:
       For Each lvi As ListViewItem In lv.Items
         ' Rows with fewer than eight subitems throw, and the rest of the list is then left
         ' unchanged.
-        If lvi.SubItems(7).Text.Equals(sRelPathOld, StringComparison.CurrentCultureIgnoreCase) Then lvi.SubItems(7).Text = sRelPathNew
+        If lvi.SubItems(SUB_PATH_OTHER).Text.Equals(sRelPathOld, StringComparison.CurrentCultureIgnoreCase) Then lvi.SubItems(SUB_PATH_OTHER).Text = sRelPathNew
       Next lvi
     Catch ex As Exception
     End Try
@@ -437,7 +437,7 @@ Exit_:
         ' with a non-empty key. An empty key, as in the restore, leaves icon and colour as they
         ' are.
         If sImageKey.Length > 0 Then lwi.ImageKey = sImageKey : lwi.ForeColor = oForecolor
-        Try : lwi.SubItems(7).Text = sRelRef : Catch ex As Exception : MsgExce("EqualItemsUpdate", ex) : End Try
+        Try : lwi.SubItems(SUB_PATH_OTHER).Text = sRelRef : Catch ex As Exception : MsgExce("EqualItemsUpdate", ex) : End Try
         EqualItemsUpdate += 1
       End If
     Next
