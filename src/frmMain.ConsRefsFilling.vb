@@ -12,7 +12,7 @@ Partial Public Class frmMain
             If Not oLvItem.Text.Equals(DIR_UP) Then
                 ' An empty extension column marks a folder; the DIR_UP entry is left out of both
                 ' counts.
-                If oLvItem.SubItems(1).Text.Length = 0 Then
+                If oLvItem.SubItems(SUB_TYPE).Text.Length = 0 Then
                     nCountFoldsAll += 1
                     If oLvItem.Selected Then nCountFoldsSel += 1
                 Else
@@ -516,9 +516,9 @@ DoubleContinue:
             If arrF(F_SIZE, i).Length > 0 Or arrF(F_TIME, i).Length > 0 Then
                 ' Subitem indexes up to 9 below assume mColPanel adds enough subitems.
                 .SubItems.AddRange(mColPanel)
-                .SubItems(1).Text = arrF(F_TYPE, i)
-                .SubItems(4).Text = arrF(F_ATTR, i)
-                .SubItems(5).Text = arrF(F_OPEN, i)
+                .SubItems(SUB_TYPE).Text = arrF(F_TYPE, i)
+                .SubItems(SUB_ATTR).Text = arrF(F_ATTR, i)
+                .SubItems(SUB_OPEN).Text = arrF(F_OPEN, i)
                 If Not arrF(F_OPEN, i) Is Nothing AndAlso arrF(F_OPEN, i).Length > 0 Then
                     ' The owner match is case-insensitive: the current user's files show dark
                     ' magenta, files opened by others orange.
@@ -528,9 +528,9 @@ DoubleContinue:
                         .ForeColor = System.Drawing.Color.FromKnownColor(Drawing.KnownColor.Orange)
                     End If
                 End If
-                .SubItems(7).Text = arrF(F_USED, i)
-                .SubItems(8).Text = arrF(F_REFS, i)
-                .SubItems(9).Text = arrF(F_DESI, i)
+                .SubItems(SUB_USED).Text = arrF(F_USED, i)
+                .SubItems(SUB_REFS).Text = arrF(F_REFS, i)
+                .SubItems(SUB_DESI).Text = arrF(F_DESI, i)
             Else
                 lvItem.SubItems.AddRange(mColConsRefs)
 
@@ -545,22 +545,22 @@ DoubleContinue:
                     ' red.
                     .ForeColor = IIf(sIconName.IndexOf("miss") < 0, System.Drawing.Color.FromKnownColor(Drawing.KnownColor.WindowText), Color.Red)
                 End If
-                .SubItems(7).Text = arrF(F_PATH_OTHER, i)
+                .SubItems(SUB_PATH_OTHER).Text = arrF(F_PATH_OTHER, i)
             End If
-            .SubItems(0).Text = arrF(F_NAME, i)
-            .SubItems(1).Tag = arrF(F_TYPE, i)
-            .SubItems(2).Text = arrF(F_SIZE, i)
-            .SubItems(3).Text = arrF(F_TIME, i)
-            .SubItems(4).Text = arrF(F_ATTR, i)
-            .SubItems(5).Text = arrF(F_OPEN, i)
-            .SubItems(6).Text = ObozNaimForListView(arrF(F_PATH, i), arrF(F_TYPE, i), arrF(F_OBNA, i))
+            .SubItems(SUB_NAME).Text = arrF(F_NAME, i)
+            .SubItems(SUB_TYPE).Tag = arrF(F_TYPE, i)
+            .SubItems(SUB_SIZE).Text = arrF(F_SIZE, i)
+            .SubItems(SUB_DATE).Text = arrF(F_TIME, i)
+            .SubItems(SUB_ATTR).Text = arrF(F_ATTR, i)
+            .SubItems(SUB_OPEN).Text = arrF(F_OPEN, i)
+            .SubItems(SUB_PNUM).Text = ObozNaimForListView(arrF(F_PATH, i), arrF(F_TYPE, i), arrF(F_OBNA, i))
             ' The columns keep the row's colour and font, but a designation and name that differ
             ' from the file name show blue.
             .UseItemStyleForSubItems = False
             For Each oSubItem As ListViewItem.ListViewSubItem In .SubItems
                 oSubItem.ForeColor = .ForeColor : If .Font.Bold Then oSubItem.Font = .Font
             Next
-            If ListViewItemForeColor(arrF(F_PATH, i), arrF(F_TYPE, i), If(arrF(F_OBNA, i), NS)) = Color.Blue Then .SubItems(6).ForeColor = Color.Blue
+            If ListViewItemForeColor(arrF(F_PATH, i), arrF(F_TYPE, i), If(arrF(F_OBNA, i), NS)) = Color.Blue Then .SubItems(SUB_PNUM).ForeColor = Color.Blue
 
             .Name = arrF(F_PATH, i)
             .ToolTipText = arrF(F_PATH, i)
