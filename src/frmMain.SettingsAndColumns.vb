@@ -298,66 +298,66 @@ Partial Public Class frmMain
 
         With lvCons
             'Тип
-            .Columns(1).Width = CInt(IIf(mbShowType, 70, 0))
+            .Columns(COL_TYPE).Width = CInt(IIf(mbShowType, 70, 0))
             'Размер
-            .Columns(2).Width = CInt(IIf(mbShowSize, 90, 0))
+            .Columns(COL_SIZE).Width = CInt(IIf(mbShowSize, 90, 0))
             'Дата
-            .Columns(3).Width = CInt(IIf(mbShowDate, 120, 0))
+            .Columns(COL_DATE).Width = CInt(IIf(mbShowDate, 120, 0))
             'Чтение
-            .Columns(4).Width = CInt(IIf(mbShowReadOnly, 110, 0))
+            .Columns(COL_ATTR).Width = CInt(IIf(mbShowReadOnly, 110, 0))
             'ОбНа
-            .Columns(6).Width = CInt(IIf(mbShowObNa, 220, 0))
+            .Columns(COL_OBNA).Width = CInt(IIf(mbShowObNa, 220, 0))
             'Открыл
-            .Columns(5).Width = CInt(IIf(mbShowOpener, 100, 0))
+            .Columns(COL_OPEN).Width = CInt(IIf(mbShowOpener, 100, 0))
         End With
 
         With lvRefs
             'Тип
-            .Columns(1).Width = CInt(IIf(mbShowType, 70, 0))
+            .Columns(COL_TYPE).Width = CInt(IIf(mbShowType, 70, 0))
             'Размер
-            .Columns(2).Width = CInt(IIf(mbShowSize, 90, 0))
+            .Columns(COL_SIZE).Width = CInt(IIf(mbShowSize, 90, 0))
             'Дата
-            .Columns(3).Width = CInt(IIf(mbShowDate, 120, 0))
+            .Columns(COL_DATE).Width = CInt(IIf(mbShowDate, 120, 0))
             'Чтение
-            .Columns(4).Width = CInt(IIf(mbShowReadOnly, 110, 0))
+            .Columns(COL_ATTR).Width = CInt(IIf(mbShowReadOnly, 110, 0))
             'ОбНа
-            .Columns(6).Width = CInt(IIf(mbShowObNa, 220, 0))
+            .Columns(COL_OBNA).Width = CInt(IIf(mbShowObNa, 220, 0))
             'Открыл
-            .Columns(5).Width = CInt(IIf(mbShowOpener, 100, 0))
+            .Columns(COL_OPEN).Width = CInt(IIf(mbShowOpener, 100, 0))
         End With
 
         With lvL
             'Тип
-            .Columns(1).Width = CInt(IIf(mbShowType, 70, 0))
+            .Columns(COL_TYPE).Width = CInt(IIf(mbShowType, 70, 0))
             'Размер
-            .Columns(2).Width = CInt(IIf(mbShowSize, 90, 0))
+            .Columns(COL_SIZE).Width = CInt(IIf(mbShowSize, 90, 0))
             'Дата
-            .Columns(3).Width = CInt(IIf(mbShowDate, 120, 0))
+            .Columns(COL_DATE).Width = CInt(IIf(mbShowDate, 120, 0))
             'Чтение
-            .Columns(4).Width = CInt(IIf(mbShowReadOnly, 110, 0))
+            .Columns(COL_ATTR).Width = CInt(IIf(mbShowReadOnly, 110, 0))
             'ОбНа
-            .Columns(6).Width = CInt(IIf(mbShowObNa, 220, 0))
+            .Columns(COL_OBNA).Width = CInt(IIf(mbShowObNa, 220, 0))
             'Открыл
-            .Columns(5).Width = CInt(IIf(mbShowOpener, 100, 0))
+            .Columns(COL_OPEN).Width = CInt(IIf(mbShowOpener, 100, 0))
             'Дес.
-            .Columns(9).Width = CInt(IIf(mbShowDesi, 100, 0))
+            .Columns(COL_DESI).Width = CInt(IIf(mbShowDesi, 100, 0))
         End With
 
         With lvR
             'Тип
-            .Columns(1).Width = CInt(IIf(mbShowType, 70, 0))
+            .Columns(COL_TYPE).Width = CInt(IIf(mbShowType, 70, 0))
             'Размер
-            .Columns(2).Width = CInt(IIf(mbShowSize, 90, 0))
+            .Columns(COL_SIZE).Width = CInt(IIf(mbShowSize, 90, 0))
             'Дата
-            .Columns(3).Width = CInt(IIf(mbShowDate, 120, 0))
+            .Columns(COL_DATE).Width = CInt(IIf(mbShowDate, 120, 0))
             'Чтение
-            .Columns(4).Width = CInt(IIf(mbShowReadOnly, 110, 0))
+            .Columns(COL_ATTR).Width = CInt(IIf(mbShowReadOnly, 110, 0))
             'ОбНа
-            .Columns(6).Width = CInt(IIf(mbShowObNa, 220, 0))
+            .Columns(COL_OBNA).Width = CInt(IIf(mbShowObNa, 220, 0))
             'Открыл
-            .Columns(5).Width = CInt(IIf(mbShowOpener, 100, 0))
+            .Columns(COL_OPEN).Width = CInt(IIf(mbShowOpener, 100, 0))
             'Дес.
-            .Columns(9).Width = CInt(IIf(mbShowDesi, 100, 0))
+            .Columns(COL_DESI).Width = CInt(IIf(mbShowDesi, 100, 0))
         End With
     End Sub
 
