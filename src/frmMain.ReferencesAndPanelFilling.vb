@@ -148,10 +148,9 @@ Partial Public Class frmMain
     'Если в списке контейнеров нет колонки ссылок, то меняем ссылку только в спецификации и выходим
     If lvCons.Items(0).SubItems.Count < 7 Then RelativePathUpdate(lvRefs, sRelOldRef, sRelNewRef) : ReferencesReplace = -1 : Exit Function
 
-    Dim fdnBackup As String, fdnBackupRoot As String, sDirTmp As String 'Бекап и его папка
+    Dim fdnBackup As String, fdnBackupRoot As String 'Бекап и его папка
 
-    sDirTmp = FileIO.SpecialDirectories.Temp
-    fdnBackupRoot = PathCombine(sDirTmp, "ZendeTec")
+    fdnBackupRoot = PathCombine(FileIO.SpecialDirectories.Temp, "ZendeTec")
     ' A failed folder creation returns 0 before the flag is set and before any file is touched.
     If Not DirectoryCreate(fdnBackupRoot, True) Then Exit Function
     fdnBackup = PathCombine(fdnBackupRoot, "Backup")
