@@ -164,7 +164,7 @@ Partial Public Class frmMain
                 Try
                     ' A row whose column is Nothing throws here; nIndx stays -1 and the row goes
                     ' on to the file name test.
-                    nIndx = gConRef(nColSearch, i).ToString.IndexOf(sFFN, StringComparison.CurrentCultureIgnoreCase)
+                    nIndx = gConRef(nColSearch, i).IndexOf(sFFN, StringComparison.CurrentCultureIgnoreCase)
                 Catch ex As Exception
 
                 End Try
@@ -444,9 +444,7 @@ DoubleContinue:
             nAcc = nLastInCons_R + 1
         End If
         With lv
-            Dim lvic As ListView.ListViewItemCollection = .Items
-            lvic.AddRange(item)
-            lvic = Nothing
+            .Items.AddRange(item)
             With .Columns(0)
                 .ImageKey = sIconName
                 .Text = sHeader & "("
