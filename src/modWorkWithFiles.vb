@@ -729,9 +729,9 @@ Module modWorkWithFiles
         Dim iIndexOf As Integer
 
         Dim sDate As String = ""
-        Dim sKey As Object = DateSizePath(sFFN, sDate)
+        Dim oKey As Object = DateSizePath(sFFN, sDate)
 
-        iIndexOf = Array.IndexOf(gArrFilesListNew, sKey)
+        iIndexOf = Array.IndexOf(gArrFilesListNew, oKey)
 
         If iIndexOf > -1 Then
             For iLine = iIndexOf + 1 To gArrFilesListNew.GetUpperBound(ZERO)
@@ -767,9 +767,9 @@ Module modWorkWithFiles
         Dim iIndexOf As Integer
 
         Dim sDate As String = ""
-        Dim sKey As Object = DateSizePath(sFFN, sDate)
+        Dim oKey As Object = DateSizePath(sFFN, sDate)
 
-        iIndexOf = Array.IndexOf(gArrFilesListNew, sKey)
+        iIndexOf = Array.IndexOf(gArrFilesListNew, oKey)
 
         If iIndexOf > -1 Then
             For iLine = iIndexOf + 1 To gArrFilesListNew.GetUpperBound(ZERO)
@@ -1235,16 +1235,16 @@ Module modWorkWithFiles
 
         Dim arrAllFiles() As String = Nothing
 
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.a3d", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.a3t", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.t3d", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.t3t", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.m3d", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.m3t", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.cdw", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.cdt", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.frw", searchOption)
-        DirectoryGetFilesAppend(sPath, arrAllFiles, "*.frt", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.a3d", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.a3t", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.t3d", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.t3t", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.m3d", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.m3t", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.cdw", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.cdt", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.frw", searchOption)
+        DirectoryGetFiles2(sPath, arrAllFiles, "*.frt", searchOption)
 
         Try
             Return arrAllFiles
@@ -1259,7 +1259,7 @@ Module modWorkWithFiles
     ''' Appends this pattern's results to arrFiles in place and returns only the new batch. On an
     ''' exception arrFiles is left as it was and Nothing is returned.
     ''' </summary>
-    Private Function DirectoryGetFilesAppend(ByVal sPath As String,
+    Private Function DirectoryGetFiles2(ByVal sPath As String,
                                         ByRef arrFiles() As String,
                                         Optional ByVal sSearchPattern As String = "",
                                         Optional ByVal searchOption As System.IO.SearchOption = System.IO.SearchOption.AllDirectories) As String()
