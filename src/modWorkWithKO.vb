@@ -1961,7 +1961,7 @@ ExitFn:
         End If
 
         ReDim Preserve _
-                            ArrRefs(CType(moPart7.Parts, KompasAPI7.IParts7).Count - 1 + 1)
+                            ArrRefs(CType(moPart7.Parts, KompasAPI7.IParts7).Count)
 
 
         For Each oChild In CType(moPart7.Parts, KompasAPI7.IParts7)
